@@ -1,0 +1,13 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class BooleanExpression_Activity
+    Inherits System.Workflow.ComponentModel.Activity
+
+#Region "Activity Designer generated code"
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Private Sub InitializeComponent()
+        Me.Name = "VariableSet_Activity"
+    End Sub
+
+#End Region
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form_Lokomotywy
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents Button_ProfilEdit As System.Windows.Forms.Button
+    Friend WithEvents Ctl_ProfilWykresy1 As SolvaVan.Ctl_ProfilWykresy
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox_CVSet As SolvaVan.Ctl_CVSet_ComboBox
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents Ctl_WFEventList1 As SolvaVan.Ctl_WFEventList
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Distance_Enable_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Distance_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents Distance_Show_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Distance2_Reset_Button As System.Windows.Forms.Button
+    Friend WithEvents Distance2_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents Distance2_Show_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Distance2_Enable_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Coal_GroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents Coal_Show_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Coal_Distance_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents Coal_Start_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents Coal_Consum_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents Oil_GroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents Oil_Distance_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents Oil_Start_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents Oil_Consum_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents Oil_Show_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Water_GroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents Water_Distance_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Water_Start_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Water_Consum_TextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Water_Show_CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents TrainTabs_Button As System.Windows.Forms.Button
+    Friend WithEvents TrainTab_ComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents s_TextBox_Predkosc_Manewrowa As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents TT_DescSec_NumericUpDown0 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,52 @@
+Partial Class Form_Lokomotywy
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TT_DescSec_NumericUpDown1 As NumericUpDown
+    Friend WithEvents Label28 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown2 As NumericUpDown
+    Friend WithEvents Label27 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown3 As NumericUpDown
+    Friend WithEvents Label26 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown4 As NumericUpDown
+    Friend WithEvents Label25 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown5 As NumericUpDown
+    Friend WithEvents Label24 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown6 As NumericUpDown
+    Friend WithEvents Label23 As Label
+    Friend WithEvents TT_DescSec_NumericUpDown7 As NumericUpDown
+    Friend WithEvents Label22 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label70 As Label
+    Friend WithEvents Label71 As Label
+    Friend WithEvents Label21 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown7 As NumericUpDown
+    Friend WithEvents Label63 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown6 As NumericUpDown
+    Friend WithEvents Label64 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown5 As NumericUpDown
+    Friend WithEvents Label65 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown4 As NumericUpDown
+    Friend WithEvents Label66 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown3 As NumericUpDown
+    Friend WithEvents Label67 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown2 As NumericUpDown
+    Friend WithEvents Label68 As Label
+    Friend WithEvents TT_AccSec_NumericUpDown1 As NumericUpDown
+    Friend WithEvents Label69 As Label
+    Friend WithEvents TT_IsOn_CheckBox As CheckBox
+    Friend WithEvents TT_AccSpeed_NumericUpDown7 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown6 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown5 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown4 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown3 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown2 As NumericUpDown
+    Friend WithEvents TT_AccSpeed_NumericUpDown1 As NumericUpDown
+    Friend WithEvents Label62 As Label
+    Friend WithEvents TrueThrottle_Reset_Button As Button
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents Form_Lokomotywy_Groups As Form_Lokomotywy_Groups
+    Friend WithEvents SystemDCC_Address_TextBox As TextBox
+    Friend WithEvents Label72 As Label
+    Friend WithEvents NotForBlock_CheckBox As CheckBox
+    Friend WithEvents CheckBox_PokazUI_Funkcje3 As CheckBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class Form_Start
+	Inherits System.Windows.Forms.Form
+
+	Friend WithEvents ToolStripButton_TorSkok2 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_TorSkok4 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_TorSkok6 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Panel1 As System.Windows.Forms.Panel
+	Friend WithEvents LogContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+	Friend WithEvents LogClear As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents TypeInLicenceNumberToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_SemaforNew_2 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_SemaforNew As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_SpeedLimit15 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_SpeedLimit37 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Rozjazdy1_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+	Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripButton_Zwr15_3 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_Zwr15_7 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Proste1_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Luki1_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator23 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator24 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Rozjazdy2_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator26 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Koniec1_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripSeparator28 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Blok1_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripDropDownButton_Ang As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents ToolStripButton_Ang_15_04 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_Ang_15_26 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_Ang_37_26 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripButton_Ang_37_40 As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents ToolStripMenuItem17 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents TurntableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents TransferTableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Drawings_ToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+	Friend WithEvents Drawings_Line_ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Drawings_Lines_ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents RectangleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents CircleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
