@@ -220,49 +220,53 @@ Public Class ItemPropertyTypes_Converter
             While I < xV_Path.GetLength(0) AndAlso I < yV_Path.GetLength(0)
                 xV = xV_Path(I)
                 yV = yV_Path(I)
+                Dim r As Integer
                 Select Case PropType
                     Case ItemPropertyTypes.Type_String
-                        Return String.Compare(CStr(xV.Value), CStr(yV.Value)) * Mnoznik
+                        r = String.Compare(CStr(xV.Value), CStr(yV.Value))
                     Case ItemPropertyTypes.Type_Date
-                        Return Date.Compare(xV.ValueData, yV.ValueData) * Mnoznik
+                        r = Date.Compare(xV.ValueData, yV.ValueData)
                     ' Colours are compared as their integer values.
                     Case ItemPropertyTypes.Type_Integer, ItemPropertyTypes.Type_Color
                         Dim xVl = xV.ValueInteger
                         Dim yVl = yV.ValueInteger
 
                         If xVl < yVl Then
-                            Return -Mnoznik
+                            r = -1
                         ElseIf xVl > yVl Then
-                            Return Mnoznik
+                            r = 1
                         Else
-                            Return 0
+                            r = 0
                         End If
                     Case ItemPropertyTypes.Type_Double
                         Dim xVl = xV.ValueDouble
                         Dim yVl = yV.ValueDouble
 
                         If xVl < yVl Then
-                            Return -Mnoznik
+                            r = -1
                         ElseIf xVl > yVl Then
-                            Return Mnoznik
+                            r = 1
                         Else
-                            Return 0
+                            r = 0
                         End If
                     Case ItemPropertyTypes.Type_Money
                         Dim xVl = xV.ValueMoney
                         Dim yVl = yV.ValueMoney
 
                         If xVl < yVl Then
-                            Return -Mnoznik
+                            r = -1
                         ElseIf xVl > yVl Then
-                            Return Mnoznik
+                            r = 1
                         Else
-                            Return 0
+                            r = 0
                         End If
 
                     Case Else
                         Throw New ArgumentException("Internal error: Unknown ItemPropertyTypes: " & PropType.ToString)
                 End Select
+                ' Equal at this level: the next level down decides.
+                If r <> 0 Then Return r * Mnoznik
+                I += 1
             End While
             If I >= xV_Path.GetLength(0) Then
                 Return -Mnoznik
