@@ -5,10 +5,13 @@ using System.Runtime.Serialization;
 namespace CydaRio
 {
     [Serializable]
-    public class Util_BindingList<T> : BindingList<T>
+    public class Util_BindingList<T> : BindingList<T>, IDeserializationCallback
     {
         [NonSerialized]
         private bool m_IsInMoving;
+
+        [NonSerialized]
+        private T[] m_LoadedItems;
 
         /// <summary>True on both lists while MoveItem removes the item and inserts it again.</summary>
         public bool IsInMoving
@@ -75,11 +78,30 @@ namespace CydaRio
         /// <summary>Restores the items written by SaveTo (for ISerializable subclasses).</summary>
         protected void LoadFrom(SerializationInfo info)
         {
-            T[] items = (T[])info.GetValue("Util_BindingList.Items", typeof(T[]));
-            foreach (T item in items)
+            m_LoadedItems = (T[])info.GetValue("Util_BindingList.Items", typeof(T[]));
+            foreach (T item in m_LoadedItems)
             {
                 Items.Add(item);
             }
+        }
+
+        // Items that refer back to their owner may still be missing from the array while the
+        // constructor runs: the formatter fills them in by the end of the deserialization.
+        // Setting each item again also hooks its PropertyChanged.
+        void IDeserializationCallback.OnDeserialization(object sender)
+        {
+            if (m_LoadedItems == null)
+            {
+                return;
+            }
+            bool raise = RaiseListChangedEvents;
+            RaiseListChangedEvents = false;
+            for (int i = 0; i < m_LoadedItems.Length; i++)
+            {
+                base.SetItem(i, m_LoadedItems[i]);
+            }
+            RaiseListChangedEvents = raise;
+            m_LoadedItems = null;
         }
 
         protected void SaveTo(SerializationInfo info)

@@ -487,9 +487,9 @@ Public Class AutoRun
         ' A block with no train, a PreviousBlock, no NextBlock and status Stopped is still
         ' accepted if its end is set to try running through without a stop. Every other
         ' non-departable state is rejected.
-        If b.Blok.CurrentTrain Is Nothing OrElse b.Blok.PreviousBlock IsNot Nothing OrElse b.Blok.CurrentTrainStatus <> Block.TrainStatuses.Stopped Then
+        If b.Blok.CurrentTrain Is Nothing OrElse b.Blok.PreviousBlock IsNot Nothing OrElse b.Blok.CurrentTrainStatus <> Block.TrainStatuses.StopOrMissing Then
             If b.Blok.CurrentTrain Is Nothing AndAlso b.Blok.PreviousBlock IsNot Nothing AndAlso b.Blok.NextBlock Is Nothing AndAlso _
-                    b.Blok.CurrentTrainStatus = Block.TrainStatuses.Stopped AndAlso b.ProbujBezZatrzymania(b.Blok.CurrentTrainRunningDirection) Then
+                    b.Blok.CurrentTrainStatus = Block.TrainStatuses.StopOrMissing AndAlso b.ProbujBezZatrzymania(b.Blok.CurrentTrainRunningDirection) Then
                 ' The pass-through chance is drawn once and kept in the block's status, so later
                 ' rounds reuse the result instead of drawing again.
                 If b.ProbujBezZatrzymania_Status(b.Blok.CurrentTrainRunningDirection) = AutoRun_Block.ProbujBezZatrzymania_Statusy.ZrobLosowanie Then
@@ -576,9 +576,9 @@ Public Class AutoRun
                 Exit Sub
             End If
             Krok = "(1b)"
-            ' Only the power statuses Status_0Wlaczony and Status_9Rozlaczony allow a round. Any
+            ' Only the power statuses Status_0Normalny and Status_9Rozlaczony allow a round. Any
             ' other status retries after the usual delay.
-            If Me.Engine.PowerStatus2 = DccEngine.PowerStatuses.Status_0Wlaczony OrElse Me.Engine.PowerStatus2 = DccEngine.PowerStatuses.Status_9Rozlaczony Then
+            If Me.Engine.PowerStatus2 = DccEngine.PowerStatuses.Status_0Normalny OrElse Me.Engine.PowerStatus2 = DccEngine.PowerStatuses.Status_9Rozlaczony Then
                 ''ok
             Else
                 Me.Wykonaj_NastepnyRaz(False)
@@ -904,7 +904,7 @@ Public Class AutoRun
         If Kandydat.Blok.Cells.Count = 0 Then
             Return False
         End If
-        If Not Kandydat.WjazdDopuszczalny(kierunekJazdy) Then
+        If Not Kandydat.BlokWjazdowy(kierunekJazdy) Then
             Return False
         End If
 

@@ -7,29 +7,6 @@ Partial Public Class Block
     Implements IBindToDCCItem
     Implements Runtime.Serialization.ISerializable
 
-#Region "Silnik"
-
-    <Browsable(False)> _
-    Public EventList As WFEventOwner_List
-    <Browsable(False)> _
-    Public Event_BeforeBlockEnter As WFEvent_List
-    <Browsable(False)> _
-    Public Event_OnBlockEnter As WFEvent_List
-    <Browsable(False)> _
-    Public Event_OnBlockPass As WFEvent_List
-    <Browsable(False)> _
-    Public Event_AfterStopOnBlock As WFEvent_List
-    <Browsable(False)> _
-    Public Event_BeforeStartOnBlock As WFEvent_List
-    <Browsable(False)> _
-    Public Event_AfterStartOnBlock As WFEvent_List
-    <Browsable(False)> _
-    Public Event_OnFeedbackOn As WFEvent_List
-    <Browsable(False)> _
-    Public Event_OnFeedbackOff As WFEvent_List
-
-#End Region
-
 #Region "Engine"
 
     ''' <summary>
@@ -215,7 +192,7 @@ Partial Public Class Block
             If Not m_CurrentTrain Is Nothing Then
                 ' A train can never be swapped or removed while the block's train is not
                 ' Stopped.
-                If Me.CurrentTrainStatus <> TrainStatuses.Stopped Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetLoco_NotStoped) 'Zabezpieczenie przed zmiana pociagu gdy ten jedzie
+                If Me.CurrentTrainStatus <> TrainStatuses.StopOrMissing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetLoco_NotStoped) 'Zabezpieczenie przed zmiana pociagu gdy ten jedzie
                 m_CurrentTrain.m_CurrentBlock = Nothing
                 m_CurrentTrain = Nothing
             End If
@@ -303,7 +280,7 @@ Partial Public Class Block
                     ' Changes to or from Unknown are always allowed. Turning between two real
                     ' ends needs the train stopped and no block routed into this one.
                     If m_CurrentEngineDirection <> BlockEnds.Unknown AndAlso value <> BlockEnds.Unknown Then
-                        If Me.CurrentTrainStatus <> TrainStatuses.Stopped OrElse m_PreviousBlock IsNot Nothing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetDir_LocoOnMove) 'Zabezpieczenie przed obroceniem lokomotywy gdy ta na bloku jedzie (bezpieczenstwo) 
+                        If Me.CurrentTrainStatus <> TrainStatuses.StopOrMissing OrElse m_PreviousBlock IsNot Nothing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetDir_LocoOnMove) 'Zabezpieczenie przed obroceniem lokomotywy gdy ta na bloku jedzie (bezpieczenstwo) 
                     End If
                 End If
                 m_CurrentEngineDirection = value
@@ -351,7 +328,7 @@ Partial Public Class Block
                 If Not Engine.isRemoteMode() Then
                     ' Unlike the engine direction, this flag can never be changed while the
                     ' train moves or while a previous block is linked, whatever the value.
-                    If Me.CurrentTrainStatus <> TrainStatuses.Stopped OrElse m_PreviousBlock IsNot Nothing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetPos_LocoOnMove) 'Zabezpieczenie przed obroceniem lok na bloku w ktorym jedzie
+                    If Me.CurrentTrainStatus <> TrainStatuses.StopOrMissing OrElse m_PreviousBlock IsNot Nothing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetPos_LocoOnMove) 'Zabezpieczenie przed obroceniem lok na bloku w ktorym jedzie
                 End If
                 m_CurrentTrainHasEngineOnEnd = value
             End SyncLock
@@ -369,7 +346,7 @@ Partial Public Class Block
             If m_CurrentTrainRunningDirection <> value Then
                 SyncLock Me
                     ' The running direction can only change while the train is Stopped.
-                    If CurrentTrainStatus <> TrainStatuses.Stopped Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetDir2_LocoOnMove) 'Zabezpieczenie przed obroceniem lok na bloku w ktorym jedzie
+                    If CurrentTrainStatus <> TrainStatuses.StopOrMissing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetDir2_LocoOnMove) 'Zabezpieczenie przed obroceniem lok na bloku w ktorym jedzie
                     Dim oldVal As BlockEnds = m_CurrentTrainRunningDirection
                     m_CurrentTrainRunningDirection = value
                     If m_CurrentTrainRunningDirection <> value Then
@@ -689,7 +666,8 @@ Partial Public Class Block
         If RecznieSterowaneTezZatrzymaj = False AndAlso CurrentTrain.ControledByUser Then Return False
         ' When all trains are set to be driven by the user, this always returns False.
         If Not Engine.Parameters.AllTrainControledByUser Then
-            Return Not Engine.Bob.CheckLevel(Login.LoginDef.AutoStart)
+            ' Level 100 (Lite) has no automatic train control, as it has no feedback (Block.5.vb).
+            Return Not Engine.Bob.CheckLevel(100)
         End If
         Return False
     End Function

@@ -515,7 +515,7 @@ Partial Public Class Block
     End Property
 
     ''' <summary>
-    ''' PrawyGorny True reads the SensorK2 binding and False reads the SensorK1 binding. A binding
+    ''' PrawyGorny True reads the Czujnik_PrawyGorny binding and False reads the Czujnik_LewyDolny binding. A binding
     ''' of BindType 1 answers for both ends, so the first matching entry in BindList decides the
     ''' result. Returns -1 when no binding matches.
     ''' </summary>
@@ -529,12 +529,12 @@ Partial Public Class Block
 
                 ElseIf PrawyGorny Then
                     ' Sensory na koncach aktywnych
-                    If item.BindType = Bind_Pulpit.TypyOpcjonalne.Opcja0B_SensorK2 Then
+                    If item.BindType = RodzajeWiezi.Czujnik_PrawyGorny Then
                         Return item.ElementSystemu.Stan
                     End If
                 Else
                     ' Sensory na koncach aktywnych
-                    If item.BindType = Bind_Pulpit.TypyOpcjonalne.Opcja0A_SensorK1 Then
+                    If item.BindType = RodzajeWiezi.Czujnik_LewyDolny Then
                         Return item.ElementSystemu.Stan
                     End If
                 End If

@@ -36,11 +36,6 @@ Partial Public Class Block
 #Region "Ruch pociągu"
 
 
-    <Browsable(False)> _
-    Public Event_BeforeStartOnBlock As WFEvent_List
-    <Browsable(False)> _
-    Public Event_AfterStartOnBlock As WFEvent_List
-
     Public Sub REZ_Ustaw(ByVal Przebieg As Route)
         If Engine IsNot Nothing Then
             Engine.CheckMainThread()
@@ -229,7 +224,7 @@ Partial Public Class Block
             ' Errors are logged per block so that one failing block does not stop the rest of
             ' the walk.
             Try
-                If info.Mode = STARTInfo_Modes.StartTrain_Normal OrElse info.Mode = STARTInfo_Modes.StartTrain_Substitute Then
+                If info.Mode = STARTInfo_Modes.StartTrain OrElse info.Mode = STARTInfo_Modes.StartTrain_Substitute Then
                     ciagle.CurrentTrainStatus = TrainStatuses.Running
                 ElseIf info.Mode = STARTInfo_Modes.StartTrain_Shunting Then
                     ciagle.CurrentTrainStatus = TrainStatuses.Shunting
@@ -281,7 +276,7 @@ Partial Public Class Block
             Dim NextBlock As Block = ciagle.NextBlock
             If NextBlock Is Nothing Then Exit While
             Try
-                If info.Mode = STARTInfo_Modes.StartTrain_Normal Then
+                If info.Mode = STARTInfo_Modes.StartTrain Then
                     ciagle.SemaphoreSet(ISemaphore.UISignalTypes.Signal_Go)
                 ElseIf info.Mode = STARTInfo_Modes.StartTrain_Substitute Then
                     ciagle.SemaphoreSet(ISemaphore.UISignalTypes.Signal_Substitute)
@@ -330,7 +325,7 @@ Partial Public Class Block
                     .DriveForward = (CurrentTrainRunningDirection = CurrentEngineDirection)
                     ' The callback continues the start chain on Engine.SynchContx only after
                     ' the direction and fault flags have been sent.
-                    .SendLocChanges(Train.SendChanges_Flags.Awaria Or Train.SendChanges_Flags.KierunekJazdy, New EndOfJobCallback(AddressOf RUN_OnMainThread_FirstEvent, Engine.SynchContx), Nothing)
+                    .SendLocChanges(Train.SendChanges_Flags.EmergencyStop Or Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf RUN_OnMainThread_FirstEvent, Engine.SynchContx), Nothing)
                 End With
             Catch ex As Exception
                 If Engine IsNot Nothing Then Engine.Log_Exception(ex, "RUN_BeforeStart: ")
@@ -397,9 +392,9 @@ Partial Public Class Block
 
                 If Predkosc = 0 Then
                     ' When no km/h value was found, the start speed is half of
-                    ' .Speed(.DriveForward), truncated by integer division. For example, 15
+                    ' .SpeedMax(.DriveForward), truncated by integer division. For example, 15
                     ' gives 7.
-                    Predkosc = .Speed(.DriveForward) \ 2
+                    Predkosc = .SpeedMax(.DriveForward) \ 2
                 Else
                     ' This converts km/h into the train's speed value. The flag marks that the
                     ' engine faces away from the running direction.
@@ -415,7 +410,7 @@ Partial Public Class Block
                 End If
 
                 .Speed = Predkosc
-                .SendLocChanges(Train.SendChanges_Flags.Predkosc Or Train.SendChanges_Flags.Awaria Or Train.SendChanges_Flags.KierunekJazdy, New EndOfJobCallback(AddressOf RUN_StartEngine_FirstEvent, Engine.SynchContx), Nothing)
+                .SendLocChanges(Train.SendChanges_Flags.Speed Or Train.SendChanges_Flags.EmergencyStop Or Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf RUN_StartEngine_FirstEvent, Engine.SynchContx), Nothing)
             End With
         Catch ex As Exception
             If Engine IsNot Nothing Then Engine.Log_Exception(ex, "BlockStart: ")

@@ -358,7 +358,7 @@ Partial Public Class Block
         EventContext.ActiveTrain.Event_OnBlockEnter.RunEvents(AddressOf Ruch_OnWjechanoDoBloku_Main, EventContext)
     End Sub
 
-    Private Sub Ruch_OnWjechanoDoBloku_Main()
+    Private Sub Ruch_OnWjechanoDoBloku_Main(Optional ByVal _Context As Object = Nothing)
 
         'sprawdzamy czy pojazd wjeżdza do bloku objętego rozkładem
         If Me.TimeTableBlocks.Count > 0 Then
@@ -366,7 +366,7 @@ Partial Public Class Block
             For Each tmp1 In Me.TimeTableBlocks
                 ' Only the running timetable item that is waiting for arrival at this block is
                 ' notified.
-                If tmp1.Block Is Me AndAlso tmp1.BlockType = TimeTableBlock.BlockTypes.BlockEnterExit AndAlso tmp1.TimeTableNode.WaitForTrainEnter AndAlso tmp1.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso tmp1.TimeTableNode.TimeTable.CurrItem Is tmp1.TimeTableNode Then
+                If tmp1.Block Is Me AndAlso tmp1.BlockType = TimeTableBlock.BlockTypes.EndBlock AndAlso tmp1.TimeTableNode.WaitForTrainEnter AndAlso tmp1.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso tmp1.TimeTableNode.TimeTable.CurrItem Is tmp1.TimeTableNode Then
                     tmp1.TimeTableNode.TimeTable.OnTrainArriveOnBlock(timeTmp)
                 End If
             Next

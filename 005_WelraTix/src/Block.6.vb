@@ -151,7 +151,7 @@ Partial Public Class Block
             For Each ttb As TimeTableBlock In TimeTableBlocks
                 ' Only timetable stops on this block that do not wait for the train to enter, in a
                 ' running timetable whose current node is this one, are told of the arrival.
-                If ttb.Block Is Me AndAlso ttb.BlockType = TimeTableBlock.BlockTypes.TimeTableStop AndAlso ttb.TimeTableNode.WaitForTrainEnter = False Then
+                If ttb.Block Is Me AndAlso ttb.BlockType = TimeTableBlock.BlockTypes.EndBlock AndAlso ttb.TimeTableNode.WaitForTrainEnter = False Then
                     Dim tn As TimeTableNode = ttb.TimeTableNode
                     If tn.TimeTable.Status = TimeTable.Statuses.Running AndAlso tn.TimeTable.CurrItem Is tn Then
                         tn.TimeTable.OnTrainArriveOnBlock(Ra)
@@ -246,7 +246,7 @@ Partial Public Class Block
         If dblclick = False Then
             '...jednoklikniecie
 
-            If Me.CurrentTrainStatus = TrainStatuses.Free Then
+            If Me.CurrentTrainStatus = TrainStatuses.StopOrMissing Then
                 If Not Engine.Routes_Highlighted Is Nothing Then
 
                     ' A click on the start cell of the highlighted route clears the highlight. Any
@@ -295,7 +295,7 @@ Partial Public Class Block
                         End If
                     End If
 
-                ElseIf Me.IsFree(False) OrElse CurrentTrainStatus = TrainStatuses.Free Then
+                ElseIf Me.IsFree(False) OrElse CurrentTrainStatus = TrainStatuses.StopOrMissing Then
                     ' The running direction is stored before routes are looked up, even when no
                     ' route results.
                     Me.CurrentTrainRunningDirection = Kierunek

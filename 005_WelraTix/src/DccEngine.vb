@@ -781,7 +781,7 @@ ELSE_block: x.Skip()
             x.WriteStartDocument()
             x.WriteStartElement("Engines")
             If Lok Is Nothing Then
-                For Each Loc In Trains
+                For Each Loc As Train In Trains
                     Loc.SaveToXML(x)
                 Next
             Else
@@ -812,7 +812,7 @@ ELSE_block: x.Skip()
                     Dim CzyPotrzebna As Boolean
                     If LokoNazwa IsNot Nothing Then
                         'find Target Loc
-                        For Each Loc In Trains
+                        For Each Loc As Train In Trains
                             If Loc.Name = LokoNazwa Then LocFromRoster = Loc
                         Next
 
@@ -1233,14 +1233,14 @@ ELSE_block: x.Skip()
                     End If
                     If TypeOf member.Cell Is Switch Then
                         Dim ZW As Switch = CType(member.Cell, Switch)
-                        If ZW.WarningShow <> Switch.Warnings.JestPoprawny OrElse ZW.CanChangeState(False, -1, PrzebX) <> CellBase.CanChangeState_Answer.Yes Then
+                        If ZW.WarningShow <> CellBase.WarningTypes.BrakBledu OrElse ZW.CanChangeState(False, -1, PrzebX) <> CellBase.CanChangeState_Answer.Yes Then
                             Throw New ApplicationException(String.Format(My.Resources.PlanszaZwrotnica_CantChange, member.Cell.ToString()))
                         End If
                         ZW.Routes_SetRoute(member, callback)
                         Exit Sub
                     Else
                         Dim ZW As Turntable = CType(member.Cell, Turntable)
-                        If ZW.WarningShow <> Switch.Warnings.JestPoprawny OrElse ZW.CanChangeState(False, -1, PrzebX) <> CellBase.CanChangeState_Answer.Yes Then
+                        If ZW.WarningShow <> CellBase.WarningTypes.BrakBledu OrElse ZW.CanChangeState(False, -1, PrzebX) <> CellBase.CanChangeState_Answer.Yes Then
                             Throw New ApplicationException(String.Format(My.Resources.PlanszaZwrotnica_CantChange, member.Cell.ToString()))
                         End If
                         ZW.Routes_SetRoute(member, callback)

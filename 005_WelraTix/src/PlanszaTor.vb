@@ -69,10 +69,10 @@ Public Class PlanszaTor
     If _Rog2a = Corners.Corner1_Top AndAlso _Rog2b = Corners.Corner5_Bottom AndAlso
       _Rog1a = Corners.Corner3_Right AndAlso _Rog1b = Corners.Corner7_Left Then Return True
 
-    If _Rog1a = Corners.Corner8_LeftTop AndAlso _Rog1b = Corners.Corner4_RightBottom AndAlso
+    If _Rog1a = Corners.Corner0_LeftTop AndAlso _Rog1b = Corners.Corner4_RightBottom AndAlso
       _Rog2a = Corners.Corner2_RightTop AndAlso _Rog2b = Corners.Corner6_LeftBottom Then Return True
 
-    If _Rog2a = Corners.Corner8_LeftTop AndAlso _Rog2b = Corners.Corner4_RightBottom AndAlso
+    If _Rog2a = Corners.Corner0_LeftTop AndAlso _Rog2b = Corners.Corner4_RightBottom AndAlso
       _Rog1a = Corners.Corner2_RightTop AndAlso _Rog1b = Corners.Corner6_LeftBottom Then Return True
 
     Return False

@@ -113,7 +113,7 @@ Public Class PlanszaTorSkok
     Return New PlanszaTorSkok(Me)
   End Function
   Public Overrides Function ToString() As String
-    Dim s As New Text.StringBuilder
+    Dim s As New System.Text.StringBuilder
     s.Append(WezNazwa2)
     If Not RefJumpTrack Is Nothing Then
       s.Append(" (") : s.Append(My.Resources.PlanszaTorSkok_ToString_To) : s.Append(" ") : s.Append(RefJumpTrack.WezNazwa2) : s.Append(")")

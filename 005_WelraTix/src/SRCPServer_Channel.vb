@@ -114,7 +114,7 @@ Friend Class SRCPServer_Channel
       End Sub
    End Class
    Private InfoQueue As New Queue(Of InfoMsg)
-   Private InfoSemaphore As New Semaphore(0, Integer.MaxValue - 1)
+   Private InfoSemaphore As New System.Threading.Semaphore(0, Integer.MaxValue - 1)
 
 #Region "Main thread loop"
    Private Sub SRCPChannel_DoWork(ByVal sender As Object, _
@@ -538,7 +538,7 @@ Friend Class SRCPServer_Channel
          s = " " & FreeText
       End If
 
-      If m_Server.Engine.PowerStatus = DccEngine.PowerStatuses.On Then
+      If m_Server.Engine.PowerStatus = DccEngine.PowerStatuses.Status_0Normalny Then
          Send(sw, ServerCtx, Number, "INFO 1 POWER ON" & s, SendToAllInfos:=SendToInfo)
       Else
          Send(sw, ServerCtx, Number, "INFO 1 POWER OFF" & s, SendToAllInfos:=SendToInfo)

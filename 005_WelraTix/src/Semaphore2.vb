@@ -395,21 +395,21 @@ Imports CydaRio
         l = New List(Of Semaphore2Signal)
         If NextSignal = ISemaphore.UISignalTypes.Signal_Stop Then
             For Each sig As Semaphore2Signal In listaPoPrzejechaniu
-                ' NextSignalType None means the aspect announces nothing about the next signal, so
+                ' NextSignalType DoesntMatter means the aspect announces nothing about the next signal, so
                 ' it fits any next state here.
-                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.SignalStop OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.None Then
+                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.SignalStop OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.DoesntMatter Then
                     l.Add(sig)
                 End If
             Next
         ElseIf NextSignal = ISemaphore.UISignalTypes.Signal_Shunting Then
             For Each sig As Semaphore2Signal In listaPoPrzejechaniu
-                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.Shunting OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.None Then
+                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.Shunting OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.DoesntMatter Then
                     l.Add(sig)
                 End If
             Next
         ElseIf NextSignal = ISemaphore.UISignalTypes.Signal_Substitute Then
             For Each sig As Semaphore2Signal In listaPoPrzejechaniu
-                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.Substitute OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.None Then
+                If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.Substitute OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.DoesntMatter Then
                     l.Add(sig)
                 End If
             Next
@@ -417,7 +417,7 @@ Imports CydaRio
 
             If NextMaxSpeed = Semaphore2.SPEED_NO_LIMITS Then
                 For Each sig As Semaphore2Signal In listaPoPrzejechaniu
-                    If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.NoSpeedLimit OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.None Then
+                    If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.NoSpeedLimit OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.DoesntMatter Then
                         l.Add(sig)
                     End If
                 Next
@@ -428,7 +428,7 @@ Imports CydaRio
                 '-----Szukam najwyższego ograniczenia prędkości, nie większego niż obecne---'
                 For Each sig As Semaphore2Signal In listaPoPrzejechaniu
                     ' Unlike the other branches, the two limit searches accept only an explicit
-                    ' SpeedLimit announcement. None is accepted again in the final fallback.
+                    ' SpeedLimit announcement. DoesntMatter is accepted again in the final fallback.
                     If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.SpeedLimit AndAlso sig.NextSignalSpeedLimit <= NextMaxSpeed Then
                         If l.Count = 0 Then
                             l.Add(sig)
@@ -463,7 +463,7 @@ Imports CydaRio
 
             If l.Count = 0 Then
                 For Each sig As Semaphore2Signal In listaPoPrzejechaniu
-                    If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.NoSpeedLimit OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.None Then
+                    If sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.NoSpeedLimit OrElse sig.NextSignalType = ISemaphore.SemaphoreSignalTypes.DoesntMatter Then
                         l.Add(sig)
                     End If
                 Next
@@ -872,10 +872,10 @@ Imports CydaRio
                     End If
 
 
-                    ' In remote mode, or with power above Service, only the drawn state toggles
+                    ' In remote mode, or with power above Status_3ServiceMode, only the drawn state toggles
                     ' and no decoder is commanded.
                     If Engine.isRemoteMode Then Continue For
-                    If Engine.PowerStatus2 > CydaRio.Engine.PowerStatusTyp.Service Then Continue For
+                    If Engine.PowerStatus2 > DccEngine.PowerStatuses.Status_3ServiceMode Then Continue For
 
                     For Each w As WiezSystemAPulpit In BindList
                         If w.Tag IsNot L.Light Then Continue For
@@ -1068,9 +1068,9 @@ Imports CydaRio
         Dim y1 As Int32
         Dim x2 As Int32
         Dim y2 As Int32
-        ' Empty slots and lamps of type None are drawn round. Any other type is drawn as a
+        ' Empty slots and lamps of type NormalLight are drawn round. Any other type is drawn as a
         ' rectangle in its colour whether it is lit or not.
-        If k Is Nothing OrElse k.LightType = Semaphore2Light.LightTypes.None Then
+        If k Is Nothing OrElse k.LightType = Semaphore2Light.LightTypes.NormalLight Then
             ' Coordinates are in half half-line widths using integer division. With HalfLineWidth
             ' 4 and bb 3, the offset is 12 \ 2 = 6.
             Rog2Point(rkon, c, x1, y1, (0 - 5 * par.HalfLineWidth) \ 2, bb * par.HalfLineWidth \ 2, True)
@@ -1106,7 +1106,7 @@ Imports CydaRio
         Dim y1 As Int32
         Dim x2 As Int32
         Dim y2 As Int32
-        If k Is Nothing OrElse k.LightType = Semaphore2Light.LightTypes.None Then
+        If k Is Nothing OrElse k.LightType = Semaphore2Light.LightTypes.NormalLight Then
             Rog2Point(rkon, c, x1, y1, -1 * par.HalfLineWidth - 1, bb * par.HalfLineWidth - 1, True)
             Rog2Point(rkon, c, x2, y2, -5 * par.HalfLineWidth - 1, dd * par.HalfLineWidth, True)
             If x1 > x2 Then Dim tt As Int32 = x1 : x1 = x2 : x2 = tt

@@ -724,9 +724,9 @@ Public Class Switch
     ''' Nothing). Info clients get the motor's status either way.
     ''' </summary>
     Public Overrides Sub OnStateChange(ByVal caller As CellBase, ByVal NrPodelementu As Integer, ByVal ex As System.Exception, ByVal ServerCtx As IRemoteClient.ServerClientCtx)
-        If (get_Podswietlenie_Przebieg(0) IsNot Nothing) AndAlso (ex Is Nothing) Then
+        If (Podswietlenie_Przebieg(0) IsNot Nothing) AndAlso (ex Is Nothing) Then
 
-            get_Podswietlenie_Przebieg(0).Zwrotnica_OnZmienionoStan()
+            Podswietlenie_Przebieg(0).Zwrotnica_OnZmienionoStan()
         End If
 
         MyBase.OnStateChange(caller, NrPodelementu, ex, ServerCtx)
@@ -2100,7 +2100,7 @@ Public Class Switch
             Return CanChangeState_Answer.CanNot_Wait
         End If
 
-        If (Me.Reservation_Status(0) <> Reservation_Statuses.Nie) Then
+        If (Me.Reservation_Status(0) <> Reservation_Statuses.Wolny) Then
 
             ' The cast reaches CellBase's indexer, not RodzajDCC. A reservation blocks the change
             ' unless it belongs to ReservedByRoute.
@@ -2124,7 +2124,7 @@ Public Class Switch
                            (TypeOf elemsygnalizator Is CellBase) Then
 
                             Dim cell2 As CellBase = DirectCast(elemsygnalizator, CellBase)
-                            If cell2.Reservation_Status(0) <> Reservation_Statuses.Nie Then
+                            If cell2.Reservation_Status(0) <> Reservation_Statuses.Wolny Then
 
                                 If (cell2(0) Is Nothing) OrElse (cell2(0).Route IsNot ReservedByRoute) Then
 
@@ -2570,13 +2570,13 @@ Public Class Switch
                 m_Status(wiez.CellSubItemNo_1Base - 1) = NowyStan
                 ' A status change while a block holds this cell's reservation stops that block's
                 ' current train. It is marked as an error when the block's train status is not
-                ' nic.
-                If (Reservation_Status(0) <> Reservation_Statuses.Nie) AndAlso _
+                ' StopOrMissing.
+                If (Reservation_Status(0) <> Reservation_Statuses.Wolny) AndAlso _
                     (Reservation_Status(0) <> Reservation_Statuses.WstepnaRezerwacja) AndAlso _
                     (Reservation_ByBlock(0) IsNot Nothing) Then
 
                     ' cell caught by Block
-                    If (Reservation_ByBlock(0).CurrentTrainStatus <> Block.CurrentTrainStatuses.nic) Then
+                    If (Reservation_ByBlock(0).CurrentTrainStatus <> Block.TrainStatuses.StopOrMissing) Then
 
                         PokazBladWgWiezi(wiez_rozp_Przelaczenie, WarningTypes.JestBlad)
                     Else

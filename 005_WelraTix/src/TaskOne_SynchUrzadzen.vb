@@ -20,8 +20,8 @@ Public Class TaskOne_SynchUrzadzen
     End Sub
 
     Public Overrides Sub Start()
-        ' Refuses to start unless the power status is Wake or lower.
-        If Me.Engine.PowerStatus > DccEngine.PowerStatusTypes.Wake Then Throw New ApplicationException(My.Resources.Resources.Zadanie_SynchUrzadzen_NoConn)
+        ' Refuses to start unless the power status is Status_1EmergencyStop or lower.
+        If Me.Engine.PowerStatus > DccEngine.PowerStatuses.Status_1EmergencyStop Then Throw New ApplicationException(My.Resources.Resources.Zadanie_SynchUrzadzen_NoConn)
         ' Checked before MyBase.Start registers this task in the running list.
         If Me.Engine.RunningTask_Find(Of TaskOne_SynchUrzadzen)() IsNot Nothing Then Throw New ApplicationException(My.Resources.Resources.Zadanie_SynchUrzadzen_NoRerun)
         MyBase.Start()

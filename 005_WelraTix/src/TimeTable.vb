@@ -891,12 +891,12 @@ Public Class TimeTable
 
         'Zwarty pociąg
         If b.Block.CurrentTrain IsNot Nothing AndAlso b.Block.PreviousBlock Is Nothing Then
-            If b.Block.CurrentTrainStatus = Block.TrainStatuses.Standing Then GoTo 1
+            If b.Block.CurrentTrainStatus = Block.TrainStatuses.StopOrMissing Then GoTo 1
         End If
 
         'Pociąg w drodze
         If b.Block.CurrentTrain Is Nothing AndAlso b.Block.PreviousBlock IsNot Nothing AndAlso b.Block.NextBlock Is Nothing Then
-            If b.Block.CurrentTrainStatus = Block.TrainStatuses.Standing AndAlso node.TryWithoutStop Then
+            If b.Block.CurrentTrainStatus = Block.TrainStatuses.StopOrMissing AndAlso node.TryWithoutStop Then
                 GoTo 1
             End If
         End If

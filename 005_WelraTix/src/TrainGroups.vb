@@ -210,9 +210,9 @@ Public Class TrainGroup
   Private Event PropertyChangingEvent As PropertyChangingEventHandler Implements INotifyPropertyChanging.PropertyChanging
 
   Protected Sub OnPropertyChanging(ByVal propName As String)
-    OnPropertyChanging(Me, New PropertyChangingEventArgs(propName))
+    OnPropertyChanging(Me, New System.ComponentModel.PropertyChangingEventArgs(propName))
   End Sub
-  Public Overridable Sub OnPropertyChanging(ByVal sender As Object, ByVal arg As PropertyChangingEventArgs)
+  Public Overridable Sub OnPropertyChanging(ByVal sender As Object, ByVal arg As System.ComponentModel.PropertyChangingEventArgs)
     RaiseEvent PropertyChangingEvent(sender, arg)
   End Sub
 

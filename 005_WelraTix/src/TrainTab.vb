@@ -73,7 +73,7 @@ Imports CydaRio
     Private Event PropertyChangedEvent(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
     Private Event PropertyChangingEvent(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangingEventArgs) Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
     Protected Sub OnPropertyChanging(ByVal propName As String)
-        OnPropertyChanging(Me, New PropertyChangingEventArgs(propName))
+        OnPropertyChanging(Me, New System.ComponentModel.PropertyChangingEventArgs(propName))
     End Sub
     Overridable Sub OnPropertyChanging(ByVal sender As Object, ByVal arg As System.ComponentModel.PropertyChangingEventArgs)
         RaiseEvent PropertyChangingEvent(sender, arg)

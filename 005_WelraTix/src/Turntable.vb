@@ -664,9 +664,9 @@ Imports System.Drawing
 
 #Region "Get Neightbour cells"
     Protected Overrides Function GetNeighbourCell_Out_to_XYCorner(ByVal kierunek As Corners, ByRef OutX As Integer, ByRef OutY As Integer, ByRef OutCorner As Corners) As Boolean
-        ' Corners from Corner101 upward stand for tracks by zero-based index. Any other corner
+        ' Corners from Turntable_TrackNo upward stand for tracks by zero-based index. Any other corner
         ' falls outside 0..Tracks_Count-1 and is refused.
-        Dim i As Integer = kierunek - (Corners.Corner101)
+        Dim i As Integer = kierunek - (Corners.Turntable_TrackNo)
         If i < 0 OrElse i >= Me.Tracks_Count Then Return False
         Dim t As TurntableTrack = Me(i)
         If t.IsPresent = False Then Return False
@@ -717,8 +717,8 @@ Imports System.Drawing
         ' The first present track in index order that matches wins.
         For Each t As TurntableTrack In Me.TrackList
             If t.IsPresent AndAlso t.BorderExitSite = ExitSite AndAlso t.BorderExitNumber = ExitNumber Then
-                ' This equals Corner101 + index only when Number is the one-based index.
-                InCorner = CType(CInt(Corners.Corner101) + t.Number - 1, Corners)
+                ' This equals Turntable_TrackNo + index only when Number is the one-based index.
+                InCorner = CType(CInt(Corners.Turntable_TrackNo) + t.Number - 1, Corners)
                 Return True
             End If
         Next
@@ -726,7 +726,7 @@ Imports System.Drawing
     End Function
 
     Public Overrides Function Chodzenie_CzyJestWejscie(ByVal KierunekZ As Corners) As Boolean
-        Dim i As Integer = KierunekZ - Corners.Corner101
+        Dim i As Integer = KierunekZ - Corners.Turntable_TrackNo
         If i < 0 OrElse i >= Me.Tracks_Count Then Return False
         Return Me(i).IsPresent
     End Function
@@ -737,20 +737,20 @@ Imports System.Drawing
         ' This must agree with isBlockEnd.
         If IsTransferTable Then
             If exitDirection = Block.BlockEnds.LeftBottomEnd Then
-                Return CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2, Corners)
+                Return CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2, Corners)
             Else
-                Return CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2 + 1, Corners)
+                Return CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2 + 1, Corners)
             End If
         Else
             If exitDirection = Block.BlockEnds.LeftBottomEnd Then
-                Return CType(CInt(Corners.Corner101) + (Me.CurrentPosition + Tracks_Count \ 2) Mod Me.Tracks_Count, Corners)
+                Return CType(CInt(Corners.Turntable_TrackNo) + (Me.CurrentPosition + Tracks_Count \ 2) Mod Me.Tracks_Count, Corners)
             Else
-                Return CType(CInt(Corners.Corner101) + Me.CurrentPosition, Corners)
+                Return CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition, Corners)
             End If
         End If
     End Function
     Friend Function isBlockEnd(ByVal ZKierunku As Corners, ByRef koniec As Block.BlockEnds) As Boolean
-        Dim i As Integer = ZKierunku - Corners.Corner101
+        Dim i As Integer = ZKierunku - Corners.Turntable_TrackNo
         If i < 0 OrElse i >= Me.Tracks_Count Then Return False
         If IsTransferTable Then
             If Me.CurrentPosition * 2 = i Then
@@ -784,19 +784,19 @@ Imports System.Drawing
             ' A transfer track is tied to one end of the block. A turntable track can be either
             ' end because the bridge can turn half way.
             For i As Integer = 0 To Tracks_Count - 1 Step 2
-                If Me(i).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Corner101) + i, Corners), .CanBe_LeftBottomEnd = True})
-                If Me(i + 1).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Corner101) + i + 1, Corners), .CanBe_RightBottomEnd = True})
+                If Me(i).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Turntable_TrackNo) + i, Corners), .CanBe_LeftBottomEnd = True})
+                If Me(i + 1).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Turntable_TrackNo) + i + 1, Corners), .CanBe_RightBottomEnd = True})
             Next
         Else
             For i As Integer = 0 To Tracks_Count - 1
-                If Me(i).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Corner101) + i, Corners), .CanBe_LeftBottomEnd = True, .CanBe_RightBottomEnd = True})
+                If Me(i).IsPresent Then lst.Add(New CornerInfo() With {.Corner = CType(CInt(Corners.Turntable_TrackNo) + i, Corners), .CanBe_LeftBottomEnd = True, .CanBe_RightBottomEnd = True})
             Next
         End If
         Return lst
     End Function
 
     Public Overrides Function Chodzenie_ZWejDoWieluWyjsc(ByVal KierunekZ As Corners, ByRef ElementWyjscia As CellBase, ByRef KierunkiDo() As CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki, ByVal TylkoDostepna As Boolean) As Boolean
-        Dim i As Integer = KierunekZ - Corners.Corner101
+        Dim i As Integer = KierunekZ - Corners.Turntable_TrackNo
         Dim lst As New List(Of CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki)
         If IsTransferTable = True Then
             ' On a transfer table, a train entering on one side can leave only by the other track
@@ -804,15 +804,15 @@ Imports System.Drawing
             If (i And 1) = 0 Then
                 ' With TylkoDostepna set, the exit is listed only if the table can change state,
                 ' with errors ignored.
-                If Me(i + 1).IsPresent AndAlso (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Corner101) + i + 1, Corners), .Preferencja = 0})
+                If Me(i + 1).IsPresent AndAlso (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Turntable_TrackNo) + i + 1, Corners), .Preferencja = 0})
             Else
-                If Me(i - 1).IsPresent AndAlso (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Corner101) + i - 1, Corners), .Preferencja = 0})
+                If Me(i - 1).IsPresent AndAlso (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Turntable_TrackNo) + i - 1, Corners), .Preferencja = 0})
             End If
         Else
             'obrotnica
             i = (i + Tracks_Count) Mod Me.Tracks_Count
             If Me(i).IsPresent Then
-                If (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Corner101) + i, Corners), .Preferencja = 0})
+                If (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Turntable_TrackNo) + i, Corners), .Preferencja = 0})
             End If
         End If
         If lst.Count > 0 Then
@@ -854,9 +854,9 @@ Imports System.Drawing
     Public Function CanChangeState_UI(ByVal ReservedByRoute As Route) As CellBase.CanChangeState_Answer
         If Me.Engine IsNot Nothing Then Me.Engine.CheckMainThread()
 
-        ' The reservation of the whole table is read from subelement 0 and from track 0's route.
-        If Me.Reservation_Status(0) <> Route.ReservationStatus.Off Then
-            If Me.Tracks(0) Is Nothing OrElse Me.Tracks(0).Route IsNot ReservedByRoute Then Return CanChangeState_Answer.CanNot
+        ' The reservation of the whole table is read from subelement 0 and from the route holding it.
+        If Me.Reservation_Status(0) <> Reservation_Statuses.Wolny Then
+            If Me.Reservation_ByRoute(0) Is Nothing OrElse Me.Reservation_ByRoute(0).Route IsNot ReservedByRoute Then Return CanChangeState_Answer.CanNot
         End If
         Return CanChangeState_Answer.Yes
     End Function
@@ -921,11 +921,11 @@ Imports System.Drawing
             If IsTransferTable Then
                 If IsVerticalTransfertable Then
                     If PositionDX < sWidth \ 2 Then
-                        corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2, Corners)
+                        corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2, Corners)
                         end_ = Block.BlockEnds.LeftBottomEnd
                         ok = True
                     Else
-                        corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2 + 1, Corners)
+                        corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2 + 1, Corners)
                         end_ = Block.BlockEnds.RightTopEnd
                         ok = True
                     End If
@@ -933,11 +933,11 @@ Imports System.Drawing
                     ' On a horizontal transfer table odd tracks are drawn on top; on a vertical
                     ' one even tracks are drawn on the left. The halves follow that layout.
                     If PositionDY < sHeight \ 2 Then
-                        corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2 + 1, Corners)
+                        corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2 + 1, Corners)
                         end_ = Block.BlockEnds.RightTopEnd
                         ok = True
                     Else
-                        corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition * 2, Corners)
+                        corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition * 2, Corners)
                         end_ = Block.BlockEnds.LeftBottomEnd
                         ok = True
                     End If
@@ -953,13 +953,13 @@ Imports System.Drawing
                 mat.TransformPoints(pts)
 
                 If pts(0).X < sWidth \ 2 Then
-                    corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition + Me.Tracks_Count \ 2, Corners)
+                    corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition + Me.Tracks_Count \ 2, Corners)
                     end_ = Block.BlockEnds.LeftBottomEnd
                     ' Example with 24 tracks at position 20: 20 + 12 = 32 is wrapped to track 8.
-                    If CInt(corner) >= CInt(Corners.Corner101) + Me.Tracks_Count Then corner = CType(CInt(corner) - Me.Tracks_Count, Corners)
+                    If CInt(corner) >= CInt(Corners.Turntable_TrackNo) + Me.Tracks_Count Then corner = CType(CInt(corner) - Me.Tracks_Count, Corners)
                     ok = True
                 Else
-                    corner = CType(CInt(Corners.Corner101) + Me.CurrentPosition, Corners)
+                    corner = CType(CInt(Corners.Turntable_TrackNo) + Me.CurrentPosition, Corners)
                     end_ = Block.BlockEnds.RightTopEnd
                     ok = True
                 End If
@@ -988,7 +988,7 @@ Imports System.Drawing
         ElseIf PrzebElem.LeaveCorner <> Corners.aaNon Then
             Throw New ApplicationException("Turntable: przebieg ma ustawione i EnterCorner, i LeaveCorner")
         End If
-        Dim nr As Integer = corner - (Corners.Corner101)
+        Dim nr As Integer = corner - (Corners.Turntable_TrackNo)
         If nr < 0 OrElse nr >= Me.Tracks_Count Then Throw New ApplicationException("Intenal error: Wrong TrackNo in RouteNode: " & CStr(CInt(PrzebElem.EnterCorner)))
 
         ' Tracks 2p and 2p+1 belong to transfer position p.
@@ -1310,7 +1310,7 @@ Imports System.Drawing
 
 
                     If ok2 Then
-                        Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Corner101) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
+                        Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Turntable_TrackNo) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
                         par.g.FillPolygon(br2, pts2)
 
                         par.g.DrawLine(_pen, pts2(0), pts2(3))
@@ -1433,7 +1433,7 @@ Imports System.Drawing
                         End If
 
                         If MaJakikolWyjazdu Then
-                            Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Corner101) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
+                            Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Turntable_TrackNo) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
                             par.g.FillPolygon(br2, pts)
 
                             par.g.DrawLine(_pen, pts(0), pts(3))
@@ -1545,7 +1545,7 @@ Imports System.Drawing
                         End If
 
                         If MaJakikolWyjazdu Then
-                            Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Corner101) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
+                            Dim br2 As Brush = Rysuj_Kolor(CType(CInt(Corners.Turntable_TrackNo) + Me.Tracks(i).Number - 1, Corners), Corners.aaNon, False)
                             par.g.FillPolygon(br2, pts)
 
                             par.g.DrawLine(_pen, pts(0), pts(3))
@@ -2192,7 +2192,7 @@ Imports System.Drawing
                 Train.Update(True, False, Nothing, Nothing)
                 Train.DriveForward = (Param <> 0)
                 Train.Speed = Train(Train.DriveForward)
-                Train.SendLocChanges(Train.SendChanges_Flags.Indexing Or Train.SendChanges_Flags.Speed, eoj, Nothing)
+                Train.SendLocChanges(Train.SendChanges_Flags.Direction Or Train.SendChanges_Flags.Speed, eoj, Nothing)
                 Return 0
 
             Case DriverOperations.StopEngine

@@ -6,6 +6,7 @@ Imports System.CodeDom
 Imports System.IO
 Imports System.ComponentModel
 Imports System.Threading
+Imports CydaRio
 
 
 <Serializable()> _
@@ -415,7 +416,7 @@ Public Class WFEvent_List : Inherits Util_BindingList(Of WFEvent)
   ''' thread with ctx.
   ''' </summary>
   Public Sub RunEvents(ByVal DoneCallback As Threading.SendOrPostCallback, ByVal ctx As WFEventContext)
-    If Count = 0 OrElse Me.Engine Is Nothing OrElse Me.Engine.IsWorkflowAbsent() Then
+    If Count = 0 OrElse Me.Engine Is Nothing OrElse Me.Engine.IsWorkflowAbsent Then
       If DoneCallback IsNot Nothing Then DoneCallback(ctx)
     Else
       Me.Engine.LoadWFEngine.RunEventList(Me, DoneCallback, ctx)

@@ -384,7 +384,7 @@ Namespace DDW
     End Sub
     Friend Overrides Function ZmienStatus(ByVal nowy As DccEngine.PowerStatuses) As Boolean
         Dim buf(16) As Byte
-        If nowy >= DccEngine.PowerStatuses._Unknow Then Throw New NotSupportedException("Internal error: Unknown new status: " & nowy)
+        If nowy >= DccEngine.PowerStatuses.Status_3ServiceMode Then Throw New NotSupportedException("Internal error: Unknown new status: " & nowy)
         If Obsluguje_POWER Then
             ' Only the normal status turns power on. Every other status, emergency stop included,
             ' switches it off.
@@ -586,11 +586,11 @@ Namespace DDW
                         lok.FunctionStatus(i - 9) = tmp_on
                         ' All function group flags are raised because the group that changed is
                         ' not tracked.
-                        Flags = Flags Or Train.SendChanges_Flags.Function1_12 _
-                                        Or Train.SendChanges_Flags.Function13_20 _
-                                        Or Train.SendChanges_Flags.Function21_28 _
-                                        Or Train.SendChanges_Flags.FunctionF5_F8 _
-                                        Or Train.SendChanges_Flags.FunctionF9_F12
+                        Flags = Flags Or Train.SendChanges_Flags.Func0to4 _
+                                        Or Train.SendChanges_Flags.Func13to20 _
+                                        Or Train.SendChanges_Flags.Func21to28 _
+                                        Or Train.SendChanges_Flags.Func5to8 _
+                                        Or Train.SendChanges_Flags.Func9to12
                     End If
                 End If
             Next

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports System.Net.Sockets
 Imports System.IO
 Imports System.Text
-Imports CydaRio.ILog
+Imports MessageType = CydaRio.ILog.MessageType
 
 Namespace ECoS
 
@@ -452,7 +452,7 @@ Public Class ECoSSystem
     ''' </summary>
     Friend Overrides Function ZmienStatus(ByVal nowy As DccEngine.PowerStatuses) As Boolean
         Dim Poleçenie() As Byte = New Byte(16) {}
-        If nowy >= DccEngine.PowerStatuses.Status_3LAST Then Throw New NotSupportedException("Internal error: Unknown new status: " & nowy)
+        If nowy >= DccEngine.PowerStatuses.Status_3ServiceMode Then Throw New NotSupportedException("Internal error: Unknown new status: " & nowy)
         If nowy = DccEngine.PowerStatuses.Status_0Normalny Then
             SendSynch("set(1, go)", "Go command")
         Else
@@ -871,7 +871,7 @@ Public Class ECoSSystem
                             If fs.Trim = "0" Then
                                 t.FunctionStatus(fa) = False
                             Else
-                                If t.FunctionType(fa) = Train.FunctionTypes.None Then t.FunctionType(fa) = Train.FunctionTypes.OnOff
+                                If t.FunctionType(fa) = Train.FunctionTypes.Brak Then t.FunctionType(fa) = Train.FunctionTypes.OnOff
                                 t.FunctionStatus(fa) = True
                             End If
                             ' All function group flags are set, whichever function changed.

@@ -47,9 +47,9 @@ Namespace Lenz
         m_Stan = ((buf2(2) >> (SubAdres Mod 4)) And 1)
     End Sub
     Public Overrides Function ZmianaStanu(ByVal Stan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-        ' At Auto or above nothing is sent; the requested state is only kept in m_StanWyslany
+        ' While disconnected nothing is sent; the requested state is only kept in m_StanWyslany
         ' until an Autofeedback copies it into m_Stan.
-        If WezLenzSystem.Status_Tryb >= Lenz.LenzSystem.TrybPracyCentrali.Auto Then
+        If WezLenzSystem.Status_Tryb >= DccEngine.PowerStatuses.Status_9Rozlaczony Then
             Me.m_StanWyslany = Stan
             If callback IsNot Nothing Then callback.CallCallback()
         Else
@@ -169,13 +169,13 @@ End Class
         End If
     End Sub
     Public Overrides Function ZmianaStanu(ByVal NowyStan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-        If WezLenzSystem.Status_Tryb >= Lenz.LenzSystem.TrybPracyCentrali.Auto Then
+        If WezLenzSystem.Status_Tryb >= DccEngine.PowerStatuses.Status_9Rozlaczony Then
             Me.m_Stan = NowyStan
             If callback IsNot Nothing Then callback.CallCallback()
             Return True
         Else
-            ' Below Auto, only Programming mode goes on; any other mode throws.
-            If WezLenzSystem.Status_Tryb <> Lenz.LenzSystem.TrybPracyCentrali.Programming Then Throw New System.ApplicationException(My.Resources.Systemy_LenzDekAkcesF1_NoPower)
+            ' When connected, only the normal status goes on; any other status throws.
+            If WezLenzSystem.Status_Tryb <> DccEngine.PowerStatuses.Status_0Normalny Then Throw New System.ApplicationException(My.Resources.Systemy_LenzDekAkcesF1_NoPower)
             Dim buf(16), buf2(16) As Byte
             buf(0) = &HE3S : buf(1) = &H0S
             Lenz.LenzSystem.KodujNumerLokomotywy(Me.Adres, buf(2), buf(3))
@@ -445,7 +445,7 @@ End Class
         End If
     End Function
     Public Overrides Function ZmianaStanu(ByVal Stan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-        If Me.WezLenzSystem.Status_Tryb < LenzSystem.TrybPracyCentrali.Auto Then
+        If Me.WezLenzSystem.Status_Tryb < DccEngine.PowerStatuses.Status_9Rozlaczony Then
             Dim buf2(16) As Byte
             buf2(0) = &H52 : buf2(1) = CByte(Me.Adres)
             Dim O As Byte

@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports System.Security.Permissions
 Imports CydaRio
 Imports System.IO.Ports
-Imports CydaRio.DccEngine
+Imports WelraTix.DccEngine
 
 Namespace Lenz
     ''' <summary>

@@ -35,7 +35,7 @@ Namespace Lenz
             ' GetBoolean throws SerializationException if "Odwrotnie" is missing from the stream.
             _Odwrotnie = info.GetBoolean("Odwrotnie")
         End Sub
-        <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
+        <System.Security.Permissions.SecurityPermission(Global.System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)
             info.AddValue("NrPrzycisku", SubAdres)
@@ -121,9 +121,9 @@ Namespace Lenz
         End Sub
 
         Public Overrides Function ZmianaStanu(ByVal NowyStan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-            ' Hardware is written only below Status_9Pending, with Poczatek set and SynchStanu
+            ' Hardware is written only below Status_9Rozlaczony, with Poczatek set and SynchStanu
             ' off. Otherwise the state is only recorded and the callback is called.
-            If (WezLenzSystem.Status_Tryb < DccEngine.PowerStatuses.Status_9Pending) AndAlso Poczatek AndAlso (Not SynchStanu) Then
+            If (WezLenzSystem.Status_Tryb < DccEngine.PowerStatuses.Status_9Rozlaczony) AndAlso Poczatek AndAlso (Not SynchStanu) Then
                 If WezLenzSystem.Status_Tryb <> DccEngine.PowerStatuses.Status_0Normalny Then Throw New ApplicationException(My.Resources.Systemy_LenzZwrotnicaRoco_NoPower)
                 Dim m() As Byte = New Byte(16) {}
                 Dim ret() As Byte = New Byte(16) {}

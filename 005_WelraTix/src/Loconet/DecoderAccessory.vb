@@ -67,9 +67,9 @@ Public Class DecoderAccessory
 #End Region 'con
 
     Public Overrides Function ZmianaStanu(ByVal Stan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-        ' Below Awaria the packet is sent. Otherwise nothing is sent, but the state is still
+        ' Below Status_1EmergencyStop the packet is sent. Otherwise nothing is sent, but the state is still
         ' recorded and the callback completed at once, so a waiting task does not stall.
-        If Me.WezSystem.Status_Tryb < LoconetSystem.Trybi.Awaria Then
+        If Me.WezSystem.Status_Tryb < DccEngine.PowerStatuses.Status_1EmergencyStop Then
             Dim p As New RRAutoLib.Loconet.PkSetSwitch
             ' CShort throws OverflowException for an address above 32767.
             p.Switch = CShort(Me.Adres)

@@ -82,7 +82,7 @@ Public Class DecoderSwitch
 #End Region 'con
 
     Public Overrides Function ZmianaStanu(ByVal Stan As Integer, ByVal Poczatek As Boolean, ByVal wiez As WiezSystemAPulpit, ByVal elem As IBindToDCCItem, ByVal SynchStanu As Boolean, ByVal callback As EndOfJobCallback) As Boolean
-        If Me.WezSystem.Status_Tryb < LoconetSystem.Trybi.Awaria Then
+        If Me.WezSystem.Status_Tryb < DccEngine.PowerStatuses.Status_1EmergencyStop Then
             Dim p As New RRAutoLib.Loconet.PkSetSwitch
             p.Switch = CShort(Me.Adres)
             ' Stan 0 gives Closed and any other Stan gives Thrown, with Odwrotnie swapping them.

@@ -148,7 +148,7 @@ Public Class LoconetSystem
         Select Case RodzajCzujki
             Case DccItemTypes.DekoderUrzadzen : wynik.Add(New DecoderAccessory)
             Case DccItemTypes.DekoderZwrotnicy : wynik.Add(New DecoderSwitch)
-            Case DccItemTypes.InformacjaZwrotna : wynik.Add(New InputFeedback)
+            Case DccItemTypes.InformacjaZwrotna : wynik.Add(New f)
         End Select
         Return wynik
     End Function
@@ -159,7 +159,7 @@ Public Class LoconetSystem
                 If RodzajCzujki = DccItemTypes.DekoderZwrotnicy Then wynik.Add(enkoder)
             ElseIf TypeOf (enkoder) Is DecoderAccessory Then
                 If RodzajCzujki = DccItemTypes.DekoderUrzadzen Then wynik.Add(enkoder)
-            ElseIf TypeOf (enkoder) Is InputFeedback Then
+            ElseIf TypeOf (enkoder) Is f Then
                 If RodzajCzujki = DccItemTypes.InformacjaZwrotna Then wynik.Add(enkoder)
             End If
         Next
