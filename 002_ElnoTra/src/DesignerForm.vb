@@ -11,6 +11,8 @@ Public Class DesignerForm
             ' Reloading only on a different event breaks the loop where setting the combo
             ' selection raises SelectedIndexChanged and comes back here.
             If (Not value Is OurDesignerCtr.OurEvent) Then
+                ' The event shown so far keeps its changes.
+                OurDesignerCtr.Save()
                 OurDesignerCtr.LoadWorkflow(value)
             End If
         End Set
@@ -50,6 +52,10 @@ Public Class DesignerForm
     Private Sub OurDesignerCtr_CurrentEventChanged(ByVal sender As Object, _
                                           ByVal arg As EventArgs) Handles OurDesignerCtr.CurrentEventChanged
         Events_ComboBox.SelectedItem = OurCurrentWFEvent
+    End Sub
+
+    Private Sub CloseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseToolStripMenuItem.Click
+        Me.Close()
     End Sub
 
     Private m_BlockComboBox As Boolean

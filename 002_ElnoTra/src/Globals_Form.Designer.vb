@@ -71,7 +71,7 @@ Partial Class Globals_Form
         'BindingSource1
         '
         Me.BindingSource1.DataSource = GetType(WelraTix.WFGlobalVariable_List)
-        Me.BindingSource1.Sort = "Name"
+        ' No Sort = "Name": the list does not sort (a BindingList), and Mono's BindingSource throws on it.
         '
         'Panel1
         '

@@ -51,7 +51,7 @@ Partial Public Class AutoRun_Change
         InitializeComponent()
         ' A step left unedited in the designer requests STOPPED, unlike TimeTable_Change, which
         ' keeps the enum's zero value.
-        State = [WelraTix].AutoRun.AutoRunInfo.AutorunStates.STOPPED
+        State = [WelraTix].AutoRun.AutoRunInfo.AutorunStates.Stop
     End Sub
     Protected Overrides Function Execute(ByVal ctx As ActivityExecutionContext) As ActivityExecutionStatus
         Dim wf As WorkflowBase = WFEngine.GetWorkflowBase(Me)

@@ -102,7 +102,7 @@ Partial Public Class Block_StartTrain
         ' A new step acts on the workflow's active block, keeps the current direction and starts
         ' the train.
         UseActiveBlock = True
-        Direction = [WelraTix].Block.STARTInfo_Direction.CURRENT
+        Direction = [WelraTix].Block.STARTInfo_Direction.DontChange
         StartTrain = True
     End Sub
     ''' <summary>
@@ -140,7 +140,7 @@ Partial Public Class Block_StartTrain
         Dim argin As New Block.STARTInfo
         argin.Direction = Me.Direction
         ' False does not skip the run: RUN is still called, in SIGNAL mode instead of STARTTRAIN.
-        If Me.StartTrain Then argin.Mode = Block.STARTInfo_Modes.STARTTRAIN Else argin.Mode = Block.STARTInfo_Modes.SIGNAL
+        If Me.StartTrain Then argin.Mode = Block.STARTInfo_Modes.StartTrain Else argin.Mode = Block.STARTInfo_Modes.DontStartTrain
         argin.SourceName = "Event"
         ' RUN is called directly on this thread, not through SynchContx, and no callback or wait
         ' follows, so the step closes as soon as RUN returns.

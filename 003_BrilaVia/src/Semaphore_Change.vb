@@ -88,6 +88,6 @@ Partial Public Class Semaphore_Change
     End Class
     Private Sub Excecute2(ByVal _args As Object)
         Dim a As Args = CType(_args, Args)
-        a.l.SetSignal(WelraTix.ISemaphore.UISignalTypes._NULL_, a.cb, a.SignalNo)
+        a.l.SetSignal(WelraTix.ISemaphore.UISignalTypes.SignalFromList, a.cb, a.SignalNo)
     End Sub
 End Class

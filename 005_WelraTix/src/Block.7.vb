@@ -426,7 +426,7 @@ Czytaj_Train:
 
 
 
-    Dim gnk1 As Byte
+    Dim gnk1 As Integer
     ' True selects the right/top sensor. A status above 0 fills the post.
     gnk1 = Me.SensorStatus(True)
     If PodJestPociag Then

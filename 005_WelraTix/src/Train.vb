@@ -1561,6 +1561,8 @@ Partial Public Class Train
 
     Private m_Skala As Scale
     Private m_ProfilePresent As Boolean
+    ''' <summary>Index of the last profile step: the profile arrays run 0 to MaxNumberOfColumns.</summary>
+    Public Const MaxNumberOfColumns As Integer = 28
     ''' <summary>
     ''' The second index is 0 for forward and 1 for backward (DoTylu). Row 0 is standstill and
     ''' cannot be set through Profile_Speed.

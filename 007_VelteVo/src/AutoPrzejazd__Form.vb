@@ -347,31 +347,31 @@ Public Class AutoPrzejazd__Form
                 If Panel_Blok.Enabled = False Then
                     Panel_Blok.Enabled = True
                 End If
-                CheckBox_BlokWjazdowy0.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.Zero)
-                CheckBox_BlokWjazdowy1.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.One)
+                CheckBox_BlokWjazdowy0.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.RightTopEnd)
+                CheckBox_BlokWjazdowy1.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.LeftBottomEnd)
                 ' The exit settings are crossed: column 0 shows end One and column 1 shows end
                 ' Zero. The same holds for WymaganaRezerwacjaWyjazdu and PokazWMenu. The save
                 ' handlers below use the same crossing, and load and save must stay paired.
-                CheckBox_BlokWyjazdowy0.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.One)
-                CheckBox_BlokWyjazdowy1.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.Zero)
-                CheckBox_MoznaZmieniacKierunek0.Checked = blok.MoznaZmieniacKierunek(WelraTix.Block.BlockEnds.Zero)
-                CheckBox_MoznaZmieniacKierunek1.Checked = blok.MoznaZmieniacKierunek(WelraTix.Block.BlockEnds.One)
-                CheckBox_NieZatrzymujSie0.Checked = blok.NieZatrzymujSie(WelraTix.Block.BlockEnds.Zero)
-                CheckBox_NieZatrzymujSie1.Checked = blok.NieZatrzymujSie(WelraTix.Block.BlockEnds.One)
-                TextBox_CzasCzekania_Min0.Value = blok.CzasCzekania_Min(WelraTix.Block.BlockEnds.Zero)
-                TextBox_CzasCzekania_Min1.Value = blok.CzasCzekania_Min(WelraTix.Block.BlockEnds.One)
-                TextBox_CzasCzekania_Max0.Value = blok.CzasCzekania_Max(WelraTix.Block.BlockEnds.Zero)
-                TextBox_CzasCzekania_Max1.Value = blok.CzasCzekania_Max(WelraTix.Block.BlockEnds.One)
-                CheckBox_WymaganaRezerwacjaWyjazdu0.Checked = blok.WymaganaRezerwacjaWyjazdu(WelraTix.Block.BlockEnds.One)
-                CheckBox_WymaganaRezerwacjaWyjazdu1.Checked = blok.WymaganaRezerwacjaWyjazdu(WelraTix.Block.BlockEnds.Zero)
-                CheckBox_PokazWMenu0.Checked = blok.PokazWMenu(WelraTix.Block.BlockEnds.One)
-                CheckBox_PokazWMenu1.Checked = blok.PokazWMenu(WelraTix.Block.BlockEnds.Zero)
+                CheckBox_BlokWyjazdowy0.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                CheckBox_BlokWyjazdowy1.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.RightTopEnd)
+                CheckBox_MoznaZmieniacKierunek0.Checked = blok.MoznaZmieniacKierunek(WelraTix.Block.BlockEnds.RightTopEnd)
+                CheckBox_MoznaZmieniacKierunek1.Checked = blok.MoznaZmieniacKierunek(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                CheckBox_NieZatrzymujSie0.Checked = blok.NieZatrzymujSie(WelraTix.Block.BlockEnds.RightTopEnd)
+                CheckBox_NieZatrzymujSie1.Checked = blok.NieZatrzymujSie(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                TextBox_CzasCzekania_Min0.Value = blok.CzasCzekania_Min(WelraTix.Block.BlockEnds.RightTopEnd)
+                TextBox_CzasCzekania_Min1.Value = blok.CzasCzekania_Min(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                TextBox_CzasCzekania_Max0.Value = blok.CzasCzekania_Max(WelraTix.Block.BlockEnds.RightTopEnd)
+                TextBox_CzasCzekania_Max1.Value = blok.CzasCzekania_Max(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                CheckBox_WymaganaRezerwacjaWyjazdu0.Checked = blok.WymaganaRezerwacjaWyjazdu(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                CheckBox_WymaganaRezerwacjaWyjazdu1.Checked = blok.WymaganaRezerwacjaWyjazdu(WelraTix.Block.BlockEnds.RightTopEnd)
+                CheckBox_PokazWMenu0.Checked = blok.PokazWMenu(WelraTix.Block.BlockEnds.LeftBottomEnd)
+                CheckBox_PokazWMenu1.Checked = blok.PokazWMenu(WelraTix.Block.BlockEnds.RightTopEnd)
 
-                CheckBox_ProbujBezZatrzymania0.Checked = blok.ProbujBezZatrzymania(Block.BlockEnds.Zero)
-                CheckBox_ProbujBezZatrzymania1.Checked = blok.ProbujBezZatrzymania(Block.BlockEnds.One)
+                CheckBox_ProbujBezZatrzymania0.Checked = blok.ProbujBezZatrzymania(Block.BlockEnds.RightTopEnd)
+                CheckBox_ProbujBezZatrzymania1.Checked = blok.ProbujBezZatrzymania(Block.BlockEnds.LeftBottomEnd)
 
-                ProbujPrawdopod0_NumericUpDown.Value = blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.Zero)
-                ProbujPrawdopod1_NumericUpDown.Value = blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.One)
+                ProbujPrawdopod0_NumericUpDown.Value = blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.RightTopEnd)
+                ProbujPrawdopod1_NumericUpDown.Value = blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.LeftBottomEnd)
 
                 ExclusiveToAutoRun_CheckBox.Checked = blok.ExclusiveToAutoRun
             End If
@@ -388,7 +388,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.BlokWjazdowy(Block.BlockEnds.Zero) = CheckBox_BlokWjazdowy0.Checked
+                blok.BlokWjazdowy(Block.BlockEnds.RightTopEnd) = CheckBox_BlokWjazdowy0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -398,7 +398,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.BlokWjazdowy(Block.BlockEnds.One) = CheckBox_BlokWjazdowy1.Checked
+                blok.BlokWjazdowy(Block.BlockEnds.LeftBottomEnd) = CheckBox_BlokWjazdowy1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -411,7 +411,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.BlokWyjazdowy(Block.BlockEnds.One) = CheckBox_BlokWyjazdowy0.Checked
+                blok.BlokWyjazdowy(Block.BlockEnds.LeftBottomEnd) = CheckBox_BlokWyjazdowy0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -421,7 +421,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.BlokWyjazdowy(Block.BlockEnds.Zero) = CheckBox_BlokWyjazdowy1.Checked
+                blok.BlokWyjazdowy(Block.BlockEnds.RightTopEnd) = CheckBox_BlokWyjazdowy1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -431,7 +431,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.MoznaZmieniacKierunek(Block.BlockEnds.Zero) = CheckBox_MoznaZmieniacKierunek0.Checked
+                blok.MoznaZmieniacKierunek(Block.BlockEnds.RightTopEnd) = CheckBox_MoznaZmieniacKierunek0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -441,7 +441,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.MoznaZmieniacKierunek(Block.BlockEnds.One) = CheckBox_MoznaZmieniacKierunek1.Checked
+                blok.MoznaZmieniacKierunek(Block.BlockEnds.LeftBottomEnd) = CheckBox_MoznaZmieniacKierunek1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -456,7 +456,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.NieZatrzymujSie(Block.BlockEnds.Zero) = CheckBox_NieZatrzymujSie0.Checked
+                blok.NieZatrzymujSie(Block.BlockEnds.RightTopEnd) = CheckBox_NieZatrzymujSie0.Checked
                 If CheckBox_NieZatrzymujSie0.Checked = True Then CheckBox_ProbujBezZatrzymania0.Checked = False
             End If
         Catch ex As Exception
@@ -467,7 +467,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.NieZatrzymujSie(Block.BlockEnds.One) = CheckBox_NieZatrzymujSie1.Checked
+                blok.NieZatrzymujSie(Block.BlockEnds.LeftBottomEnd) = CheckBox_NieZatrzymujSie1.Checked
                 If CheckBox_NieZatrzymujSie1.Checked = True Then CheckBox_ProbujBezZatrzymania1.Checked = False
             End If
         Catch ex As Exception
@@ -479,7 +479,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.ProbujBezZatrzymania(Block.BlockEnds.Zero) = CheckBox_ProbujBezZatrzymania0.Checked
+                blok.ProbujBezZatrzymania(Block.BlockEnds.RightTopEnd) = CheckBox_ProbujBezZatrzymania0.Checked
                 If CheckBox_ProbujBezZatrzymania0.Checked = True Then CheckBox_NieZatrzymujSie0.Checked = False
             End If
         Catch ex As Exception
@@ -490,7 +490,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.ProbujBezZatrzymania(Block.BlockEnds.One) = CheckBox_ProbujBezZatrzymania1.Checked
+                blok.ProbujBezZatrzymania(Block.BlockEnds.LeftBottomEnd) = CheckBox_ProbujBezZatrzymania1.Checked
                 If CheckBox_ProbujBezZatrzymania1.Checked = True Then CheckBox_NieZatrzymujSie1.Checked = False
             End If
         Catch ex As Exception
@@ -502,7 +502,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.WymaganaRezerwacjaWyjazdu(Block.BlockEnds.One) = CheckBox_WymaganaRezerwacjaWyjazdu0.Checked
+                blok.WymaganaRezerwacjaWyjazdu(Block.BlockEnds.LeftBottomEnd) = CheckBox_WymaganaRezerwacjaWyjazdu0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -512,7 +512,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.WymaganaRezerwacjaWyjazdu(Block.BlockEnds.Zero) = CheckBox_WymaganaRezerwacjaWyjazdu1.Checked
+                blok.WymaganaRezerwacjaWyjazdu(Block.BlockEnds.RightTopEnd) = CheckBox_WymaganaRezerwacjaWyjazdu1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -530,9 +530,9 @@ Public Class AutoPrzejazd__Form
             If blok Is Nothing = False Then
                 If TextBox_CzasCzekania_Max0.Text.Length > 0 Then
                     If IsNumeric(TextBox_CzasCzekania_Max0.Text) = False Then
-                        TextBox_CzasCzekania_Max0.Text = CStr(blok.CzasCzekania_Max(Block.BlockEnds.Zero))
+                        TextBox_CzasCzekania_Max0.Text = CStr(blok.CzasCzekania_Max(Block.BlockEnds.RightTopEnd))
                     Else
-                        blok.CzasCzekania_Max(Block.BlockEnds.Zero) = CInt(TextBox_CzasCzekania_Max0.Text)
+                        blok.CzasCzekania_Max(Block.BlockEnds.RightTopEnd) = CInt(TextBox_CzasCzekania_Max0.Text)
                     End If
                 End If
             End If
@@ -546,9 +546,9 @@ Public Class AutoPrzejazd__Form
             If blok Is Nothing = False Then
                 If TextBox_CzasCzekania_Max1.Text.Length > 0 Then
                     If IsNumeric(TextBox_CzasCzekania_Max1.Text) = False Then
-                        TextBox_CzasCzekania_Max1.Text = CStr(blok.CzasCzekania_Max(Block.BlockEnds.One))
+                        TextBox_CzasCzekania_Max1.Text = CStr(blok.CzasCzekania_Max(Block.BlockEnds.LeftBottomEnd))
                     Else
-                        blok.CzasCzekania_Max(Block.BlockEnds.One) = CInt(TextBox_CzasCzekania_Max1.Text)
+                        blok.CzasCzekania_Max(Block.BlockEnds.LeftBottomEnd) = CInt(TextBox_CzasCzekania_Max1.Text)
                     End If
                 End If
             End If
@@ -563,7 +563,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.Zero) = Convert.ToInt32(ProbujPrawdopod0_NumericUpDown.Value)
+                blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.RightTopEnd) = Convert.ToInt32(ProbujPrawdopod0_NumericUpDown.Value)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -573,7 +573,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.One) = Convert.ToInt32(ProbujPrawdopod1_NumericUpDown.Value)
+                blok.ProbujBezZatrzymania_PrawdProc(Block.BlockEnds.LeftBottomEnd) = Convert.ToInt32(ProbujPrawdopod1_NumericUpDown.Value)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -586,9 +586,9 @@ Public Class AutoPrzejazd__Form
             If blok Is Nothing = False Then
                 If TextBox_CzasCzekania_Min0.Text.Length > 0 Then
                     If IsNumeric(TextBox_CzasCzekania_Min0.Text) = False Then
-                        TextBox_CzasCzekania_Min0.Text = CStr(blok.CzasCzekania_Min(Block.BlockEnds.Zero))
+                        TextBox_CzasCzekania_Min0.Text = CStr(blok.CzasCzekania_Min(Block.BlockEnds.RightTopEnd))
                     Else
-                        blok.CzasCzekania_Min(Block.BlockEnds.Zero) = CInt(TextBox_CzasCzekania_Min0.Text)
+                        blok.CzasCzekania_Min(Block.BlockEnds.RightTopEnd) = CInt(TextBox_CzasCzekania_Min0.Text)
                     End If
                 End If
             End If
@@ -602,9 +602,9 @@ Public Class AutoPrzejazd__Form
             If blok Is Nothing = False Then
                 If TextBox_CzasCzekania_Min1.Text.Length > 0 Then
                     If IsNumeric(TextBox_CzasCzekania_Min1.Text) = False Then
-                        TextBox_CzasCzekania_Min1.Text = CStr(blok.CzasCzekania_Min(Block.BlockEnds.One))
+                        TextBox_CzasCzekania_Min1.Text = CStr(blok.CzasCzekania_Min(Block.BlockEnds.LeftBottomEnd))
                     Else
-                        blok.CzasCzekania_Min(Block.BlockEnds.One) = CInt(TextBox_CzasCzekania_Min1.Text)
+                        blok.CzasCzekania_Min(Block.BlockEnds.LeftBottomEnd) = CInt(TextBox_CzasCzekania_Min1.Text)
                     End If
                 End If
             End If
@@ -616,7 +616,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.PokazWMenu(Block.BlockEnds.One) = CheckBox_PokazWMenu0.Checked
+                blok.PokazWMenu(Block.BlockEnds.LeftBottomEnd) = CheckBox_PokazWMenu0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -626,7 +626,7 @@ Public Class AutoPrzejazd__Form
         Try
             Dim blok As WelraTix.AutoRun_Block = DirectCast(ListBox_Bloki.SelectedItem, WelraTix.AutoRun_Block)
             If blok Is Nothing = False Then
-                blok.PokazWMenu(Block.BlockEnds.Zero) = CheckBox_PokazWMenu1.Checked
+                blok.PokazWMenu(Block.BlockEnds.RightTopEnd) = CheckBox_PokazWMenu1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

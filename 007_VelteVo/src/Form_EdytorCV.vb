@@ -11,7 +11,7 @@ Public Class Form_EdytorCV
     ''' Item for the meaning list; ToString supplies the text the combo box shows, and Numer is the
     ''' CV value that meaning stands for.
     ''' </summary>
-    Private Class ElementListy
+    Friend Class ElementListy
         Public Numer As Integer
         Public Nazwa As String
         Public Sub New(ByVal Numer As Integer, ByVal Nazwa As String)
@@ -505,11 +505,11 @@ Public Class Form_EdytorCV
         Dim Tryb As WelraTix.SystemBaza.Prog_Tryby
         Dim Adres As Integer
         If RadioButton_Metoda_Direct.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.Direct
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_Direct
         ElseIf RadioButton_Metoda_Paged.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.Paged
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_Paged
         ElseIf RadioButton_Metoda_PoM.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.PoM
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_PoM
             If Not IsNumeric(TextBox_Adres.Text) Then
                 Throw New ApplicationException(My.Resources.Form_EdytorCV_WrongAddress)
             End If
@@ -526,7 +526,7 @@ Public Class Form_EdytorCV
         End If
         Dim Sys As WelraTix.SystemBaza = ComboBox_SystemDCC.SelectedItem
         ' Programming needs the station connected; status OFF is refused.
-        If Sys.Status_Tryb = WelraTix.DccEngine.PowerStatuses.OFF Then
+        If Sys.Status_Tryb = WelraTix.DccEngine.PowerStatuses.Status_9Rozlaczony Then
             Throw New ApplicationException(My.Resources.Form_EdytorCV_NoConnection)
         End If
         PoczProg()
@@ -557,11 +557,11 @@ Public Class Form_EdytorCV
         Dim Tryb As WelraTix.SystemBaza.Prog_Tryby
         Dim Adres As Integer
         If RadioButton_Metoda_Direct.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.Direct
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_Direct
         ElseIf RadioButton_Metoda_Paged.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.Paged
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_Paged
         ElseIf RadioButton_Metoda_PoM.Checked Then
-            Tryb = WelraTix.SystemBaza.Prog_Tryby.PoM
+            Tryb = WelraTix.SystemBaza.Prog_Tryby.Tryb_PoM
             If Not IsNumeric(TextBox_Adres.Text) Then
                 Throw New ApplicationException(My.Resources.Form_EdytorCV_WrongAddress)
             End If
@@ -581,7 +581,7 @@ Public Class Form_EdytorCV
             Throw New ApplicationException(My.Resources.Form_EdytorCV_WrongDCC)
         End If
         Dim Sys As WelraTix.SystemBaza = ComboBox_SystemDCC.SelectedItem
-        If Sys.Status_Tryb = WelraTix.DccEngine.PowerStatuses.OFF Then
+        If Sys.Status_Tryb = WelraTix.DccEngine.PowerStatuses.Status_9Rozlaczony Then
             Throw New ApplicationException(My.Resources.Form_EdytorCV_NoConnection)
         End If
         PoczProg()

@@ -17,6 +17,7 @@ Partial Public Class Form_Lokomotywy
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Funkcje_Init()
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -50,7 +50,7 @@ Partial Public Class Form_Lokomotywy
       Dim Found As Boolean = False
       ' Every item in the combo must be an ElementListy, or the cast throws and is reported below.
       ' If several items share the same Numer, the first one wins.
-      For Each t As ElementListy In ComboBox_Znaczenie.Items
+      For Each t As Form_EdytorCV.ElementListy In ComboBox_Znaczenie.Items
         If t.Numer = val Then
           ComboBox_Znaczenie.SelectedItem = t
           Found = True
@@ -578,8 +578,8 @@ Partial Public Class Form_Lokomotywy
   End Sub
 
   ''' <summary>
-  ''' Shared by the acceleration speed controls. Only slots 1 to 3 have a control here, and the
-  ''' value is passed as a Double without rounding.
+  ''' Shared by the acceleration speed controls, slots 1 to 7. The value is passed as a Double
+  ''' without rounding.
   ''' </summary>
   Private Sub Speed_AfterValueChanged(value As Double, No As Integer)
     Try
@@ -601,6 +601,360 @@ Partial Public Class Form_Lokomotywy
 
   Private Sub TT_AccSpeed_NumericUpDown3_ValueChanged(sender As System.Object, e As System.EventArgs) Handles TT_AccSpeed_NumericUpDown3.ValueChanged
     Speed_AfterValueChanged(CDbl(TT_AccSpeed_NumericUpDown3.Value), 3)
+  End Sub
+
+
+  Private Sub TT_AccSpeed_NumericUpDown4_ValueChanged(sender As System.Object, e As System.EventArgs) Handles TT_AccSpeed_NumericUpDown4.ValueChanged
+    Speed_AfterValueChanged(CDbl(TT_AccSpeed_NumericUpDown4.Value), 4)
+  End Sub
+
+  Private Sub TT_AccSpeed_NumericUpDown5_ValueChanged(sender As System.Object, e As System.EventArgs) Handles TT_AccSpeed_NumericUpDown5.ValueChanged
+    Speed_AfterValueChanged(CDbl(TT_AccSpeed_NumericUpDown5.Value), 5)
+  End Sub
+
+  Private Sub TT_AccSpeed_NumericUpDown6_ValueChanged(sender As System.Object, e As System.EventArgs) Handles TT_AccSpeed_NumericUpDown6.ValueChanged
+    Speed_AfterValueChanged(CDbl(TT_AccSpeed_NumericUpDown6.Value), 6)
+  End Sub
+
+  Private Sub TT_AccSpeed_NumericUpDown7_ValueChanged(sender As System.Object, e As System.EventArgs) Handles TT_AccSpeed_NumericUpDown7.ValueChanged
+    Speed_AfterValueChanged(CDbl(TT_AccSpeed_NumericUpDown7.Value), 7)
+  End Sub
+
+  ''' <summary>
+  ''' Puts back the default times and speeds, then shows them.
+  ''' </summary>
+  Private Sub TrueThrottle_Reset_Button_Click(sender As System.Object, e As System.EventArgs) Handles TrueThrottle_Reset_Button.Click
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.TrueThrottle_ResetToDefault()
+      ListBox_Lokomotywy_SelectedValueChanged(Nothing, Nothing)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "Ogolne"
+
+  ''' <summary>
+  ''' The list shows the name, so it is told that the train changed.
+  ''' </summary>
+  Private Sub TextBox_Nazwa_Validated(sender As Object, e As EventArgs) Handles TextBox_Nazwa.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then
+        AktLokomotywa.Name = TextBox_Nazwa.Text
+        Engine.Trains.OnItemChanged(AktLokomotywa)
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub TextBox_Adres_Validated(sender As Object, e As EventArgs) Handles TextBox_Adres.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Address = CInt(TextBox_Adres.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' The items follow Train.SpeedStepsTypes: 14, 27, 28 and 128 steps.
+  ''' </summary>
+  Private Sub ComboBox_PredkoscMax_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_PredkoscMax.SelectedIndexChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad AndAlso ComboBox_PredkoscMax.SelectedIndex >= 0 Then
+        AktLokomotywa.SpeedStepsType = CType(ComboBox_PredkoscMax.SelectedIndex, Train.SpeedStepsTypes)
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub ComboBox_Skala_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_Skala.SelectedIndexChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad Then AktLokomotywa.Scale = ComboBox_Skala.SelectedItem
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub ComboBox_SystemyDCC_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_SystemyDCC.SelectedIndexChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad Then AktLokomotywa.SystemDCC = ComboBox_SystemyDCC.SelectedItem
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' A train always has a tab, so an empty selection is not written.
+  ''' </summary>
+  Private Sub TrainTab_ComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TrainTab_ComboBox.SelectedIndexChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad AndAlso TrainTab_ComboBox.SelectedItem IsNot Nothing Then
+        AktLokomotywa.TrainTab = TrainTab_ComboBox.SelectedItem
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' The index is the PictureBoxSizeMode the engine panels use: 0 Normal, 1 StretchImage.
+  ''' </summary>
+  Private Sub ComboBox_Zdjecie_Tryb_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_Zdjecie_Tryb.SelectedIndexChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad AndAlso ComboBox_Zdjecie_Tryb.SelectedIndex >= 0 Then
+        AktLokomotywa.Picture_Mode = ComboBox_Zdjecie_Tryb.SelectedIndex
+        PictureBox.SizeMode = AktLokomotywa.Picture_Mode
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub Button_Wczytaj_Click(sender As Object, e As EventArgs) Handles Button_Wczytaj.Click
+    Try
+      If AktLokomotywa Is Nothing Then Exit Sub
+      Dim dialog As New OpenFileDialog()
+      dialog.CheckFileExists = True
+      dialog.Filter = My.Resources.Systemy_fLokomotywy_Picture_Filter
+      If dialog.ShowDialog(Me) = DialogResult.OK Then
+        AktLokomotywa.Picture = Image.FromFile(dialog.FileName)
+        PictureBox.Image = AktLokomotywa.Picture
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub CheckBox_Ukryta_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Ukryta.CheckedChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad Then AktLokomotywa.Hidden = CheckBox_Ukryta.Checked
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "Predkosci"
+
+  Private Sub s_TextBox_Predkosc_Normalna_Validated(sender As Object, e As EventArgs) Handles s_TextBox_Predkosc_Normalna.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Speed_NormalKmH = CInt(s_TextBox_Predkosc_Normalna.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub s_TextBox_Predkosc_Stop_Validated(sender As Object, e As EventArgs) Handles s_TextBox_Predkosc_Stop.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Speed_SlowKmH = CInt(s_TextBox_Predkosc_Stop.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub s_TextBox_Predkosc_Maksymalna_Validated(sender As Object, e As EventArgs) Handles s_TextBox_Predkosc_Maksymalna.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Speed_MaximumKmH = CInt(s_TextBox_Predkosc_Maksymalna.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub s_TextBox_Predkosc_Manewrowa_Validated(sender As Object, e As EventArgs) Handles s_TextBox_Predkosc_Manewrowa.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Speed_MaximumShuntingKmH = CInt(s_TextBox_Predkosc_Manewrowa.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub s_TextBox_DlugoscPociagu_Validated(sender As Object, e As EventArgs) Handles s_TextBox_DlugoscPociagu.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.Length = CDbl(s_TextBox_DlugoscPociagu.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Czujki0 is the last detected point (DetectedPointDistanceCm(False)), Czujki1 the first.
+  ''' </summary>
+  Private Sub s_TextBox_OdlegloscCzujki0_Validated(sender As Object, e As EventArgs) Handles s_TextBox_OdlegloscCzujki0.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.DetectedPointDistanceCm(False) = CDbl(s_TextBox_OdlegloscCzujki0.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub s_TextBox_OdlegloscCzujki1_Validated(sender As Object, e As EventArgs) Handles s_TextBox_OdlegloscCzujki1.Validated
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.DetectedPointDistanceCm(True) = CDbl(s_TextBox_OdlegloscCzujki1.Value)
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "Funkcje"
+
+  ''' <summary>
+  ''' F0..F28 each have CheckBox_Fn (the function exists), CheckBox_Fn_OnOff (it toggles rather
+  ''' than acts while pressed) and TextBox_Fn (its name), all on TabPage2; one handler per kind.
+  ''' </summary>
+  Private Sub Funkcje_Init()
+    For i As Integer = 0 To Train.Function_MaxNumber
+      AddHandler CType(TabPage2.Controls("CheckBox_F" & i), CheckBox).CheckedChanged, AddressOf CheckBox_F_CheckedChanged
+      AddHandler CType(TabPage2.Controls("CheckBox_F" & i & "_OnOff"), CheckBox).CheckedChanged, AddressOf CheckBox_F_CheckedChanged
+      AddHandler TabPage2.Controls("TextBox_F" & i).Validated, AddressOf TextBox_F_Validated
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' The number is read from the control's name: CheckBox_F12_OnOff and TextBox_F12 give 12.
+  ''' </summary>
+  Private Function NumerFunkcji(sender As Object) As Integer
+    Return CInt(CType(sender, Control).Name.Split("_"c)(1).Substring(1))
+  End Function
+
+  ''' <summary>
+  ''' Not active is Brak; active is OnOff with the On/off box checked, else Momentalna.
+  ''' </summary>
+  Private Sub CheckBox_F_CheckedChanged(sender As Object, e As EventArgs)
+    Try
+      Dim i As Integer = NumerFunkcji(sender)
+      Dim Aktywna As CheckBox = TabPage2.Controls("CheckBox_F" & i)
+      Dim OnOff As CheckBox = TabPage2.Controls("CheckBox_F" & i & "_OnOff")
+      OnOff.Enabled = Aktywna.Checked
+      If AktLokomotywa Is Nothing OrElse InLoad Then Exit Sub
+      If Not Aktywna.Checked Then
+        AktLokomotywa.FunctionType(i) = Train.FunctionTypes.Brak
+      ElseIf OnOff.Checked Then
+        AktLokomotywa.FunctionType(i) = Train.FunctionTypes.OnOff
+      Else
+        AktLokomotywa.FunctionType(i) = Train.FunctionTypes.Momentalna
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub TextBox_F_Validated(sender As Object, e As EventArgs)
+    Try
+      If AktLokomotywa IsNot Nothing Then AktLokomotywa.FunctionName(NumerFunkcji(sender)) = CType(sender, TextBox).Text
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "Opcje"
+
+  Private Sub CheckBox_PokazUI_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_PokazUI_Zdjecie.CheckedChanged, CheckBox_PokazUI_Funkcje.CheckedChanged, CheckBox_PokazUI_Funkcje2.CheckedChanged, CheckBox_PokazUI_Funkcje3.CheckedChanged, CheckBox_PokazUI_Funkcje4.CheckedChanged, CheckBox_PokazUI_Suwak.CheckedChanged
+    Try
+      If AktLokomotywa Is Nothing OrElse InLoad Then Exit Sub
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_Picture) = CheckBox_PokazUI_Zdjecie.Checked
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_Functions) = CheckBox_PokazUI_Funkcje.Checked
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_Functions2) = CheckBox_PokazUI_Funkcje2.Checked
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_Functions3) = CheckBox_PokazUI_Funkcje3.Checked
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_Functions4) = CheckBox_PokazUI_Funkcje4.Checked
+      AktLokomotywa.ShowUI(Train.ShowUIType.ShowUI_TrackBar) = CheckBox_PokazUI_Suwak.Checked
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub NotForBlock_CheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles NotForBlock_CheckBox.CheckedChanged
+    Try
+      If AktLokomotywa IsNot Nothing AndAlso Not InLoad Then AktLokomotywa.NotForBlock = NotForBlock_CheckBox.Checked
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' The number the DCC system gives the engine (SystemDCC_Id); an empty box clears it.
+  ''' </summary>
+  Private Sub SystemDCC_Address_TextBox_Validated(sender As Object, e As EventArgs) Handles SystemDCC_Address_TextBox.Validated
+    Try
+      If AktLokomotywa Is Nothing Then Exit Sub
+      If SystemDCC_Address_TextBox.Text.Length = 0 Then
+        AktLokomotywa.SystemDCC_Id = Nothing
+      Else
+        AktLokomotywa.SystemDCC_Id = CInt(SystemDCC_Address_TextBox.Text)
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "CV"
+
+  ''' <summary>
+  ''' Shows the selected CV: its number, description, meanings and the locomotive's value. No node,
+  ''' or a group, clears them.
+  ''' </summary>
+  Private Sub TreeView_AfterSelect(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView.AfterSelect
+    Try
+      Dim Node As Ctl_CVTree.Element = TreeView.SelectedNode
+      ComboBox_Znaczenie.Items.Clear()
+      If Node Is Nothing OrElse Node.myToGrupa Then
+        TextBox_Opis.Text = ""
+        TextBox_Wartosc.Text = ""
+      Else
+        TextBox_CV.Text = Node.myNumer
+        If Node.myCV IsNot Nothing Then
+          TextBox_Opis.Text = Node.myCV.Opis
+          For Each Wartosc As CVSetCVValue In Node.myCV.Values
+            ComboBox_Znaczenie.Items.Add(New Form_EdytorCV.ElementListy(Wartosc.Wartosc, Wartosc.Opis))
+          Next
+        Else
+          TextBox_Opis.Text = ""
+        End If
+        TextBox_Wartosc.Text = If(Node.myJestWartosc, Node.myWartosc, "")
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Selects the typed CV in the tree (AfterSelect writes this box again, hence Blokada_CV).
+  ''' </summary>
+  Private Sub TextBox_CV_TextChanged(sender As Object, e As EventArgs) Handles TextBox_CV.TextChanged
+    If Blokada_CV Then Exit Sub
+    Try
+      Blokada_CV = True
+      Dim ZnCV As Boolean = False
+      If TextBox_CV.Text.Length > 0 Then
+        For Each GrupaElem As Ctl_CVTree.Element In TreeView.Nodes
+          For Each SubElem As Ctl_CVTree.Element In GrupaElem.Nodes
+            If SubElem.myNumer = TextBox_CV.Text Then
+              TreeView.SelectedNode = SubElem
+              ZnCV = True
+              Exit For
+            End If
+          Next
+        Next
+      End If
+      If Not ZnCV Then
+        TreeView.SelectedNode = Nothing
+        TreeView_AfterSelect(Nothing, Nothing)
+      End If
+    Catch ex As Exception
+      MessageBox.Show(Me, ex.Message)
+    Finally
+      Blokada_CV = False
+    End Try
   End Sub
 
 #End Region

@@ -200,7 +200,7 @@ Public Class Form_Profilowanie
             If Sys Is Nothing = False Then
 
                 For Each Elem As SystemElementBaza In Sys.WezListeElementowRO()
-                    If Elem.RodzajAdresowania = SystemElementBaza.RodzajeAdresowania.Czujka Then
+                    If Elem.RodzajAdresowania = SystemElementBaza.RodzajeAdresowania.InformacjaZwrotna Then
                         ComboBox_Czujka0.Items.Add(Elem)
                     End If
                 Next
@@ -221,7 +221,7 @@ Public Class Form_Profilowanie
             If Sys Is Nothing = False Then
 
                 For Each Elem As SystemElementBaza In Sys.WezListeElementowRO()
-                    If Elem.RodzajAdresowania = SystemElementBaza.RodzajeAdresowania.Czujka Then
+                    If Elem.RodzajAdresowania = SystemElementBaza.RodzajeAdresowania.InformacjaZwrotna Then
                         ComboBox_Czujka1.Items.Add(Elem)
                     End If
                 Next
@@ -409,7 +409,7 @@ Public Class Form_Profilowanie
     Private Sub Button_Start_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Start.Click
         Try
             If MessageBox.Show(Me, My.Resources.Form_Profilowanie_Start_UI, "", MessageBoxButtons.YesNo) <> DialogResult.Yes Then Exit Sub
-            If Engine.PowerStatus = DccEngine.PowerStatuses.CentralaNieIstnieje Then
+            If Engine.PowerStatus = DccEngine.PowerStatuses.Status_9Rozlaczony Then
                 Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_NoConnection)
             End If
             If AktMiejsce Is Nothing Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_NoPlace)
@@ -419,8 +419,8 @@ Public Class Form_Profilowanie
             If AktLokomotywa.Scale Is Nothing Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_NoScale)
             ' Both sensors must be at most released before starting, because any other state is
             ' what the feedback handlers count as a hit.
-            If AktMiejsce.Czujka(0).Stan > SystemElementBaza.StanSTDbase.stan_Zwolniony Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_BadSensor1)
-            If AktMiejsce.Czujka(1).Stan > SystemElementBaza.StanSTDbase.stan_Zwolniony Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_BadSensor2)
+            If AktMiejsce.Czujka(0).Stan > 0 Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_BadSensor1)
+            If AktMiejsce.Czujka(1).Stan > 0 Then Throw New ApplicationException(My.Resources.Form_Profilowanie_Start_BadSensor2)
 
             ' Etap is set only after every check has passed. Czysc does nothing while Etap is
             ' Niedzialamy, so a failed check leaves the locomotive and sensors untouched, while an
@@ -457,11 +457,11 @@ Public Class Form_Profilowanie
             AddHandler AktMiejsce.Czujka(1).OnZmianaStanu_Feedback, AddressOf OnZmianaStanu_Feedback1
 
             With AktLokomotywa
-                .Update()
+                .Update(True)
                 .DriveForward = True
                 ' List index 0 is step 28 and index 27 is step 1.
                 .Speed = .Predkosc28ToPredkosc(28 - ComboBox_Krok.SelectedIndex)
-                .SendLocChanges()
+                .SendLocChanges(Train.SendChanges_Flags.Direction Or Train.SendChanges_Flags.Speed, Nothing, Nothing)
             End With
 
             TabPage1.Enabled = False
@@ -514,9 +514,9 @@ Public Class Form_Profilowanie
             Etap = Etapy.Niedzialamy
             Try
                 With AktLokomotywa
-                    .Update()
+                    .Update(True)
                     .Speed = 0
-                    .SendLocChanges(Train.SendChanges_Flags.LocOptions)
+                    .SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
                 End With
             Catch ex As Exception
                 Engine.Log_Exception(ex, "Profiling: ")
@@ -530,9 +530,9 @@ Public Class Form_Profilowanie
         Me.Czysc()
         Try
             With AktLokomotywa
-                .Update()
+                .Update(True)
                 .Speed = 0
-                .SendLocChanges(Train.SendChanges_Flags.LocOptions)
+                .SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -543,7 +543,7 @@ Public Class Form_Profilowanie
         Try
             If AktLokomotywa Is Nothing Then Exit Sub
             With AktLokomotywa
-                .Update()
+                .Update(True)
                 .DriveForward = False
                 If .Speed = 0 Then
                     ' This is a toggle. A stopped locomotive backs off at half the
@@ -553,7 +553,7 @@ Public Class Form_Profilowanie
                 Else
                     .Speed = 0
                 End If
-                .SendLocChanges()
+                .SendLocChanges(Train.SendChanges_Flags.Direction Or Train.SendChanges_Flags.Speed, Nothing, Nothing)
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -589,15 +589,15 @@ Public Class Form_Profilowanie
         Try
             Select Case Etap
                 Case Etapy.DoPrzodu
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Me.Wykonaj_StartCzas(Etapy.DoPrzodu_Liczymy)
                     End If
                 Case Etapy.DoTylu
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Throw New ApplicationException(My.Resources.Form_Profilowanie_Run_Err1)
                     End If
                 Case Etapy.DoTylu_Liczymy
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Me.Wykonaj_LiczCzas(1, Etapy.DoTylu_Hamujemy)
                     End If
             End Select
@@ -615,15 +615,15 @@ Public Class Form_Profilowanie
         Try
             Select Case Etap
                 Case Etapy.DoPrzodu
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Throw New ApplicationException(My.Resources.Form_Profilowanie_Run_Err2)
                     End If
                 Case Etapy.DoPrzodu_Liczymy
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Me.Wykonaj_LiczCzas(0, Etapy.DoPrzodu_Hamujemy)
                     End If
                 Case Etapy.DoTylu
-                    If caller.Stan <> SystemElementBaza.StanSTDbase.stan_Zwolniony Then
+                    If caller.Stan <> 0 Then
                         Me.Wykonaj_StartCzas(Etapy.DoTylu_Liczymy)
                     End If
             End Select
@@ -679,9 +679,9 @@ Public Class Form_Profilowanie
         Dim minSpeed As Integer = 28 \ 2
         If 28 - Me.ComboBox_Krok.SelectedIndex < minSpeed Then
             With AktLokomotywa
-                .Update()
+                .Update(True)
                 .Speed = .Predkosc28ToPredkosc(minSpeed)
-                .SendLocChanges(Train.SendChanges_Flags.LocOptions)
+                .SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
             End With
 
             predkosc = AktLokomotywa.Profile_Speed(minSpeed, nr <> 0)
@@ -715,10 +715,10 @@ Public Class Form_Profilowanie
                 ' with no speed-0 command in between.
                 Case Etapy.DoPrzodu_Hamujemy
                     With AktLokomotywa
-                        .Update()
+                        .Update(True)
                         .DriveForward = False
                         .Speed = .Predkosc28ToPredkosc(28 - Me.ComboBox_Krok.SelectedIndex)
-                        .SendLocChanges()
+                        .SendLocChanges(Train.SendChanges_Flags.Direction Or Train.SendChanges_Flags.Speed, Nothing, Nothing)
                     End With
 
                     Etap = Etapy.DoTylu
@@ -736,10 +736,10 @@ Public Class Form_Profilowanie
                         ComboBox_Krok.SelectedIndex = 28 - Predkosc
 
                         With AktLokomotywa
-                            .Update()
+                            .Update(True)
                             .DriveForward = True
                             .Speed = .Predkosc28ToPredkosc(Predkosc)
-                            .SendLocChanges()
+                            .SendLocChanges(Train.SendChanges_Flags.Direction Or Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End With
 
                         Etap = Etapy.DoPrzodu

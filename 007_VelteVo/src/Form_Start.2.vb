@@ -38,7 +38,12 @@ Partial Public Class Form_Start
             m_WinTimer.Stop()
             If Me.m_Engine IsNot Nothing Then
                 If Not m_Engine.IsWorkflowAbsent Then
-                    m_Engine.LoadWFEngineDesigner().CloseDesigner()
+                    ' Without ElnoTra.dll this throws once (logged, IsWorkflowAbsent set); the
+                    ' engine is still replaced, as the other workflow calls do.
+                    Try
+                        m_Engine.LoadWFEngineDesigner().CloseDesigner()
+                    Catch ex As Exception
+                    End Try
                 End If
                 If m_Engine.isRemoteMode Then
                     m_Engine.RemoteClient_STOP()
@@ -83,7 +88,7 @@ Partial Public Class Form_Start
                 End If
 
                 'Bob
-                If Not m_Engine Is Nothing AndAlso m_Engine.Bob.CheckLevel(WelraTix.Bob.BobLevels.A) AndAlso Not m_DontShowBob Then
+                If Not m_Engine Is Nothing AndAlso m_Engine.Bob.CheckLevel(0) AndAlso Not m_DontShowBob Then
                     Dim Form As New Form_Bob With {.bob = Me.m_Engine.Bob}
                     Form.ShowDialog(Me)
                 End If
@@ -114,11 +119,11 @@ Partial Public Class Form_Start
         Dim Stan As WelraTix.DccEngine.PowerStatuses
         ' Reads m_Engine without a check. It runs only while attached to a live engine.
         Stan = CType(m_Engine.PowerStatus, WelraTix.DccEngine.PowerStatuses)
-        ToolStripButton_PowerOff.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_PowerOff)
-        ToolStripButton_Stop.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_EmergencyStop)
-        ToolStripButton_Go.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_PowerOn)
+        ToolStripButton_PowerOff.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_2PowerOff)
+        ToolStripButton_Stop.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_1EmergencyStop)
+        ToolStripButton_Go.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_0Normalny)
         ' STOP shows only while power is on. Both power off and emergency stop show GO.
-        If Stan = WelraTix.DccEngine.PowerStatuses.KV_PowerOn Then
+        If Stan = WelraTix.DccEngine.PowerStatuses.Status_0Normalny Then
             With Me.Stop_Button
                 .Text = "STOP"
                 .BackColor = Color.Red
@@ -129,9 +134,9 @@ Partial Public Class Form_Start
                 .BackColor = Color.LightGreen
             End With
         End If
-        OdlaczPradOdTorowToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_PowerOff)
-        ZatrzymajWszystkoToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_EmergencyStop)
-        PowrotDoDzialaniaToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.KV_PowerOn)
+        OdlaczPradOdTorowToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_2PowerOff)
+        ZatrzymajWszystkoToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_1EmergencyStop)
+        PowrotDoDzialaniaToolStripMenuItem.Checked = (Stan = WelraTix.DccEngine.PowerStatuses.Status_0Normalny)
     End Sub
 
     Public Sub Status_WEdycji_PoZmianie(ByVal caller As Object, ByVal arg As System.EventArgs)
@@ -195,7 +200,6 @@ Partial Public Class Form_Start
             ' Captions are 1-based, e.g. sheet 0 named "Yard" becomes "1 - Yard".
             P.Text = CStr(I + 1) & " - " & Sheet_Obiekt.Name
             P.TabIndex = I
-            TabControl.TabPages.Add(P)
             ' The page to select is matched by reference, not by name.
             If Me.m_Engine.Sheets(I) Is aktualny Then TabPage_Aktualny = P
 
@@ -209,6 +213,7 @@ Partial Public Class Form_Start
 
             ' The sheet is assigned after the control is docked into its page.
             C.Sheet = Me.m_Engine.Sheets(I)
+            TabControl.TabPages.Add(P)
         Next
 
         'Efekt 
@@ -573,10 +578,10 @@ Partial Public Class Form_Start
                 Dim NazwaPliku As String
                 ' The log file is named after the open layout, e.g. layout "Station.xml" logs to
                 ' %Temp%\VelteVoLog_Station.txt. With no layout it logs to VelteVoLog.txt.
-                If Me.m_NazwaPliku.Length > 0 Then
-                    NazwaPliku = My.Application.GetEnvironmentVariable("Temp") & "\VelteVoLog_" & System.IO.Path.GetFileNameWithoutExtension(Me.m_NazwaPliku) & ".txt"
+                If Len(Me.m_NazwaPliku) > 0 Then
+                    NazwaPliku = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "VelteVoLog_" & System.IO.Path.GetFileNameWithoutExtension(Me.m_NazwaPliku) & ".txt")
                 Else
-                    NazwaPliku = My.Application.GetEnvironmentVariable("Temp") & "\VelteVoLog.txt"
+                    NazwaPliku = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "VelteVoLog.txt")
                 End If
                 ' The file is deleted only on the first message of this form's lifetime. Later
                 ' messages append, including messages for a layout opened later under another

@@ -12,7 +12,7 @@ Partial Public Class Form_Start
 
 #Region "Shell"
 
-    Public Sub Log_SendProgress(Message As String, Percentage As Integer) Implements ILog.Log_SendProgress
+    Public Sub Log_SendProgress(Message As String, Percentage As Integer)
         Try
             Dim sb As New Text.StringBuilder()
             'jeżeli to 1szy krok to spróbuj utworzyc ostatnia pozycje, potem tylko jĄ zastepuj
@@ -92,13 +92,13 @@ Partial Public Class Form_Start
                     Engine.AutoRun_StopAll()
                     Engine.TimeTables.DoPAUSEAll(False)
                 Else
-                    ' Plain Esc switches power to the main track only. Shift+Esc instead stops all
+                    ' Plain Esc sets the emergency stop of all trains. Shift+Esc instead stops all
                     ' automatic runs and pauses all timetables.
-                    Engine.PowerStatus_Set(DccEngine.PowerStatuses.pusOnlyMainTrack, Nothing)
+                    Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_1EmergencyStop, Nothing)
                 End If
                 e.Handled = True
             ElseIf e.KeyCode = System.Windows.Forms.Keys.F12 Then
-                Engine.PowerStatus_Set(DccEngine.PowerStatuses.pusOn, Nothing)
+                Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
                 e.Handled = True
             End If
             '---------------------------------------------------------------------------------------
@@ -140,7 +140,7 @@ Partial Public Class Form_Start
             For Each tt In Engine.TimeTables
                 ' Only never-started or stopped timetables can be started. Any other status reacts
                 ' only to the stop shortcut.
-                If tt.Status = TimeTable.Statuses.tsVirgin OrElse tt.Status = TimeTable.Statuses.tsStopped Then
+                If tt.Status = TimeTable.Statuses.Stopped Then
                     'Start
                     If tt.Start_Key = e.KeyCode And tt.Start_Modifiers = e.Modifiers Then
                         tt.DoSTART(False)
@@ -549,6 +549,7 @@ Partial Public Class Form_Start
 
 
 #Region "Language"
+    Private Shared Lang_Inited As Boolean
     Public Shared Sub Lang_Init()
         ' Applies the stored culture only once per process, so a later Lang_Set takes effect on
         ' the next run.

@@ -653,7 +653,7 @@ Partial Public Class Form_Start
 
         Try
 
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Rozlaczony, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_2PowerOff, Nothing)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -665,7 +665,7 @@ Partial Public Class Form_Start
 
         Try
 
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Awaria, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_1EmergencyStop, Nothing)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -676,7 +676,7 @@ Partial Public Class Form_Start
     Private Sub PowrotDoDzialaniaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PowrotDoDzialaniaToolStripMenuItem.Click
         Try
 
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Nominalne, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

@@ -303,10 +303,10 @@ Partial Public Class Form_Start
         Try
             ' Go switches to Off, and every other status, including Stop, switches to Go. So this
             ' button never sets Stop; only ToolStripButton_Stop does.
-            If Engine.PowerStatus = DccEngine.PowerStatuses.Go Then
-                Engine.PowerStatus_Set(DccEngine.PowerStatuses.Off, Nothing)
+            If Engine.PowerStatus = DccEngine.PowerStatuses.Status_0Normalny Then
+                Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_2PowerOff, Nothing)
             Else
-                Engine.PowerStatus_Set(DccEngine.PowerStatuses.Go, Nothing)
+                Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -316,7 +316,7 @@ Partial Public Class Form_Start
     Private Sub ToolStripButton_Stop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Stop.Click
         Try
             ' Stop and Off are separate statuses; this button sets Stop only.
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Stop, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_1EmergencyStop, Nothing)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -324,7 +324,7 @@ Partial Public Class Form_Start
 
     Private Sub ToolStripButton_PowerOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_PowerOff.Click
         Try
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Off, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_2PowerOff, Nothing)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -332,7 +332,7 @@ Partial Public Class Form_Start
 
     Private Sub ToolStripButton_Go_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Go.Click
         Try
-            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Go, Nothing)
+            Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -402,27 +402,27 @@ Partial Public Class Form_Start
 
 
     Private Sub ToolStripButton_Tor13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor13.Click
-        ToolBar_Tory_Start(My.Resources.tor_13, Corners.p1, Corners.p3)
+        ToolBar_Tory_Start(My.Resources.tor_13, Corners.Corner1_Top, Corners.Corner3_Right)
     End Sub
 
     Private Sub ToolStripButton_Tor15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor15.Click
-        ToolBar_Tory_Start(My.Resources.tor_15, Corners.p1, Corners.p5)
+        ToolBar_Tory_Start(My.Resources.tor_15, Corners.Corner1_Top, Corners.Corner5_Bottom)
     End Sub
 
     Private Sub ToolStripButton_Tor17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor17.Click
-        ToolBar_Tory_Start(My.Resources.tor_17, Corners.p1, Corners.p7)
+        ToolBar_Tory_Start(My.Resources.tor_17, Corners.Corner1_Top, Corners.Corner7_Left)
     End Sub
 
     Private Sub ToolStripButton_Tor35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor35.Click
-        ToolBar_Tory_Start(My.Resources.tor_35, Corners.p3, Corners.p5)
+        ToolBar_Tory_Start(My.Resources.tor_35, Corners.Corner3_Right, Corners.Corner5_Bottom)
     End Sub
 
     Private Sub ToolStripButton_Tor57_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor57.Click
-        ToolBar_Tory_Start(My.Resources.tor_57, Corners.p5, Corners.p7)
+        ToolBar_Tory_Start(My.Resources.tor_57, Corners.Corner5_Bottom, Corners.Corner7_Left)
     End Sub
 
     Private Sub ToolStripButton_Tor73_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor73.Click
-        ToolBar_Tory_Start(My.Resources.tor_37, Corners.p7, Corners.p3)
+        ToolBar_Tory_Start(My.Resources.tor_37, Corners.Corner7_Left, Corners.Corner3_Right)
     End Sub
 
     Private Sub ToolStripButton_Tor13_75_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton_Tor13_75.Click
@@ -430,7 +430,7 @@ Partial Public Class Form_Start
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
                 ' Four corners are given in the pairs the resource name lists: 1-3, then 7-5.
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.tor_13_75, New PlanszaTor(Corners.p1, Corners.p3, Corners.p7, Corners.p5))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.tor_13_75, New PlanszaTor(Corners.Corner1_Top, Corners.Corner3_Right, Corners.Corner7_Left, Corners.Corner5_Bottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -442,7 +442,7 @@ Partial Public Class Form_Start
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
                 ' Pairs follow the resource name: 1-7, then 3-5.
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.tor_17_35, New PlanszaTor(Corners.p1, Corners.p7, Corners.p3, Corners.p5))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.tor_17_35, New PlanszaTor(Corners.Corner1_Top, Corners.Corner7_Left, Corners.Corner3_Right, Corners.Corner5_Bottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -455,7 +455,7 @@ Partial Public Class Form_Start
             If Not pw Is Nothing Then
                 ' Three corners, in the order the resource name lists them: the two before the
                 ' underscore, then the one after it.
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_15_3, New Switch(Corners.p1, Corners.p5, Corners.p3))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_15_3, New Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner3_Right))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -466,7 +466,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_37_5, New Switch(Corners.p3, Corners.p7, Corners.p5))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_37_5, New Switch(Corners.Corner3_Right, Corners.Corner7_Left, Corners.Corner5_Bottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -477,7 +477,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_51_7, New Switch(Corners.p5, Corners.p1, Corners.p7))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_51_7, New Switch(Corners.Corner5_Bottom, Corners.Corner1_Top, Corners.Corner7_Left))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -489,7 +489,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_73_1, New Switch(Corners.p7, Corners.p3, Corners.p1))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_73_1, New Switch(Corners.Corner7_Left, Corners.Corner3_Right, Corners.Corner1_Top))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -500,7 +500,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_15_7, New Switch(Corners.p1, Corners.p5, Corners.p7))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_15_7, New Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner7_Left))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -511,7 +511,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_37_1, New Switch(Corners.p3, Corners.p7, Corners.p1))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_37_1, New Switch(Corners.Corner3_Right, Corners.Corner7_Left, Corners.Corner1_Top))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -522,7 +522,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_51_3, New Switch(Corners.p5, Corners.p1, Corners.p3))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_51_3, New Switch(Corners.Corner5_Bottom, Corners.Corner1_Top, Corners.Corner3_Right))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -533,7 +533,7 @@ Partial Public Class Form_Start
         Try
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_73_5, New Switch(Corners.p7, Corners.p3, Corners.p5))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.zwrotnica_73_5, New Switch(Corners.Corner7_Left, Corners.Corner3_Right, Corners.Corner5_Bottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -545,7 +545,7 @@ Partial Public Class Form_Start
             Dim pw As PlanszaCtrl = WezPlanszaCtrl()
             If Not pw Is Nothing Then
                 ' A track end takes a single corner.
-                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_1, New PlanszaTorKoniec(Corners.p1))
+                pw.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_1, New PlanszaTorKoniec(Corners.Corner1_Top))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

@@ -17,7 +17,7 @@ Partial Public Class Form_Start
                 ' Each double slip switch takes two corner pairs, matching the digits in the
                 ' button name. For example, 15_04 gives Corner1 with Corner5 and Corner0 with
                 ' Corner4. Every slip uses Types.DoubleSlip and Types2.Normal.
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_15_04, New WelraTix.Switch(Corners.Corner1, Corners.Corner5, Corners.Corner0, Corners.Corner4, WelraTix.Switch.Types.DoubleSlip, WelraTix.Switch.Types2.Normal))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_15_04, New WelraTix.Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner0_LeftTop, Corners.Corner4_RightBottom, WelraTix.Switch.Types.CrossSwitch_1Motor, WelraTix.Switch.Types2.Normal))
             End If
         Catch ex As Exception
             ' Errors are shown to the user instead of propagating out of the click handler.
@@ -30,7 +30,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_15_26, New WelraTix.Switch(Corners.Corner1, Corners.Corner5, Corners.Corner2, Corners.Corner6, WelraTix.Switch.Types.DoubleSlip, WelraTix.Switch.Types2.Normal))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_15_26, New WelraTix.Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner2_RightTop, Corners.Corner6_LeftBottom, WelraTix.Switch.Types.CrossSwitch_1Motor, WelraTix.Switch.Types2.Normal))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -41,7 +41,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_37_26, New WelraTix.Switch(Corners.Corner3, Corners.Corner7, Corners.Corner2, Corners.Corner6, WelraTix.Switch.Types.DoubleSlip, WelraTix.Switch.Types2.Normal))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_37_26, New WelraTix.Switch(Corners.Corner3_Right, Corners.Corner7_Left, Corners.Corner2_RightTop, Corners.Corner6_LeftBottom, WelraTix.Switch.Types.CrossSwitch_1Motor, WelraTix.Switch.Types2.Normal))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -52,7 +52,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_37_40, New WelraTix.Switch(Corners.Corner3, Corners.Corner7, Corners.Corner4, Corners.Corner0, WelraTix.Switch.Types.DoubleSlip, WelraTix.Switch.Types2.Normal))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.angielski_37_40, New WelraTix.Switch(Corners.Corner3_Right, Corners.Corner7_Left, Corners.Corner4_RightBottom, Corners.Corner0_LeftTop, WelraTix.Switch.Types.CrossSwitch_1Motor, WelraTix.Switch.Types2.Normal))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -60,11 +60,11 @@ Partial Public Class Form_Start
     End Sub
 
     Private Sub ToolStripButton_Tor26_Click(sender As Object, e As EventArgs) Handles ToolStripButton_Tor26.Click
-        ToolBar_Tory_Start(My.Resources.tor_26, Corners.Corner2, Corners.Corner6)
+        ToolBar_Tory_Start(My.Resources.tor_26, Corners.Corner2_RightTop, Corners.Corner6_LeftBottom)
     End Sub
 
     Private Sub ToolStripButton_Tor48_Click(sender As Object, e As EventArgs) Handles ToolStripButton_Tor48.Click
-        ToolBar_Tory_Start(My.Resources.tor_48, Corners.Corner4, Corners.Corner0)
+        ToolBar_Tory_Start(My.Resources.tor_48, Corners.Corner4_RightBottom, Corners.Corner0_LeftTop)
     End Sub
 
     Private Sub ToolStripButton_TorKoniec0_Click(sender As Object, e As EventArgs) Handles ToolStripButton_TorKoniec0.Click
@@ -73,7 +73,7 @@ Partial Public Class Form_Start
             If plansza IsNot Nothing Then
                 ' A buffer stop is created for one corner only. The four buttons cover
                 ' Corner0, Corner2, Corner4 and Corner6.
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_0, New PlanszaTorKoniec(Corners.Corner0))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_0, New PlanszaTorKoniec(Corners.Corner0_LeftTop))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -84,7 +84,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_2, New PlanszaTorKoniec(Corners.Corner2))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_2, New PlanszaTorKoniec(Corners.Corner2_RightTop))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -95,7 +95,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_4, New PlanszaTorKoniec(Corners.Corner4))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_4, New PlanszaTorKoniec(Corners.Corner4_RightBottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -106,7 +106,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_6, New PlanszaTorKoniec(Corners.Corner6))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torKoniec_6, New PlanszaTorKoniec(Corners.Corner6_LeftBottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -119,7 +119,7 @@ Partial Public Class Form_Start
             If plansza IsNot Nothing Then
                 ' Like the buffer stops, PlanszaTorSkok takes one corner, and buttons exist
                 ' for Corner0, Corner2, Corner4 and Corner6.
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_0, New PlanszaTorSkok(Corners.Corner0))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_0, New PlanszaTorSkok(Corners.Corner0_LeftTop))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -130,7 +130,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_2, New PlanszaTorSkok(Corners.Corner2))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_2, New PlanszaTorSkok(Corners.Corner2_RightTop))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -141,7 +141,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_4, New PlanszaTorSkok(Corners.Corner4))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_4, New PlanszaTorSkok(Corners.Corner4_RightBottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -152,7 +152,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_6, New PlanszaTorSkok(Corners.Corner6))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.torSkok_6, New PlanszaTorSkok(Corners.Corner6_LeftBottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -164,7 +164,7 @@ Partial Public Class Form_Start
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
                 ' A speed limit cell takes one corner pair, here Corner1 with Corner5.
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.speedlimit_15, New SpeedLimitCell(Corners.Corner1, Corners.Corner5))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.speedlimit_15, New SpeedLimitCell(Corners.Corner1_Top, Corners.Corner5_Bottom))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -175,7 +175,7 @@ Partial Public Class Form_Start
         Try
             Dim plansza As PlanszaCtrl = WezPlanszaCtrl()
             If plansza IsNot Nothing Then
-                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.speedlimit_15, New SpeedLimitCell(Corners.Corner3, Corners.Corner7))
+                plansza.Tryb_Start(PlanszaCtrl.TrybyKursora.trybNowyElement, My.Resources.speedlimit_15, New SpeedLimitCell(Corners.Corner3_Right, Corners.Corner7_Left))
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

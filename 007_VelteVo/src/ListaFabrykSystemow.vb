@@ -23,11 +23,11 @@ Public Class ListaFabrykSystemow
             _Lista.Add(New Lenz.LenzFabryka(Lenz.LenzFabryka.Types.Lenz_LINET))
             _Lista.Add(New Loconet.LoconetFabryka)
             _Lista.Add(New ECoS.ECoSFabryka)
-            _Lista.Add(New DDW.DDWFabryka(2, My.Resources.Systemy_DDW1_Desc, My.Resources.Systemy_DDW1_Name, WelraTix.DDW.DDWSystem.Types.DDW1, False))
-            _Lista.Add(New DDW.DDWFabryka(6, My.Resources.Systemy_DDW2_Desc, My.Resources.Systemy_DDW2_Name, WelraTix.DDW.DDWSystem.Types.DDW2, False))
-            _Lista.Add(New DDW.DDWFabryka(8, My.Resources.Systemy_DDW3_Desc, My.Resources.Systemy_DDW3_Name, WelraTix.DDW.DDWSystem.Types.DDW3, False))
-            _Lista.Add(New DDW.DDWFabryka(1, My.Resources.Systemy_DDWGBB_Desc, My.Resources.Systemy_DDWGBB_Name, WelraTix.DDW.DDWSystem.Types.DDW1, True))
-            _Lista.Add(New DDW.DDWFabryka(2, My.Resources.Systemy_DDW0_Desc, My.Resources.Systemy_DDW0_Name, WelraTix.DDW.DDWSystem.Types.TestArtificialMT, False))
+            _Lista.Add(New DDW.DDWFabryka(2, My.Resources.Systemy_DDW1_Desc, My.Resources.Systemy_DDW1_Name, WelraTix.DDW.DDWSystem.Types.Other, False))
+            _Lista.Add(New DDW.DDWFabryka(6, My.Resources.Systemy_DDW2_Desc, My.Resources.Systemy_DDW2_Name, WelraTix.DDW.DDWSystem.Types.Other, False))
+            _Lista.Add(New DDW.DDWFabryka(8, My.Resources.Systemy_DDW3_Desc, My.Resources.Systemy_DDW3_Name, WelraTix.DDW.DDWSystem.Types.Other, False))
+            _Lista.Add(New DDW.DDWFabryka(1, My.Resources.Systemy_DDWGBB_Desc, My.Resources.Systemy_DDWGBB_Name, WelraTix.DDW.DDWSystem.Types.Other, True))
+            _Lista.Add(New DDW.DDWFabryka(2, My.Resources.Systemy_DDW0_Desc, My.Resources.Systemy_DDW0_Name, WelraTix.DDW.DDWSystem.Types.Other, False))
             _Lista.Add(New HSI88.HSI88Fabryka)
         End If
         Return _Lista

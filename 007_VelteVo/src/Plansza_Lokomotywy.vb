@@ -117,7 +117,7 @@ Public Class Plansza_Lokomotywy
         ' Zrobienie czystki
         Dim ctrl As Control
         Dim pu As Control
-        For Each tab In TabControl.TabPages
+        For Each tab As TabPage In TabControl.TabPages
             ctrl = CType(tab, TabPage).Controls(0)
             Do While ctrl.Controls.Count > 0
                 pu = ctrl.Controls(0)

@@ -140,7 +140,7 @@ Public Class Plansza_cLocSpeedPart
                         speed -= 4
                     ' The large step is 4 throttle units, 16 speed steps for a 126-step decoder,
                     ' or 8 for any other step type.
-                    ElseIf .SpeedStepsType = WelraTix.Train.SpeedStepsTypes.Steps126 Then
+                    ElseIf .SpeedStepsType = WelraTix.Train.SpeedStepsTypes.SpeedSteps128 Then
                         speed -= 16
                     Else
                         speed -= 8
@@ -166,7 +166,7 @@ Public Class Plansza_cLocSpeedPart
                         ' floor sends nothing.
                         If .Speed <> speed Then
                             .Speed = speed
-                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.SpeedChanged, Nothing, Nothing)
+                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End If
                     End If
                 End With
@@ -205,7 +205,7 @@ Public Class Plansza_cLocSpeedPart
                         End If
                         If .Speed <> speed Then
                             .Speed = speed
-                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.SpeedChanged, Nothing, Nothing)
+                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End If
                     End If
                 End With
@@ -243,7 +243,7 @@ Public Class Plansza_cLocSpeedPart
                         End If
                         If .Speed <> speed Then
                             .Speed = speed
-                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.SpeedChanged, Nothing, Nothing)
+                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End If
                     End If
                 End With
@@ -270,7 +270,7 @@ Public Class Plansza_cLocSpeedPart
                     Dim oldspeed As Integer = speed
                     If .TrueThrottle_IsOn Then
                         speed += 4
-                    ElseIf .SpeedStepsType = WelraTix.Train.SpeedStepsTypes.Steps126 Then
+                    ElseIf .SpeedStepsType = WelraTix.Train.SpeedStepsTypes.SpeedSteps128 Then
                         speed += 16
                     Else
                         speed += 8
@@ -292,7 +292,7 @@ Public Class Plansza_cLocSpeedPart
                         End If
                         If .Speed <> speed Then
                             .Speed = speed
-                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.SpeedChanged, Nothing, Nothing)
+                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End If
                     End If
                 End With
@@ -314,7 +314,7 @@ Public Class Plansza_cLocSpeedPart
                     Else
                         If .Speed <> 0 Then
                             .Speed = 0
-                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.SpeedChanged, Nothing, Nothing)
+                            .SendLocChanges(WelraTix.Train.SendChanges_Flags.Speed, Nothing, Nothing)
                         End If
                     End If
                 End With
@@ -334,7 +334,7 @@ Public Class Plansza_cLocSpeedPart
                     ' The change is sent only when the direction actually flips.
                     If .DriveForward Then
                         .DriveForward = False
-                        .SendLocChanges(WelraTix.Train.SendChanges_Flags.DriveForwardChanged, Nothing, Nothing)
+                        .SendLocChanges(WelraTix.Train.SendChanges_Flags.Direction, Nothing, Nothing)
                     End If
                 End With
             End If
@@ -352,7 +352,7 @@ Public Class Plansza_cLocSpeedPart
                     .Update(True, False, Nothing, Nothing)
                     ' This toggles rather than sets, and a change is always sent.
                     .EmergencyStop = Not .EmergencyStop
-                    .SendLocChanges(WelraTix.Train.SendChanges_Flags.EmergencyStopChanged, Nothing, Nothing)
+                    .SendLocChanges(WelraTix.Train.SendChanges_Flags.EmergencyStop, Nothing, Nothing)
                 End With
             End If
         Catch ex As Exception
@@ -369,7 +369,7 @@ Public Class Plansza_cLocSpeedPart
                     .Update(True, False, Nothing, Nothing)
                     If Not .DriveForward Then
                         .DriveForward = True
-                        .SendLocChanges(WelraTix.Train.SendChanges_Flags.DriveForwardChanged, Nothing, Nothing)
+                        .SendLocChanges(WelraTix.Train.SendChanges_Flags.Direction, Nothing, Nothing)
                     End If
                 End With
             End If

@@ -169,20 +169,20 @@ Public Class Plansza_cLocTouchPanel
         Dim tmpTrain As WelraTix.Train = Me.OurTrain
 
         ' A button is enabled only when its function has a type other than ftNotDefined.
-        Me.Button_F0.Enabled = (tmpTrain.FunctionType(0) <> WelraTix.Train.FunctionTypes.ftNotDefined)
+        Me.Button_F0.Enabled = (tmpTrain.FunctionType(0) <> WelraTix.Train.FunctionTypes.Brak)
 
-        Me.Button_F1.Enabled = (tmpTrain.FunctionType(1 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F2.Enabled = (tmpTrain.FunctionType(2 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F3.Enabled = (tmpTrain.FunctionType(3 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F4.Enabled = (tmpTrain.FunctionType(4 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F5.Enabled = (tmpTrain.FunctionType(5 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F6.Enabled = (tmpTrain.FunctionType(6 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F7.Enabled = (tmpTrain.FunctionType(7 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F8.Enabled = (tmpTrain.FunctionType(8 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F9.Enabled = (tmpTrain.FunctionType(9 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F10.Enabled = (tmpTrain.FunctionType(10 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F11.Enabled = (tmpTrain.FunctionType(11 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
-        Me.Button_F12.Enabled = (tmpTrain.FunctionType(12 + DD) <> WelraTix.Train.FunctionTypes.ftNotDefined)
+        Me.Button_F1.Enabled = (tmpTrain.FunctionType(1 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F2.Enabled = (tmpTrain.FunctionType(2 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F3.Enabled = (tmpTrain.FunctionType(3 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F4.Enabled = (tmpTrain.FunctionType(4 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F5.Enabled = (tmpTrain.FunctionType(5 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F6.Enabled = (tmpTrain.FunctionType(6 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F7.Enabled = (tmpTrain.FunctionType(7 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F8.Enabled = (tmpTrain.FunctionType(8 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F9.Enabled = (tmpTrain.FunctionType(9 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F10.Enabled = (tmpTrain.FunctionType(10 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F11.Enabled = (tmpTrain.FunctionType(11 + DD) <> WelraTix.Train.FunctionTypes.Brak)
+        Me.Button_F12.Enabled = (tmpTrain.FunctionType(12 + DD) <> WelraTix.Train.FunctionTypes.Brak)
 
         Plansza_cLokOld.KolorFunkcji(Me.Button_F0, tmpTrain.FunctionStatus(0), tmpTrain.FunctionType(0))
 
@@ -235,54 +235,54 @@ Public Class Plansza_cLocTouchPanel
 
     Private Sub Button_F0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F0.Click
         ' F0 travels in the same group as F1 to F4.
-        Funkcja_Click(0, WelraTix.Train.SendChanges_Flags.sfFun01_04)
+        Funkcja_Click(0, WelraTix.Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F1.Click
-        Funkcja_Click(1, WelraTix.Train.SendChanges_Flags.sfFun01_04)
+        Funkcja_Click(1, WelraTix.Train.SendChanges_Flags.Func0to4)
     End Sub
 
     Private Sub Button_F2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F2.Click
-        Funkcja_Click(2, WelraTix.Train.SendChanges_Flags.sfFun01_04)
+        Funkcja_Click(2, WelraTix.Train.SendChanges_Flags.Func0to4)
     End Sub
 
     Private Sub Button_F3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F3.Click
-        Funkcja_Click(3, WelraTix.Train.SendChanges_Flags.sfFun01_04)
+        Funkcja_Click(3, WelraTix.Train.SendChanges_Flags.Func0to4)
     End Sub
 
     Private Sub Button_F4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F4.Click
-        Funkcja_Click(4, WelraTix.Train.SendChanges_Flags.sfFun01_04)
+        Funkcja_Click(4, WelraTix.Train.SendChanges_Flags.Func0to4)
     End Sub
 
     Private Sub Button_F5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F5.Click
-        Funkcja_Click(5, WelraTix.Train.SendChanges_Flags.sfFun05_08)
+        Funkcja_Click(5, WelraTix.Train.SendChanges_Flags.Func5to8)
     End Sub
 
     Private Sub Button_F6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F6.Click
-        Funkcja_Click(6, WelraTix.Train.SendChanges_Flags.sfFun05_08)
+        Funkcja_Click(6, WelraTix.Train.SendChanges_Flags.Func5to8)
     End Sub
 
     Private Sub Button_F7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F7.Click
-        Funkcja_Click(7, WelraTix.Train.SendChanges_Flags.sfFun05_08)
+        Funkcja_Click(7, WelraTix.Train.SendChanges_Flags.Func5to8)
     End Sub
 
     Private Sub Button_F8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F8.Click
-        Funkcja_Click(8, WelraTix.Train.SendChanges_Flags.sfFun05_08)
+        Funkcja_Click(8, WelraTix.Train.SendChanges_Flags.Func5to8)
     End Sub
 
     Private Sub Button_F9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F9.Click
-        Funkcja_Click(9, WelraTix.Train.SendChanges_Flags.sfFun09_12)
+        Funkcja_Click(9, WelraTix.Train.SendChanges_Flags.Func9to12)
     End Sub
 
     Private Sub Button_F10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F10.Click
-        Funkcja_Click(10, WelraTix.Train.SendChanges_Flags.sfFun09_12)
+        Funkcja_Click(10, WelraTix.Train.SendChanges_Flags.Func9to12)
     End Sub
 
     Private Sub Button_F11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F11.Click
-        Funkcja_Click(11, WelraTix.Train.SendChanges_Flags.sfFun09_12)
+        Funkcja_Click(11, WelraTix.Train.SendChanges_Flags.Func9to12)
     End Sub
 
     Private Sub Button_F12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_F12.Click
-        Funkcja_Click(12, WelraTix.Train.SendChanges_Flags.sfFun09_12)
+        Funkcja_Click(12, WelraTix.Train.SendChanges_Flags.Func9to12)
     End Sub
 
     ''' <summary>
@@ -306,9 +306,9 @@ Public Class Plansza_cLocTouchPanel
             ' up use sfFun21_28. Example: Button_F9 with the switch on gives 9 + 12 = 21, so
             ' sfFun21_28 is sent rather than sfFun09_12.
             If Nr + DD > 12 Then
-                Grupa = WelraTix.Train.SendChanges_Flags.sfFun13_20
+                Grupa = WelraTix.Train.SendChanges_Flags.Func13to20
                 If Nr + DD > 20 Then
-                    Grupa = WelraTix.Train.SendChanges_Flags.sfFun21_28
+                    Grupa = WelraTix.Train.SendChanges_Flags.Func21to28
                 End If
             End If
 
@@ -327,7 +327,7 @@ Public Class Plansza_cLocTouchPanel
                 ' Funkcja_WlaczWylacz instead. Every button raises both paths, but each function
                 ' type answers to just one of them. The second test holds for any Boolean status,
                 ' so the function type alone decides.
-                If (.FunctionType(Nr + DD) = WelraTix.Train.FunctionTypes.ftPush) AndAlso (.FunctionStatus(Nr + DD) <> Not .FunctionStatus(Nr + DD)) Then
+                If (.FunctionType(Nr + DD) = WelraTix.Train.FunctionTypes.OnOff) AndAlso (.FunctionStatus(Nr + DD) <> Not .FunctionStatus(Nr + DD)) Then
                     .FunctionStatus(Nr + DD) = Not .FunctionStatus(Nr + DD)
                     .SendLocChanges(Grupa, Nothing, Nothing)
                 End If
@@ -359,9 +359,9 @@ Public Class Plansza_cLocTouchPanel
             End If
 
             If Nr + DD > 12 Then
-                Grupa = WelraTix.Train.SendChanges_Flags.sfFun13_20
+                Grupa = WelraTix.Train.SendChanges_Flags.Func13to20
                 If Nr + DD > 20 Then
-                    Grupa = WelraTix.Train.SendChanges_Flags.sfFun21_28
+                    Grupa = WelraTix.Train.SendChanges_Flags.Func21to28
                 End If
             End If
 
@@ -377,7 +377,7 @@ Public Class Plansza_cLocTouchPanel
             With Me.OurTrain
                 .Update(True, False, Nothing, Nothing)
 
-                If (.FunctionType(Nr + DD) = WelraTix.Train.FunctionTypes.ftSwitch) Then
+                If (.FunctionType(Nr + DD) = WelraTix.Train.FunctionTypes.Momentalna) Then
                     ' Only a real change is sent. Key auto-repeat raises KeyDown again while Space
                     ' is held, and this check keeps those repeats from resending the group.
                     If (.FunctionStatus(Nr + DD) <> Wlacz) Then
@@ -424,178 +424,178 @@ Public Class Plansza_cLocTouchPanel
     ''' ftSwitch these calls do nothing.
     ''' </summary>
     Private Sub Button_F1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F1.MouseDown
-        Button_OnMouse(1, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnMouse(1, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F1.MouseUp
-        Button_OnMouse(1, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnMouse(1, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F1.KeyDown
-        Button_OnKey(1, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnKey(1, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F1.KeyUp
-        Button_OnKey(1, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnKey(1, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     ''' <summary>
     ''' F0 handlers pass slot 0, so the hold always targets F0 whichever bank is active.
     ''' </summary>
     Private Sub Button_F0_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F0.MouseDown
-        Button_OnMouse(0, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnMouse(0, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F0_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F0.MouseUp
-        Button_OnMouse(0, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnMouse(0, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F0_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F0.KeyDown
-        Button_OnKey(0, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnKey(0, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F0_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F0.KeyUp
-        Button_OnKey(0, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnKey(0, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     Private Sub Button_F2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F2.MouseDown
-        Button_OnMouse(2, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnMouse(2, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F2.MouseUp
-        Button_OnMouse(2, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnMouse(2, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F2.KeyDown
-        Button_OnKey(2, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnKey(2, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F2_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F2.KeyUp
-        Button_OnKey(2, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnKey(2, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     Private Sub Button_F3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F3.MouseDown
-        Button_OnMouse(3, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnMouse(3, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F3_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F3.MouseUp
-        Button_OnMouse(3, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnMouse(3, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F3.KeyDown
-        Button_OnKey(3, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnKey(3, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F3_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F3.KeyUp
-        Button_OnKey(3, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnKey(3, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     Private Sub Button_F4_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F4.MouseDown
-        Button_OnMouse(4, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnMouse(4, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F4_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F4.MouseUp
-        Button_OnMouse(4, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnMouse(4, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F4.KeyDown
-        Button_OnKey(4, WelraTix.Train.SendChanges_Flags.sfFun01_04, True, e)
+        Button_OnKey(4, WelraTix.Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F4_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F4.KeyUp
-        Button_OnKey(4, WelraTix.Train.SendChanges_Flags.sfFun01_04, False, e)
+        Button_OnKey(4, WelraTix.Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
 
     Private Sub Button_F5_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F5.MouseDown
-        Button_OnMouse(5, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnMouse(5, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F5.MouseUp
-        Button_OnMouse(5, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnMouse(5, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F5.KeyDown
-        Button_OnKey(5, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnKey(5, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F5_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F5.KeyUp
-        Button_OnKey(5, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnKey(5, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     Private Sub Button_F6_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F6.MouseDown
-        Button_OnMouse(6, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnMouse(6, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F6_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F6.MouseUp
-        Button_OnMouse(6, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnMouse(6, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F6.KeyDown
-        Button_OnKey(6, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnKey(6, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F6_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F6.KeyUp
-        Button_OnKey(6, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnKey(6, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
 
     Private Sub Button_F7_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F7.MouseDown
-        Button_OnMouse(7, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnMouse(7, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F7_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F7.MouseUp
-        Button_OnMouse(7, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnMouse(7, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F7.KeyDown
-        Button_OnKey(7, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnKey(7, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F7_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F7.KeyUp
-        Button_OnKey(7, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnKey(7, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     Private Sub Button_F8_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F8.MouseDown
-        Button_OnMouse(8, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnMouse(8, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F8_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F8.MouseUp
-        Button_OnMouse(8, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnMouse(8, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F8.KeyDown
-        Button_OnKey(8, WelraTix.Train.SendChanges_Flags.sfFun05_08, True, e)
+        Button_OnKey(8, WelraTix.Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F8_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F8.KeyUp
-        Button_OnKey(8, WelraTix.Train.SendChanges_Flags.sfFun05_08, False, e)
+        Button_OnKey(8, WelraTix.Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     Private Sub Button_F9_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F9.MouseDown
-        Button_OnMouse(9, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnMouse(9, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F9_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F9.MouseUp
-        Button_OnMouse(9, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnMouse(9, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F9.KeyDown
-        Button_OnKey(9, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnKey(9, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F9_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F9.KeyUp
-        Button_OnKey(9, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnKey(9, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
 
     Private Sub Button_F10_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F10.MouseDown
-        Button_OnMouse(10, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnMouse(10, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F10_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F10.MouseUp
-        Button_OnMouse(10, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnMouse(10, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F10.KeyDown
-        Button_OnKey(10, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnKey(10, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F10_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F10.KeyUp
-        Button_OnKey(10, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnKey(10, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     Private Sub Button_F11_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F11.MouseDown
-        Button_OnMouse(11, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnMouse(11, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F11_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F11.MouseUp
-        Button_OnMouse(11, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnMouse(11, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F11_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F11.KeyDown
-        Button_OnKey(11, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnKey(11, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F11_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F11.KeyUp
-        Button_OnKey(11, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnKey(11, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     Private Sub Button_F12_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F12.MouseDown
-        Button_OnMouse(12, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnMouse(12, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F12_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_F12.MouseUp
-        Button_OnMouse(12, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnMouse(12, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F12.KeyDown
-        Button_OnKey(12, WelraTix.Train.SendChanges_Flags.sfFun09_12, True, e)
+        Button_OnKey(12, WelraTix.Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F12_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Button_F12.KeyUp
-        Button_OnKey(12, WelraTix.Train.SendChanges_Flags.sfFun09_12, False, e)
+        Button_OnKey(12, WelraTix.Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     Private Sub Button_Switch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_Switch.Click

@@ -43,7 +43,7 @@ Public Class Plansza_cLokOld
         ' With a picture only the top title line goes. Without one, the picture and both name
         ' labels go and the top title line stays.
         Chowaj_Init()
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Picture) = True) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Picture) = True) Then
             Chowaj(Me.Label_NazwaGorna)
         Else
             Chowaj(Me.PictureBox)
@@ -55,7 +55,7 @@ Public Class Plansza_cLokOld
         ' These display groups differ from the send groups used by the handlers: display Grupa1
         ' holds F0–F8 and Stop, which are sent as FunctionGroup1 (F0–F4) and FunctionGroup2
         ' (F5–F8).
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Grupa1) = False) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Functions) = False) Then
             Chowaj_Init()
             Chowaj(Me.Button_F0)
             Chowaj(Me.Button_F1)
@@ -70,7 +70,7 @@ Public Class Plansza_cLokOld
             Chowaj_Fin()
         End If
 
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Grupa2) = False) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Functions2) = False) Then
             Chowaj_Init()
             Chowaj(Me.Button_F9)
             Chowaj(Me.Button_F10)
@@ -83,7 +83,7 @@ Public Class Plansza_cLokOld
             Chowaj_Fin()
         End If
 
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Grupa3) = False) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Functions3) = False) Then
             Chowaj_Init()
             Chowaj(Me.Button_F17)
             Chowaj(Me.Button_F18)
@@ -96,7 +96,7 @@ Public Class Plansza_cLokOld
             Chowaj_Fin()
         End If
 
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Grupa4) = False) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Functions4) = False) Then
             Chowaj_Init()
             Chowaj(Me.Button_F25)
             Chowaj(Me.Button_F26)
@@ -105,7 +105,7 @@ Public Class Plansza_cLokOld
             Chowaj_Fin()
         End If
 
-        If (Me.OurTrain.ShowUI(Train.ShowUIType.Throttle) = False) Then
+        If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_TrackBar) = False) Then
             Chowaj_Init()
             Chowaj(Me.Button_WTyl)
             Chowaj(Me.Button_WPrzod)
@@ -213,7 +213,7 @@ Public Class Plansza_cLokOld
         If (Me.Height > Me.m_HOrg) Then
             Chowaj_Wykonaj()
             Me.m_HOrg = Me.Height
-            If (Me.OurTrain.ShowUI(Train.ShowUIType.Picture) = True) Then
+            If (Me.OurTrain.ShowUI(Train.ShowUIType.ShowUI_Picture) = True) Then
                 ' The shortened height keeps the picture plus 4 pixels, e.g. 64 for a 60-pixel
                 ' picture; without a picture it keeps the top title line plus 6.
                 Me.m_HSmall = Me.PictureBox.Height + 4
@@ -291,35 +291,35 @@ Public Class Plansza_cLokOld
 
             ' A function of type None is disabled, and KolorFunkcji gives it the plain control
             ' colour.
-            Me.Button_F0.Enabled = (.FunctionType(0) <> Train.FunctionTypes.None)
-            Me.Button_F1.Enabled = (.FunctionType(1) <> Train.FunctionTypes.None)
-            Me.Button_F2.Enabled = (.FunctionType(2) <> Train.FunctionTypes.None)
-            Me.Button_F3.Enabled = (.FunctionType(3) <> Train.FunctionTypes.None)
-            Me.Button_F4.Enabled = (.FunctionType(4) <> Train.FunctionTypes.None)
-            Me.Button_F5.Enabled = (.FunctionType(5) <> Train.FunctionTypes.None)
-            Me.Button_F6.Enabled = (.FunctionType(6) <> Train.FunctionTypes.None)
-            Me.Button_F7.Enabled = (.FunctionType(7) <> Train.FunctionTypes.None)
-            Me.Button_F8.Enabled = (.FunctionType(8) <> Train.FunctionTypes.None)
-            Me.Button_F9.Enabled = (.FunctionType(9) <> Train.FunctionTypes.None)
-            Me.Button_F10.Enabled = (.FunctionType(10) <> Train.FunctionTypes.None)
-            Me.Button_F11.Enabled = (.FunctionType(11) <> Train.FunctionTypes.None)
-            Me.Button_F12.Enabled = (.FunctionType(12) <> Train.FunctionTypes.None)
-            Me.Button_F13.Enabled = (.FunctionType(13) <> Train.FunctionTypes.None)
-            Me.Button_F14.Enabled = (.FunctionType(14) <> Train.FunctionTypes.None)
-            Me.Button_F15.Enabled = (.FunctionType(15) <> Train.FunctionTypes.None)
-            Me.Button_F16.Enabled = (.FunctionType(16) <> Train.FunctionTypes.None)
-            Me.Button_F17.Enabled = (.FunctionType(17) <> Train.FunctionTypes.None)
-            Me.Button_F18.Enabled = (.FunctionType(18) <> Train.FunctionTypes.None)
-            Me.Button_F19.Enabled = (.FunctionType(19) <> Train.FunctionTypes.None)
-            Me.Button_F20.Enabled = (.FunctionType(20) <> Train.FunctionTypes.None)
-            Me.Button_F21.Enabled = (.FunctionType(21) <> Train.FunctionTypes.None)
-            Me.Button_F22.Enabled = (.FunctionType(22) <> Train.FunctionTypes.None)
-            Me.Button_F23.Enabled = (.FunctionType(23) <> Train.FunctionTypes.None)
-            Me.Button_F24.Enabled = (.FunctionType(24) <> Train.FunctionTypes.None)
-            Me.Button_F25.Enabled = (.FunctionType(25) <> Train.FunctionTypes.None)
-            Me.Button_F26.Enabled = (.FunctionType(26) <> Train.FunctionTypes.None)
-            Me.Button_F27.Enabled = (.FunctionType(27) <> Train.FunctionTypes.None)
-            Me.Button_F28.Enabled = (.FunctionType(28) <> Train.FunctionTypes.None)
+            Me.Button_F0.Enabled = (.FunctionType(0) <> Train.FunctionTypes.Brak)
+            Me.Button_F1.Enabled = (.FunctionType(1) <> Train.FunctionTypes.Brak)
+            Me.Button_F2.Enabled = (.FunctionType(2) <> Train.FunctionTypes.Brak)
+            Me.Button_F3.Enabled = (.FunctionType(3) <> Train.FunctionTypes.Brak)
+            Me.Button_F4.Enabled = (.FunctionType(4) <> Train.FunctionTypes.Brak)
+            Me.Button_F5.Enabled = (.FunctionType(5) <> Train.FunctionTypes.Brak)
+            Me.Button_F6.Enabled = (.FunctionType(6) <> Train.FunctionTypes.Brak)
+            Me.Button_F7.Enabled = (.FunctionType(7) <> Train.FunctionTypes.Brak)
+            Me.Button_F8.Enabled = (.FunctionType(8) <> Train.FunctionTypes.Brak)
+            Me.Button_F9.Enabled = (.FunctionType(9) <> Train.FunctionTypes.Brak)
+            Me.Button_F10.Enabled = (.FunctionType(10) <> Train.FunctionTypes.Brak)
+            Me.Button_F11.Enabled = (.FunctionType(11) <> Train.FunctionTypes.Brak)
+            Me.Button_F12.Enabled = (.FunctionType(12) <> Train.FunctionTypes.Brak)
+            Me.Button_F13.Enabled = (.FunctionType(13) <> Train.FunctionTypes.Brak)
+            Me.Button_F14.Enabled = (.FunctionType(14) <> Train.FunctionTypes.Brak)
+            Me.Button_F15.Enabled = (.FunctionType(15) <> Train.FunctionTypes.Brak)
+            Me.Button_F16.Enabled = (.FunctionType(16) <> Train.FunctionTypes.Brak)
+            Me.Button_F17.Enabled = (.FunctionType(17) <> Train.FunctionTypes.Brak)
+            Me.Button_F18.Enabled = (.FunctionType(18) <> Train.FunctionTypes.Brak)
+            Me.Button_F19.Enabled = (.FunctionType(19) <> Train.FunctionTypes.Brak)
+            Me.Button_F20.Enabled = (.FunctionType(20) <> Train.FunctionTypes.Brak)
+            Me.Button_F21.Enabled = (.FunctionType(21) <> Train.FunctionTypes.Brak)
+            Me.Button_F22.Enabled = (.FunctionType(22) <> Train.FunctionTypes.Brak)
+            Me.Button_F23.Enabled = (.FunctionType(23) <> Train.FunctionTypes.Brak)
+            Me.Button_F24.Enabled = (.FunctionType(24) <> Train.FunctionTypes.Brak)
+            Me.Button_F25.Enabled = (.FunctionType(25) <> Train.FunctionTypes.Brak)
+            Me.Button_F26.Enabled = (.FunctionType(26) <> Train.FunctionTypes.Brak)
+            Me.Button_F27.Enabled = (.FunctionType(27) <> Train.FunctionTypes.Brak)
+            Me.Button_F28.Enabled = (.FunctionType(28) <> Train.FunctionTypes.Brak)
 
             ' Nie da sie ukryc button Zero (by miec dobre buttony) przyjmujemy ze bedzie tylko ikona (tecza)
             '   ale zerowanie gdy jest true throttle juz bedzie widoczne -- no i mamy 1 ikone wiecej <grrr>
@@ -424,7 +424,7 @@ Public Class Plansza_cLokOld
 
             ' Passing Normal makes the Stop button red while the emergency stop is on and yellow
             ' while it is off.
-            KolorFunkcji(Me.Button_Stop, .EmergencyStop, Train.FunctionTypes.Normal)
+            KolorFunkcji(Me.Button_Stop, .EmergencyStop, Train.FunctionTypes.OnOff)
 
             Me.ToolTip1.SetToolTip(Me.Button_F0, .FunctionName(0))
             Me.ToolTip1.SetToolTip(Me.Button_F1, .FunctionName(1))
@@ -641,7 +641,7 @@ Public Class Plansza_cLokOld
     ''' </summary>
     Shared Sub KolorFunkcji(ByVal btn As Button, ByVal stan As Boolean, ByVal rodzaj As Train.FunctionTypes)
         Dim newColor As Color
-        If (rodzaj = Train.FunctionTypes.None) Then
+        If (rodzaj = Train.FunctionTypes.Brak) Then
             newColor = SystemColors.Control
         Else
             If (stan = True) Then
@@ -663,91 +663,91 @@ Public Class Plansza_cLokOld
     ''' keyboard handlers use the same mapping, and so must any new button.
     ''' </summary>
     Private Sub Button_F0_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F0.Click
-        Me.Funkcja_Click(0, Train.SendChanges_Flags.FunctionGroup1)
+        Me.Funkcja_Click(0, Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F1.Click
-        Me.Funkcja_Click(1, Train.SendChanges_Flags.FunctionGroup1)
+        Me.Funkcja_Click(1, Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F2.Click
-        Me.Funkcja_Click(2, Train.SendChanges_Flags.FunctionGroup1)
+        Me.Funkcja_Click(2, Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F3.Click
-        Me.Funkcja_Click(3, Train.SendChanges_Flags.FunctionGroup1)
+        Me.Funkcja_Click(3, Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F4.Click
-        Me.Funkcja_Click(4, Train.SendChanges_Flags.FunctionGroup1)
+        Me.Funkcja_Click(4, Train.SendChanges_Flags.Func0to4)
     End Sub
     Private Sub Button_F5_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F5.Click
-        Me.Funkcja_Click(5, Train.SendChanges_Flags.FunctionGroup2)
+        Me.Funkcja_Click(5, Train.SendChanges_Flags.Func5to8)
     End Sub
     Private Sub Button_F6_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F6.Click
-        Me.Funkcja_Click(6, Train.SendChanges_Flags.FunctionGroup2)
+        Me.Funkcja_Click(6, Train.SendChanges_Flags.Func5to8)
     End Sub
     Private Sub Button_F7_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F7.Click
-        Me.Funkcja_Click(7, Train.SendChanges_Flags.FunctionGroup2)
+        Me.Funkcja_Click(7, Train.SendChanges_Flags.Func5to8)
     End Sub
     Private Sub Button_F8_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F8.Click
-        Me.Funkcja_Click(8, Train.SendChanges_Flags.FunctionGroup2)
+        Me.Funkcja_Click(8, Train.SendChanges_Flags.Func5to8)
     End Sub
     Private Sub Button_F9_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F9.Click
-        Me.Funkcja_Click(9, Train.SendChanges_Flags.FunctionGroup3)
+        Me.Funkcja_Click(9, Train.SendChanges_Flags.Func9to12)
     End Sub
     Private Sub Button_F10_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F10.Click
-        Me.Funkcja_Click(10, Train.SendChanges_Flags.FunctionGroup3)
+        Me.Funkcja_Click(10, Train.SendChanges_Flags.Func9to12)
     End Sub
     Private Sub Button_F11_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F11.Click
-        Me.Funkcja_Click(11, Train.SendChanges_Flags.FunctionGroup3)
+        Me.Funkcja_Click(11, Train.SendChanges_Flags.Func9to12)
     End Sub
     Private Sub Button_F12_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F12.Click
-        Me.Funkcja_Click(12, Train.SendChanges_Flags.FunctionGroup3)
+        Me.Funkcja_Click(12, Train.SendChanges_Flags.Func9to12)
     End Sub
     Private Sub Button_F13_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F13.Click
-        Me.Funkcja_Click(13, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(13, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F14_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F14.Click
-        Me.Funkcja_Click(14, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(14, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F15_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F15.Click
-        Me.Funkcja_Click(15, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(15, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F16_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F16.Click
-        Me.Funkcja_Click(16, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(16, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F17_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F17.Click
-        Me.Funkcja_Click(17, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(17, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F18_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F18.Click
-        Me.Funkcja_Click(18, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(18, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F19_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F19.Click
-        Me.Funkcja_Click(19, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(19, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F20_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F20.Click
-        Me.Funkcja_Click(20, Train.SendChanges_Flags.FunctionGroup4)
+        Me.Funkcja_Click(20, Train.SendChanges_Flags.Func13to20)
     End Sub
     Private Sub Button_F21_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F21.Click
-        Me.Funkcja_Click(21, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(21, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F22_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F22.Click
-        Me.Funkcja_Click(22, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(22, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F23_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F23.Click
-        Me.Funkcja_Click(23, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(23, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F24_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F24.Click
-        Me.Funkcja_Click(24, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(24, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F25_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F25.Click
-        Me.Funkcja_Click(25, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(25, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F26_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F26.Click
-        Me.Funkcja_Click(26, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(26, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F27_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F27.Click
-        Me.Funkcja_Click(27, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(27, Train.SendChanges_Flags.Func21to28)
     End Sub
     Private Sub Button_F28_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_F28.Click
-        Me.Funkcja_Click(28, Train.SendChanges_Flags.FunctionGroup5)
+        Me.Funkcja_Click(28, Train.SendChanges_Flags.Func21to28)
     End Sub
 
     ''' <summary>
@@ -762,10 +762,10 @@ Public Class Plansza_cLokOld
             With Me.OurTrain
                 ' Update() comes first so the toggle starts from the train's current state, not
                 ' from the last one drawn.
-                .Update()
-                If (.FunctionType(Nr) = Train.FunctionTypes.Normal AndAlso .FunctionStatus(Nr) <> Not .FunctionStatus(Nr)) Then   ' function is ON/OFF?
+                .Update(True)
+                If (.FunctionType(Nr) = Train.FunctionTypes.OnOff AndAlso .FunctionStatus(Nr) <> Not .FunctionStatus(Nr)) Then   ' function is ON/OFF?
                     .FunctionStatus(Nr) = Not .FunctionStatus(Nr)
-                    .SendLocChanges(Grupa)
+                    .SendLocChanges(Grupa, Nothing, Nothing)
                 End If
             End With
         Catch ex As Exception
@@ -784,15 +784,15 @@ Public Class Plansza_cLokOld
             If (Me.OurTrain Is Nothing) Then ret = False : Return ret
             If (Me.OurTrain.SystemDCC Is Nothing) Then ret = False : Return ret
             With Me.OurTrain
-                .Update()
-                If (.FunctionType(Nr) = Train.FunctionTypes.KeepPressed) Then    ' Sprawdzamy czy to na pewno kontakt, ale to jest w sumie nie potrzebne
+                .Update(True)
+                If (.FunctionType(Nr) = Train.FunctionTypes.Momentalna) Then    ' Sprawdzamy czy to na pewno kontakt, ale to jest w sumie nie potrzebne
                     ' Key auto-repeat raises KeyDown again and again; this check keeps the repeats
                     ' from sending anything after the first.
                     If (.FunctionStatus(Nr) <> Wlacz) Then   ' only when really need to SEND
                         .FunctionStatus(Nr) = Wlacz
                         ' The callback reports an error from the asynchronous send; it is created
                         ' with Engine.SynchContx.
-                        .SendLocChanges(Grupa, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                        .SendLocChanges(Grupa, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     End If
                     ret = True
                 End If
@@ -811,9 +811,9 @@ Public Class Plansza_cLokOld
             If (Me.OurTrain Is Nothing) Then Exit Sub
             If (Me.OurTrain.SystemDCC Is Nothing) Then Exit Sub
             With Me.OurTrain
-                .Update()
+                .Update(True)
                 .EmergencyStop = Not .EmergencyStop
-                .SendLocChanges(Train.SendChanges_Flags.EmergencyStopFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                .SendLocChanges(Train.SendChanges_Flags.EmergencyStop, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
             End With
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -825,12 +825,12 @@ Public Class Plansza_cLokOld
             If (Me.OurTrain Is Nothing) Then Exit Sub
             If (Me.OurTrain.SystemDCC Is Nothing) Then Exit Sub
             With Me.OurTrain
-                .Update()
+                .Update(True)
                 ' Sends only when the direction actually changes; pressing the active direction
                 ' does nothing.
                 If (.DriveForward = True) Then
                     .DriveForward = False
-                    .SendLocChanges(Train.SendChanges_Flags.DriveForWardFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                 End If
             End With
         Catch ex As Exception
@@ -843,10 +843,10 @@ Public Class Plansza_cLokOld
             If (Me.OurTrain Is Nothing) Then Exit Sub
             If (Me.OurTrain.SystemDCC Is Nothing) Then Exit Sub
             With Me.OurTrain
-                .Update()
+                .Update(True)
                 If (.DriveForward = False) Then
                     .DriveForward = True
-                    .SendLocChanges(Train.SendChanges_Flags.DriveForWardFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                 End If
             End With
         Catch ex As Exception
@@ -874,12 +874,12 @@ Public Class Plansza_cLokOld
                     .TrueThrottle_Value = Me.TrackBar.Value
                     Me.RefreshLoc()
                 Else
-                    .Update()
+                    .Update(True)
                     ' Nothing is sent when the slider already matches the train's speed, e.g.
                     ' after RefreshLoc put it there.
                     If (.Speed <> Me.TrackBar.Value) Then       'only when really need to SEND
                         .Speed = Me.TrackBar.Value
-                        .SendLocChanges(Train.SendChanges_Flags.SpeedFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                        .SendLocChanges(Train.SendChanges_Flags.Speed, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     End If
                 End If
             End With
@@ -901,10 +901,10 @@ Public Class Plansza_cLokOld
                     .TrueThrottle_Value = .TrueThrottle_ValueMin
                     Me.RefreshLoc()
                 Else
-                    .Update()
+                    .Update(True)
                     If (.Speed <> 0) Then       'only when really need to SEND
                         .Speed = 0
-                        .SendLocChanges(Train.SendChanges_Flags.SpeedFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                        .SendLocChanges(Train.SendChanges_Flags.Speed, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     End If
                 End If
             End With
@@ -926,7 +926,7 @@ Public Class Plansza_cLokOld
             If (Me.OurTrain Is Nothing) Then Exit Sub
             If (Me.OurTrain.SystemDCC Is Nothing) Then Exit Sub
             ' go through dll class - update thriu train
-            Me.OurTrain.Update()
+            Me.OurTrain.Update(True)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -1030,11 +1030,11 @@ Public Class Plansza_cLokOld
                 If (e.Control = True) Then
                     ' Example: Ctrl+1 gives 1 + 10, F11.
                     Dim nr As Integer = CInt(e.KeyCode - Keys.D0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup3)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func9to12)
                         e.Handled = True
                     End If
                 End If
@@ -1042,11 +1042,11 @@ Public Class Plansza_cLokOld
             Case Keys.D3 To Keys.D9
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.D0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup4)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func13to20)
                         e.Handled = True
                     End If
                 End If
@@ -1054,11 +1054,11 @@ Public Class Plansza_cLokOld
             Case Keys.NumPad0 To Keys.NumPad2
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup3)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func9to12)
                         e.Handled = True
                     End If
                 Else
@@ -1066,25 +1066,25 @@ Public Class Plansza_cLokOld
                     ' toggled from the digit character in OnKeyPress_Wykonaj, and e stays
                     ' unhandled for them.
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup1, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func0to4, True)
                         e.Handled = True
                     End If
                 End If
             Case Keys.NumPad3 To Keys.NumPad4
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup4)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func13to20)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup1, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func0to4, True)
                         e.Handled = True
                     End If
                 End If
@@ -1092,17 +1092,17 @@ Public Class Plansza_cLokOld
             Case Keys.NumPad5 To Keys.NumPad8
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup4)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func13to20)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup2, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func5to8, True)
                         e.Handled = True
                     End If
                 End If
@@ -1110,17 +1110,17 @@ Public Class Plansza_cLokOld
             Case Keys.NumPad9
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, True)
                         e.Handled = True
                     Else
-                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.FunctionGroup4)
+                        Me.Funkcja_Click(nr, Train.SendChanges_Flags.Func13to20)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, True)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, True)
                         e.Handled = True
                     End If
                 End If
@@ -1128,17 +1128,17 @@ Public Class Plansza_cLokOld
             ' direction buttons, which check first.
             Case Keys.Back, Keys.Delete
                 With Me.OurTrain
-                    .Update()
+                    .Update(True)
                     .DriveForward = Not .DriveForward
-                    .SendLocChanges(Train.SendChanges_Flags.DriveForWardFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     e.Handled = True
                 End With
             ' Insert toggles the emergency stop, the same as the Stop button.
             Case Keys.Insert
                 With Me.OurTrain
-                    .Update()
+                    .Update(True)
                     .EmergencyStop = Not .EmergencyStop
-                    .SendLocChanges(Train.SendChanges_Flags.EmergencyStopFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.EmergencyStop, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     e.Handled = True
                 End With
         End Select
@@ -1155,7 +1155,7 @@ Public Class Plansza_cLokOld
             If (.TrueThrottle_IsOn = True) Then
                 NewValue -= 4
             Else
-                If (.SpeedStepsType = Train.SpeedStepsTypes.Code128) Then
+                If (.SpeedStepsType = Train.SpeedStepsTypes.SpeedSteps128) Then
                     NewValue -= 16
                 Else
                     NewValue -= 8
@@ -1181,7 +1181,7 @@ Public Class Plansza_cLokOld
             If (.TrueThrottle_IsOn = True) Then
                 NewValue += 4
             Else
-                If (.SpeedStepsType = Train.SpeedStepsTypes.Code128) Then
+                If (.SpeedStepsType = Train.SpeedStepsTypes.SpeedSteps128) Then
                     NewValue += 16
                 Else
                     NewValue += 8
@@ -1210,72 +1210,72 @@ Public Class Plansza_cLokOld
             Case Keys.D0 To Keys.D2
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.D0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, False)
                         e.Handled = True
                     End If
                 End If
             Case Keys.D3 To Keys.D9
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.D0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, False)
                         e.Handled = True
                     End If
                 End If
             Case Keys.NumPad0 To Keys.NumPad2
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, False)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup1, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func0to4, False)
                         e.Handled = True
                     End If
                 End If
             Case Keys.NumPad3 To Keys.NumPad4
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, False)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup1, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func0to4, False)
                         e.Handled = True
                     End If
                 End If
             Case Keys.NumPad5 To Keys.NumPad8
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, False)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup2, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func5to8, False)
                         e.Handled = True
                     End If
                 End If
             Case Keys.NumPad9
                 If (e.Control = True) Then
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0) + 10
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup4, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func13to20, False)
                         e.Handled = True
                     End If
                 Else
                     Dim nr As Integer = CInt(e.KeyCode - Keys.NumPad0)
-                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.KeepPressed) Then
-                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.FunctionGroup3, False)
+                    If (Me.OurTrain.FunctionType(nr) = Train.FunctionTypes.Momentalna) Then
+                        Me.Funkcja_WlaczWylacz(nr, Train.SendChanges_Flags.Func9to12, False)
                         e.Handled = True
                     End If
                 End If
@@ -1296,31 +1296,31 @@ Public Class Plansza_cLokOld
 
             Case "0"c To "4"c
                 ' The Asc difference is the function number: '3' minus '0' is 3.
-                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.FunctionGroup1)
+                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.Func0to4)
                 e.Handled = True
 
             Case "5"c To "8"c
-                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.FunctionGroup2)
+                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.Func5to8)
                 e.Handled = True
 
             Case "9"c
-                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.FunctionGroup3)
+                Me.Funkcja_Click(Asc(e.KeyChar) - Asc("0"), Train.SendChanges_Flags.Func9to12)
                 e.Handled = True
 
             Case "*"c    ' zmiana kierunku
                 With Me.OurTrain
-                    .Update()
+                    .Update(True)
                     .DriveForward = Not .DriveForward
-                    .SendLocChanges(Train.SendChanges_Flags.DriveForWardFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.Direction, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     e.Handled = True
                 End With
 
             Case "/"c
 
                 With Me.OurTrain
-                    .Update()
+                    .Update(True)
                     .EmergencyStop = Not .EmergencyStop
-                    .SendLocChanges(Train.SendChanges_Flags.EmergencyStopFlag, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx))
+                    .SendLocChanges(Train.SendChanges_Flags.EmergencyStop, New EndOfJobCallback(AddressOf Me.CheckCallback, Me.OurTrain.Engine.SynchContx), Nothing)
                     e.Handled = True
                 End With
 
@@ -1364,409 +1364,409 @@ Public Class Plansza_cLokOld
     Private Sub Button_F0_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F0.MouseDown
         ' Each function button wires MouseDown/MouseUp and Space KeyDown/KeyUp to press and
         ' release, with the same number and group as its Click handler.
-        Me.Button_OnMouse(0, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnMouse(0, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F0_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F0.MouseUp
-        Me.Button_OnMouse(0, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnMouse(0, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F0_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F0.KeyDown
-        Me.Button_OnKey(0, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnKey(0, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F0_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F0.KeyUp
-        Me.Button_OnKey(0, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnKey(0, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F1.MouseDown
-        Me.Button_OnMouse(1, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnMouse(1, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F1.MouseUp
-        Me.Button_OnMouse(1, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnMouse(1, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F1_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F1.KeyDown
-        Me.Button_OnKey(1, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnKey(1, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F1.KeyUp
-        Me.Button_OnKey(1, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnKey(1, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F2_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F2.MouseDown
-        Me.Button_OnMouse(2, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnMouse(2, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F2_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F2.MouseUp
-        Me.Button_OnMouse(2, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnMouse(2, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F2_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F2.KeyDown
-        Me.Button_OnKey(2, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnKey(2, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F2_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F2.KeyUp
-        Me.Button_OnKey(2, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnKey(2, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F3_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F3.MouseDown
-        Me.Button_OnMouse(3, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnMouse(3, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F3_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F3.MouseUp
-        Me.Button_OnMouse(3, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnMouse(3, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F3_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F3.KeyDown
-        Me.Button_OnKey(3, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnKey(3, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F3_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F3.KeyUp
-        Me.Button_OnKey(3, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnKey(3, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F4_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F4.MouseDown
-        Me.Button_OnMouse(4, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnMouse(4, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F4_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F4.MouseUp
-        Me.Button_OnMouse(4, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnMouse(4, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
     Private Sub Button_F4_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F4.KeyDown
-        Me.Button_OnKey(4, Train.SendChanges_Flags.FunctionGroup1, True, e)
+        Me.Button_OnKey(4, Train.SendChanges_Flags.Func0to4, True, e)
     End Sub
     Private Sub Button_F4_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F4.KeyUp
-        Me.Button_OnKey(4, Train.SendChanges_Flags.FunctionGroup1, False, e)
+        Me.Button_OnKey(4, Train.SendChanges_Flags.Func0to4, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F5_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F5.MouseDown
-        Me.Button_OnMouse(5, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnMouse(5, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F5_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F5.MouseUp
-        Me.Button_OnMouse(5, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnMouse(5, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F5_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F5.KeyDown
-        Me.Button_OnKey(5, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnKey(5, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F5_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F5.KeyUp
-        Me.Button_OnKey(5, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnKey(5, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F6_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F6.MouseDown
-        Me.Button_OnMouse(6, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnMouse(6, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F6_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F6.MouseUp
-        Me.Button_OnMouse(6, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnMouse(6, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F6_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F6.KeyDown
-        Me.Button_OnKey(6, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnKey(6, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F6_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F6.KeyUp
-        Me.Button_OnKey(6, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnKey(6, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F7_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F7.MouseDown
-        Me.Button_OnMouse(7, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnMouse(7, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F7_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F7.MouseUp
-        Me.Button_OnMouse(7, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnMouse(7, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F7_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F7.KeyDown
-        Me.Button_OnKey(7, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnKey(7, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F7_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F7.KeyUp
-        Me.Button_OnKey(7, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnKey(7, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F8_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F8.MouseDown
-        Me.Button_OnMouse(8, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnMouse(8, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F8_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F8.MouseUp
-        Me.Button_OnMouse(8, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnMouse(8, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
     Private Sub Button_F8_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F8.KeyDown
-        Me.Button_OnKey(8, Train.SendChanges_Flags.FunctionGroup2, True, e)
+        Me.Button_OnKey(8, Train.SendChanges_Flags.Func5to8, True, e)
     End Sub
     Private Sub Button_F8_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F8.KeyUp
-        Me.Button_OnKey(8, Train.SendChanges_Flags.FunctionGroup2, False, e)
+        Me.Button_OnKey(8, Train.SendChanges_Flags.Func5to8, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F9_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F9.MouseDown
-        Me.Button_OnMouse(9, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnMouse(9, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F9_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F9.MouseUp
-        Me.Button_OnMouse(9, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnMouse(9, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F9_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F9.KeyDown
-        Me.Button_OnKey(9, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnKey(9, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F9_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F9.KeyUp
-        Me.Button_OnKey(9, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnKey(9, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F10_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F10.MouseDown
-        Me.Button_OnMouse(10, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnMouse(10, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F10_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F10.MouseUp
-        Me.Button_OnMouse(10, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnMouse(10, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F10_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F10.KeyDown
-        Me.Button_OnKey(10, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnKey(10, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F10_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F10.KeyUp
-        Me.Button_OnKey(10, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnKey(10, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F11_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F11.MouseDown
-        Me.Button_OnMouse(11, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnMouse(11, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F11_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F11.MouseUp
-        Me.Button_OnMouse(11, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnMouse(11, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F11_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F11.KeyDown
-        Me.Button_OnKey(11, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnKey(11, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F11_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F11.KeyUp
-        Me.Button_OnKey(11, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnKey(11, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F12_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F12.MouseDown
-        Me.Button_OnMouse(12, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnMouse(12, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F12_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F12.MouseUp
-        Me.Button_OnMouse(12, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnMouse(12, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
     Private Sub Button_F12_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F12.KeyDown
-        Me.Button_OnKey(12, Train.SendChanges_Flags.FunctionGroup3, True, e)
+        Me.Button_OnKey(12, Train.SendChanges_Flags.Func9to12, True, e)
     End Sub
     Private Sub Button_F12_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F12.KeyUp
-        Me.Button_OnKey(12, Train.SendChanges_Flags.FunctionGroup3, False, e)
+        Me.Button_OnKey(12, Train.SendChanges_Flags.Func9to12, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F13_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F13.MouseDown
-        Me.Button_OnMouse(13, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(13, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F13_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F13.MouseUp
-        Me.Button_OnMouse(13, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(13, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F13_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F13.KeyDown
-        Me.Button_OnKey(13, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(13, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F13_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F13.KeyUp
-        Me.Button_OnKey(13, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(13, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F14_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F14.MouseDown
-        Me.Button_OnMouse(14, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(14, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F14_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F14.MouseUp
-        Me.Button_OnMouse(14, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(14, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F14_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F14.KeyDown
-        Me.Button_OnKey(14, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(14, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F14_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F14.KeyUp
-        Me.Button_OnKey(14, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(14, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F15_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F15.MouseDown
-        Me.Button_OnMouse(15, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(15, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F15_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F15.MouseUp
-        Me.Button_OnMouse(15, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(15, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F15_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F15.KeyDown
-        Me.Button_OnKey(15, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(15, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F15_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F15.KeyUp
-        Me.Button_OnKey(15, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(15, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F16_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F16.MouseDown
-        Me.Button_OnMouse(16, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(16, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F16_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F16.MouseUp
-        Me.Button_OnMouse(16, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(16, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F16_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F16.KeyDown
-        Me.Button_OnKey(16, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(16, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F16_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F16.KeyUp
-        Me.Button_OnKey(16, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(16, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F17_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F17.MouseDown
-        Me.Button_OnMouse(17, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(17, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F17_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F17.MouseUp
-        Me.Button_OnMouse(17, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(17, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F17_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F17.KeyDown
-        Me.Button_OnKey(17, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(17, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F17_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F17.KeyUp
-        Me.Button_OnKey(17, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(17, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F18_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F18.MouseDown
-        Me.Button_OnMouse(18, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(18, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F18_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F18.MouseUp
-        Me.Button_OnMouse(18, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(18, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F18_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F18.KeyDown
-        Me.Button_OnKey(18, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(18, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F18_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F18.KeyUp
-        Me.Button_OnKey(18, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(18, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F19_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F19.MouseDown
-        Me.Button_OnMouse(19, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(19, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F19_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F19.MouseUp
-        Me.Button_OnMouse(19, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(19, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F19_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F19.KeyDown
-        Me.Button_OnKey(19, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(19, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F19_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F19.KeyUp
-        Me.Button_OnKey(19, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(19, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F20_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F20.MouseDown
-        Me.Button_OnMouse(20, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnMouse(20, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F20_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F20.MouseUp
-        Me.Button_OnMouse(20, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnMouse(20, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
     Private Sub Button_F20_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F20.KeyDown
-        Me.Button_OnKey(20, Train.SendChanges_Flags.FunctionGroup4, True, e)
+        Me.Button_OnKey(20, Train.SendChanges_Flags.Func13to20, True, e)
     End Sub
     Private Sub Button_F20_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F20.KeyUp
-        Me.Button_OnKey(20, Train.SendChanges_Flags.FunctionGroup4, False, e)
+        Me.Button_OnKey(20, Train.SendChanges_Flags.Func13to20, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F21_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F21.MouseDown
-        Me.Button_OnMouse(21, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(21, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F21_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F21.MouseUp
-        Me.Button_OnMouse(21, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(21, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F21_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F21.KeyDown
-        Me.Button_OnKey(21, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(21, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F21_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F21.KeyUp
-        Me.Button_OnKey(21, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(21, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F22_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F22.MouseDown
-        Me.Button_OnMouse(22, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(22, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F22_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F22.MouseUp
-        Me.Button_OnMouse(22, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(22, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F22_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F22.KeyDown
-        Me.Button_OnKey(22, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(22, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F22_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F22.KeyUp
-        Me.Button_OnKey(22, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(22, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F23_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F23.MouseDown
-        Me.Button_OnMouse(23, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(23, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F23_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F23.MouseUp
-        Me.Button_OnMouse(23, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(23, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F23_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F23.KeyDown
-        Me.Button_OnKey(23, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(23, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F23_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F23.KeyUp
-        Me.Button_OnKey(23, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(23, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F24_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F24.MouseDown
-        Me.Button_OnMouse(24, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(24, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F24_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F24.MouseUp
-        Me.Button_OnMouse(24, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(24, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F24_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F24.KeyDown
-        Me.Button_OnKey(24, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(24, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F24_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F24.KeyUp
-        Me.Button_OnKey(24, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(24, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F25_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F25.MouseDown
-        Me.Button_OnMouse(25, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(25, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F25_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F25.MouseUp
-        Me.Button_OnMouse(25, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(25, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F25_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F25.KeyDown
-        Me.Button_OnKey(25, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(25, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F25_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F25.KeyUp
-        Me.Button_OnKey(25, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(25, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F26_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F26.MouseDown
-        Me.Button_OnMouse(26, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(26, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F26_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F26.MouseUp
-        Me.Button_OnMouse(26, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(26, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F26_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F26.KeyDown
-        Me.Button_OnKey(26, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(26, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F26_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F26.KeyUp
-        Me.Button_OnKey(26, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(26, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F27_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F27.MouseDown
-        Me.Button_OnMouse(27, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(27, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F27_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F27.MouseUp
-        Me.Button_OnMouse(27, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(27, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F27_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F27.KeyDown
-        Me.Button_OnKey(27, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(27, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F27_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F27.KeyUp
-        Me.Button_OnKey(27, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(27, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
 
     'SZKODA CZASU... NO ALE ZAPLACILEM WIEC......
     Private Sub Button_F28_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F28.MouseDown
-        Me.Button_OnMouse(28, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnMouse(28, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F28_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Button_F28.MouseUp
-        Me.Button_OnMouse(28, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnMouse(28, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
     Private Sub Button_F28_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F28.KeyDown
-        Me.Button_OnKey(28, Train.SendChanges_Flags.FunctionGroup5, True, e)
+        Me.Button_OnKey(28, Train.SendChanges_Flags.Func21to28, True, e)
     End Sub
     Private Sub Button_F28_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Button_F28.KeyUp
-        Me.Button_OnKey(28, Train.SendChanges_Flags.FunctionGroup5, False, e)
+        Me.Button_OnKey(28, Train.SendChanges_Flags.Func21to28, False, e)
     End Sub
 
 #End Region

@@ -26,12 +26,12 @@ Public Class Plansza_fBlok
             ' Setting Value throws ArgumentOutOfRangeException if the stored number is outside the
             ' control's range (0 to 10000 for distances, 0 to 1000000 for delays). There is no Try
             ' in OnLoad to catch it.
-            TextBox_Odleglosc0.Value = CDec(b.DistanceToStop(Block.BlockEnds.LeftTop))
-            TextBox_Odleglosc1.Value = CDec(b.DistanceToStop(Block.BlockEnds.RightBottom))
-            OdlegloscTmp0_NumericUpDown.Value = CDec(b.DistanceToStopTmp(Block.BlockEnds.LeftTop))
-            OdlegloscTmp1_NumericUpDown.Value = CDec(b.DistanceToStopTmp(Block.BlockEnds.RightBottom))
-            TextBox_OdlegloscZwalniania0.Value = CDec(b.DistanceBeforeBreaking(Block.BlockEnds.LeftTop))
-            TextBox_OdlegloscZwalniania1.Value = CDec(b.DistanceBeforeBreaking(Block.BlockEnds.RightBottom))
+            TextBox_Odleglosc0.Value = CDec(b.DistanceToStop(Block.BlockEnds.RightTopEnd))
+            TextBox_Odleglosc1.Value = CDec(b.DistanceToStop(Block.BlockEnds.LeftBottomEnd))
+            OdlegloscTmp0_NumericUpDown.Value = CDec(b.DistanceToStopTmp(Block.BlockEnds.RightTopEnd))
+            OdlegloscTmp1_NumericUpDown.Value = CDec(b.DistanceToStopTmp(Block.BlockEnds.LeftBottomEnd))
+            TextBox_OdlegloscZwalniania0.Value = CDec(b.DistanceBeforeBreaking(Block.BlockEnds.RightTopEnd))
+            TextBox_OdlegloscZwalniania1.Value = CDec(b.DistanceBeforeBreaking(Block.BlockEnds.LeftBottomEnd))
             ' The speed boxes are filled through Text, so their TextChanged handlers run and store
             ' the same value back.
             TextBox_Predkosc_Start.Text = CStr(b.SpeedAfterStart)
@@ -49,8 +49,8 @@ Public Class Plansza_fBlok
             ComboBox_Predkosc_Przejazd2.SelectedIndex = CInt(b.SpeedOnPassingBy_ToLeftBottomEnd_LimitType)
             TextBox_Predkosc_Stop2.Text = CStr(b.SpeedBeforeStop_ToLeftBottomEnd)
 
-            CheckBox_NieZatrzymuj0.Checked = b.DontStopOnEnd(Block.BlockEnds.LeftTop)
-            CheckBox_NieZatrzymuj1.Checked = b.DontStopOnEnd(Block.BlockEnds.RightBottom)
+            CheckBox_NieZatrzymuj0.Checked = b.DontStopOnEnd(Block.BlockEnds.RightTopEnd)
+            CheckBox_NieZatrzymuj1.Checked = b.DontStopOnEnd(Block.BlockEnds.LeftBottomEnd)
             TrainDelayMin_TextBox.Value = CDec(b.TrainStartDelay_Min)
             TrainDelayMax_TextBox.Value = CDec(b.TrainStartDelay_Max)
             SignalRedDelay_Min_NumericUpDown.Value = CDec(b.SignalRedDelay_Min)
@@ -122,7 +122,7 @@ Public Class Plansza_fBlok
             Dim ri As Block.RodzajeDCC_Item = DirectCast(ComboBox_Rodzaj.SelectedItem, Block.RodzajeDCC_Item)
             If ri.Rodzaj <> PlanszaBlok.DCCType Then
                 'sprawdzenie czy jakiekolwiek wiązania istnieją
-                For Each w As WiezSystemAPulpit In PlanszaBlok.WieziDoElementowSystemow
+                For Each w As WiezSystemAPulpit In PlanszaBlok.BindList
                     ' Any binding on sub-item 1 blocks the change, whatever its BindType.
                     If w.CellSubItemNo_1Base = 1 Then
                         MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
@@ -197,7 +197,7 @@ Public Class Plansza_fBlok
             ' Each leaves it on the last element, or Nothing for an empty list.
             Dim w As WiezSystemAPulpit = Nothing
             Dim czy_jest As Boolean = False
-            For Each w In PlanszaBlok.WieziDoElementowSystemow
+            For Each w In PlanszaBlok.BindList
                 If w.CellSubItemNo_1Base = fzy.NrPodelementu And w.BindType = fzy.BindType Then
                     czy_jest = True
                     Exit For
@@ -252,7 +252,7 @@ Public Class Plansza_fBlok
             Dim zyc As BindNameWithType = CType(ListBox_Wiezi.SelectedItem, BindNameWithType)
             Dim w As WiezSystemAPulpit = Nothing
             Dim czy_jest As Boolean = False
-            For Each w In PlanszaBlok.WieziDoElementowSystemow
+            For Each w In PlanszaBlok.BindList
                 If w.CellSubItemNo_1Base = 1 And w.BindType = zyc.BindType Then
                     czy_jest = True
                     Exit For
@@ -295,11 +295,11 @@ Public Class Plansza_fBlok
             ' again, and the numeric text then writes the same value back.
             If PlanszaBlok IsNot Nothing AndAlso TextBox_Odleglosc0.Text.Length > 0 Then
                 If IsNumeric(TextBox_Odleglosc0.Text) = False Then
-                    TextBox_Odleglosc0.Text = CStr(PlanszaBlok.DistanceToStop(Block.BlockEnds.LeftTop))
+                    TextBox_Odleglosc0.Text = CStr(PlanszaBlok.DistanceToStop(Block.BlockEnds.RightTopEnd))
                 Else
                     ' CSng parses under the current culture. For example "12.5" is stored as 12.5
                     ' where the decimal separator is a dot.
-                    PlanszaBlok.DistanceToStop(Block.BlockEnds.LeftTop) = CSng(TextBox_Odleglosc0.Text)
+                    PlanszaBlok.DistanceToStop(Block.BlockEnds.RightTopEnd) = CSng(TextBox_Odleglosc0.Text)
                 End If
             End If
         Catch ex As Exception
@@ -311,9 +311,9 @@ Public Class Plansza_fBlok
         Try
             If PlanszaBlok IsNot Nothing AndAlso TextBox_Odleglosc1.Text.Length > 0 Then
                 If IsNumeric(TextBox_Odleglosc1.Text) = False Then
-                    TextBox_Odleglosc1.Text = CStr(PlanszaBlok.DistanceToStop(Block.BlockEnds.RightBottom))
+                    TextBox_Odleglosc1.Text = CStr(PlanszaBlok.DistanceToStop(Block.BlockEnds.LeftBottomEnd))
                 Else
-                    PlanszaBlok.DistanceToStop(Block.BlockEnds.RightBottom) = CSng(TextBox_Odleglosc1.Text)
+                    PlanszaBlok.DistanceToStop(Block.BlockEnds.LeftBottomEnd) = CSng(TextBox_Odleglosc1.Text)
                 End If
             End If
         Catch ex As Exception
@@ -326,7 +326,7 @@ Public Class Plansza_fBlok
             If PlanszaBlok IsNot Nothing Then
                 ' This handler reads Value rather than parsing Text, and converts the Decimal to
                 ' Single.
-                PlanszaBlok.DistanceToStopTmp(Block.BlockEnds.LeftTop) = Convert.ToSingle(OdlegloscTmp0_NumericUpDown.Value)
+                PlanszaBlok.DistanceToStopTmp(Block.BlockEnds.RightTopEnd) = Convert.ToSingle(OdlegloscTmp0_NumericUpDown.Value)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -336,7 +336,7 @@ Public Class Plansza_fBlok
     Private Sub OdlegloscTmp1_NumericUpDown_TextChanged(sender As Object, e As EventArgs) Handles OdlegloscTmp1_NumericUpDown.TextChanged
         Try
             If PlanszaBlok IsNot Nothing Then
-                PlanszaBlok.DistanceToStopTmp(Block.BlockEnds.RightBottom) = Convert.ToSingle(OdlegloscTmp1_NumericUpDown.Value)
+                PlanszaBlok.DistanceToStopTmp(Block.BlockEnds.LeftBottomEnd) = Convert.ToSingle(OdlegloscTmp1_NumericUpDown.Value)
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -347,9 +347,9 @@ Public Class Plansza_fBlok
         Try
             If PlanszaBlok IsNot Nothing AndAlso TextBox_OdlegloscZwalniania0.Text.Length > 0 Then
                 If IsNumeric(TextBox_OdlegloscZwalniania0.Text) = False Then
-                    TextBox_OdlegloscZwalniania0.Text = CStr(PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.LeftTop))
+                    TextBox_OdlegloscZwalniania0.Text = CStr(PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.RightTopEnd))
                 Else
-                    PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.LeftTop) = CSng(TextBox_OdlegloscZwalniania0.Text)
+                    PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.RightTopEnd) = CSng(TextBox_OdlegloscZwalniania0.Text)
                 End If
             End If
         Catch ex As Exception
@@ -361,9 +361,9 @@ Public Class Plansza_fBlok
         Try
             If PlanszaBlok IsNot Nothing AndAlso TextBox_OdlegloscZwalniania1.Text.Length > 0 Then
                 If IsNumeric(TextBox_OdlegloscZwalniania1.Text) = False Then
-                    TextBox_OdlegloscZwalniania1.Text = CStr(PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.RightBottom))
+                    TextBox_OdlegloscZwalniania1.Text = CStr(PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.LeftBottomEnd))
                 Else
-                    PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.RightBottom) = CSng(TextBox_OdlegloscZwalniania1.Text)
+                    PlanszaBlok.DistanceBeforeBreaking(Block.BlockEnds.LeftBottomEnd) = CSng(TextBox_OdlegloscZwalniania1.Text)
                 End If
             End If
         Catch ex As Exception
@@ -504,7 +504,7 @@ Public Class Plansza_fBlok
     Private Sub CheckBox_NieZatrzymuj0_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_NieZatrzymuj0.CheckedChanged
         Try
             If PlanszaBlok IsNot Nothing Then
-                PlanszaBlok.DontStopOnEnd(Block.BlockEnds.LeftTop) = CheckBox_NieZatrzymuj0.Checked
+                PlanszaBlok.DontStopOnEnd(Block.BlockEnds.RightTopEnd) = CheckBox_NieZatrzymuj0.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -514,7 +514,7 @@ Public Class Plansza_fBlok
     Private Sub CheckBox_NieZatrzymuj1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_NieZatrzymuj1.CheckedChanged
         Try
             If PlanszaBlok IsNot Nothing Then
-                PlanszaBlok.DontStopOnEnd(Block.BlockEnds.RightBottom) = CheckBox_NieZatrzymuj1.Checked
+                PlanszaBlok.DontStopOnEnd(Block.BlockEnds.LeftBottomEnd) = CheckBox_NieZatrzymuj1.Checked
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

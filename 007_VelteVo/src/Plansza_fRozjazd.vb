@@ -57,18 +57,18 @@ Public Class Plansza_fRozjazd
       ' Text is set rather than Value, so the TextChanged handlers run. The weight boxes accept -1
       ' as their lowest value.
       Me.TextBox_z1_WagaProsto.Text = CStr(OurRozjazd.SearchWeight(0, Switch.Statuses.Straight))
-      Me.TextBox_z1_WagaWBok.Text = CStr(OurRozjazd.SearchWeight(0, Switch.Statuses.Diverging))
+      Me.TextBox_z1_WagaWBok.Text = CStr(OurRozjazd.SearchWeight(0, Switch.Statuses.NotStraight))
       Me.TextBox_z2_WagaProsto.Text = CStr(OurRozjazd.SearchWeight(1, Switch.Statuses.Straight))
-      Me.TextBox_z2_WagaWBok.Text = CStr(OurRozjazd.SearchWeight(1, Switch.Statuses.Diverging))
+      Me.TextBox_z2_WagaWBok.Text = CStr(OurRozjazd.SearchWeight(1, Switch.Statuses.NotStraight))
 
       ' Value must lie within each control's range: 0..1000 for MaxSpeed1 and MaxSpeed2, and
       ' -1..100 for MaxSpeed4, whose Maximum is left at the default.
       Me.MaxSpeed1_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.Straight)
       Me.MaxSpeed1_NumericUpDown.Value = OurRozjazd.MaxSpeed(0, Switch.Statuses.Straight)
-      Me.MaxSpeed2_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.Diverging)
-      Me.MaxSpeed2_NumericUpDown.Value = OurRozjazd.MaxSpeed(0, Switch.Statuses.Diverging)
-      Me.MaxSpeed4_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.Diverging)
-      Me.MaxSpeed4_NumericUpDown.Value = OurRozjazd.MaxSpeed(1, Switch.Statuses.Diverging)
+      Me.MaxSpeed2_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.NotStraight)
+      Me.MaxSpeed2_NumericUpDown.Value = OurRozjazd.MaxSpeed(0, Switch.Statuses.NotStraight)
+      Me.MaxSpeed4_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.NotStraight)
+      Me.MaxSpeed4_NumericUpDown.Value = OurRozjazd.MaxSpeed(1, Switch.Statuses.NotStraight)
 
       zz = OurRozjazd.RodzajeDCC_ListaFiltrowana(0)
       Me.mInLoad = True
@@ -155,7 +155,7 @@ Public Class Plansza_fRozjazd
 
       zz = CType(ComboBox_z1_Rodzaj.SelectedItem, Switch.RodzajeDCC_Item)
       If zz.Rodzaj <> Me.OurRozjazd.RodzajDCC(0) Then
-        For Each Soc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+        For Each Soc As WiezSystemAPulpit In Me.OurRozjazd.BindList
           If Soc.CellSubItemNo_1Base = 1 Then
             System.Windows.Forms.MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
             For Each z In CType(ComboBox_z1_Rodzaj.DataSource, IEnumerable)
@@ -186,7 +186,7 @@ Public Class Plansza_fRozjazd
 
       zz = CType(ComboBox_z2_Rodzaj.SelectedItem, Switch.RodzajeDCC_Item)
       If zz.Rodzaj <> Me.OurRozjazd.RodzajDCC(1) Then
-        For Each Soc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+        For Each Soc As WiezSystemAPulpit In Me.OurRozjazd.BindList
           If Soc.CellSubItemNo_1Base = 2 Then
             System.Windows.Forms.MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
             For Each z In CType(ComboBox_z2_Rodzaj.DataSource, IEnumerable)
@@ -297,7 +297,7 @@ Public Class Plansza_fRozjazd
       ' isbind is True.
       Dim w As WiezSystemAPulpit = Nothing
       Dim isbind As Boolean = False
-      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.BindList
         w = cc
         If cc.CellSubItemNo_1Base = p.NrPodelementu And cc.BindType = p.BindType Then
           isbind = True
@@ -345,7 +345,7 @@ Public Class Plansza_fRozjazd
       Dim sz As Switch.RodzajeWiezi_Item = CType(ListBox_z1_Wiezi.SelectedItem, Switch.RodzajeWiezi_Item)
       Dim w As WiezSystemAPulpit = Nothing
       Dim isbind As Boolean = False
-      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.BindList
         w = cc
         If cc.CellSubItemNo_1Base = 1 And cc.BindType = sz.mRodzajWiezi Then
           isbind = True
@@ -398,7 +398,7 @@ Public Class Plansza_fRozjazd
 
       Dim w As WiezSystemAPulpit = Nothing
       Dim isbind As Boolean = False
-      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.BindList
         w = cc
         If cc.CellSubItemNo_1Base = p.NrPodelementu And cc.BindType = p.BindType Then
           isbind = True
@@ -438,7 +438,7 @@ Public Class Plansza_fRozjazd
       Dim sz As Switch.RodzajeWiezi_Item = CType(ListBox_z2_Wiezi.SelectedItem, Switch.RodzajeWiezi_Item)
       Dim w As WiezSystemAPulpit = Nothing
       Dim isbind As Boolean = False
-      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.WieziDoElementowSystemow
+      For Each cc As WiezSystemAPulpit In Me.OurRozjazd.BindList
         w = cc
         If cc.CellSubItemNo_1Base = 2 And cc.BindType = sz.mRodzajWiezi Then
           isbind = True
@@ -600,9 +600,9 @@ Public Class Plansza_fRozjazd
     Try
       If Me.TextBox_z1_WagaWBok.Text.Length > 0 AndAlso Me.TextBox_z1_WagaWBok.Text <> "-" Then
         If Not IsNumeric(Me.TextBox_z1_WagaWBok.Text) Then
-          Me.TextBox_z1_WagaWBok.Text = CStr(Me.OurRozjazd.SearchWeight(0, Switch.Statuses.Diverging))
+          Me.TextBox_z1_WagaWBok.Text = CStr(Me.OurRozjazd.SearchWeight(0, Switch.Statuses.NotStraight))
         Else
-          Me.OurRozjazd.SearchWeight(0, Switch.Statuses.Diverging) = CInt(CLng(Me.TextBox_z1_WagaWBok.Text))
+          Me.OurRozjazd.SearchWeight(0, Switch.Statuses.NotStraight) = CInt(CLng(Me.TextBox_z1_WagaWBok.Text))
         End If
       End If
     Catch ex As Exception
@@ -629,9 +629,9 @@ Public Class Plansza_fRozjazd
     Try
       If Me.TextBox_z2_WagaWBok.Text.Length > 0 AndAlso Me.TextBox_z2_WagaWBok.Text <> "-" Then
         If Not IsNumeric(Me.TextBox_z2_WagaWBok.Text) Then
-          Me.TextBox_z2_WagaWBok.Text = CStr(Me.OurRozjazd.SearchWeight(1, Switch.Statuses.Diverging))
+          Me.TextBox_z2_WagaWBok.Text = CStr(Me.OurRozjazd.SearchWeight(1, Switch.Statuses.NotStraight))
         Else
-          Me.OurRozjazd.SearchWeight(1, Switch.Statuses.Diverging) = CInt(CLng(Me.TextBox_z2_WagaWBok.Text))
+          Me.OurRozjazd.SearchWeight(1, Switch.Statuses.NotStraight) = CInt(CLng(Me.TextBox_z2_WagaWBok.Text))
         End If
       End If
     Catch ex As Exception
@@ -660,7 +660,7 @@ Public Class Plansza_fRozjazd
 
   Private Sub MaxSpeed2_CheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed2_CheckBox.CheckedChanged
     Try
-      Me.OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.Diverging) = Me.MaxSpeed2_CheckBox.Checked
+      Me.OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.NotStraight) = Me.MaxSpeed2_CheckBox.Checked
     Catch ex As Exception
       Windows.Forms.MessageBox.Show(Me, ex.Message)
     End Try
@@ -668,7 +668,7 @@ Public Class Plansza_fRozjazd
 
   Private Sub MaxSpeed2_NumericUpDown_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed2_NumericUpDown.ValueChanged
     Try
-      Me.OurRozjazd.MaxSpeed(0, Switch.Statuses.Diverging) = CInt(Me.MaxSpeed2_NumericUpDown.Value)
+      Me.OurRozjazd.MaxSpeed(0, Switch.Statuses.NotStraight) = CInt(Me.MaxSpeed2_NumericUpDown.Value)
     Catch ex As Exception
       Windows.Forms.MessageBox.Show(Me, ex.Message)
     End Try
@@ -676,7 +676,7 @@ Public Class Plansza_fRozjazd
 
   Private Sub MaxSpeed4_CheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed4_CheckBox.CheckedChanged
     Try
-      Me.OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.Diverging) = Me.MaxSpeed4_CheckBox.Checked
+      Me.OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.NotStraight) = Me.MaxSpeed4_CheckBox.Checked
     Catch ex As Exception
       Windows.Forms.MessageBox.Show(Me, ex.Message)
     End Try
@@ -684,7 +684,7 @@ Public Class Plansza_fRozjazd
 
   Private Sub MaxSpeed4_NumericUpDown_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed4_NumericUpDown.ValueChanged
     Try
-      Me.OurRozjazd.MaxSpeed(1, Switch.Statuses.Diverging) = CInt(Me.MaxSpeed4_NumericUpDown.Value)
+      Me.OurRozjazd.MaxSpeed(1, Switch.Statuses.NotStraight) = CInt(Me.MaxSpeed4_NumericUpDown.Value)
     Catch ex As Exception
       Windows.Forms.MessageBox.Show(Me, ex.Message)
     End Try

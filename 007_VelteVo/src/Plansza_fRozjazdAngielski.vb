@@ -56,17 +56,17 @@ Public Class Plansza_fRozjazdAngielski
                 ' = (0, Straight). The weight boxes accept -1 to 100 and the speed boxes 0 to
                 ' 1000. A stored value outside that range makes the Value assignment throw.
                 Waga_26_NumericUpDown.Value = .SearchWeight(1, Switch.Statuses.Straight)
-                Waga_27_NumericUpDown.Value = .SearchWeight(1, Switch.Statuses.OtherThanStraight)
+                Waga_27_NumericUpDown.Value = .SearchWeight(1, Switch.Statuses.NotStraight)
 
-                Waga_36_NumericUpDown.Value = .SearchWeight(0, Switch.Statuses.OtherThanStraight)
+                Waga_36_NumericUpDown.Value = .SearchWeight(0, Switch.Statuses.NotStraight)
                 Waga_37_NumericUpDown.Value = .SearchWeight(0, Switch.Statuses.Straight)
 
                 MaxSpeed_26_CheckBox.Checked = .MaxSpeed_IsPresent(1, Switch.Statuses.Straight)
                 MaxSpeed_26_NumericUpDown.Value = .MaxSpeed(1, Switch.Statuses.Straight)
-                MaxSpeed_27_CheckBox.Checked = .MaxSpeed_IsPresent(1, Switch.Statuses.OtherThanStraight)
-                MaxSpeed_27_NumericUpDown.Value = .MaxSpeed(1, Switch.Statuses.OtherThanStraight)
-                MaxSpeed_36_CheckBox.Checked = .MaxSpeed_IsPresent(0, Switch.Statuses.OtherThanStraight)
-                MaxSpeed_36_NumericUpDown.Value = .MaxSpeed(0, Switch.Statuses.OtherThanStraight)
+                MaxSpeed_27_CheckBox.Checked = .MaxSpeed_IsPresent(1, Switch.Statuses.NotStraight)
+                MaxSpeed_27_NumericUpDown.Value = .MaxSpeed(1, Switch.Statuses.NotStraight)
+                MaxSpeed_36_CheckBox.Checked = .MaxSpeed_IsPresent(0, Switch.Statuses.NotStraight)
+                MaxSpeed_36_NumericUpDown.Value = .MaxSpeed(0, Switch.Statuses.NotStraight)
                 MaxSpeed_37_CheckBox.Checked = .MaxSpeed_IsPresent(0, Switch.Statuses.Straight)
                 MaxSpeed_37_NumericUpDown.Value = .MaxSpeed(0, Switch.Statuses.Straight)
 
@@ -119,7 +119,7 @@ Public Class Plansza_fRozjazdAngielski
     ''' </summary>
     Private Sub OurSetDefaultCheckBoxes()
         With OurRozjazd
-            If .Type = Switch.Types.AngDoubleSlip Then
+            If .Type = Switch.Types.CrossSwitch_1Motor Then
                 If Not .NoStraightIsDefault(0) Then
                     ' Straight
                     Default_37_RadioButton.Checked = True
@@ -162,24 +162,24 @@ Public Class Plansza_fRozjazdAngielski
             ' Setting Checked raises the matching handler when the value differs. That handler
             ' writes the same type back and calls this method again; the second pass changes
             ' nothing, so it stops.
-            OneMotor_CheckBox.Checked = .Type = Switch.Types.AngDoubleSlip
-            RadioButton_DoubleSlip.Checked = .Type2 = Switch.Types2.AngDoubleSlip
-            RadioButton_SingleSlipLeft.Checked = .Type2 = Switch.Types2.AngSingleSlipLeft
-            RadioButton_SingleSlipRight.Checked = .Type2 = Switch.Types2.AngSingleSlipRight
+            OneMotor_CheckBox.Checked = .Type = Switch.Types.CrossSwitch_1Motor
+            RadioButton_DoubleSlip.Checked = .Type2 = Switch.Types2.Normal
+            RadioButton_SingleSlipLeft.Checked = .Type2 = Switch.Types2.SingleSlip_Left
+            RadioButton_SingleSlipRight.Checked = .Type2 = Switch.Types2.SingleSlip_Right
             ' The motor 2 tab is disabled while one motor drives the whole crossing.
-            If .Type = Switch.Types.AngDoubleSlip Then
+            If .Type = Switch.Types.CrossSwitch_1Motor Then
                 TabPage2.Enabled = False
             Else
                 TabPage2.Enabled = True
             End If
 
-            Dim mZaznacz36 As Boolean = .Type2_IsSlip_RogCB OrElse .Type2 = Switch.Types2.AngDoubleSlip
+            Dim mZaznacz36 As Boolean = .Type2_IsSlip_RogCB OrElse .Type2 = Switch.Types2.Normal
             Default_36_RadioButton.Visible = mZaznacz36
             Waga_36_NumericUpDown.Visible = mZaznacz36
             MaxSpeed_36_CheckBox.Visible = mZaznacz36
             MaxSpeed_36_NumericUpDown.Visible = mZaznacz36
 
-            Dim mZaznacz27 As Boolean = .Type2_IsSlip_RogAD OrElse .Type2 = Switch.Types2.AngDoubleSlip
+            Dim mZaznacz27 As Boolean = .Type2_IsSlip_RogAD OrElse .Type2 = Switch.Types2.Normal
             Default_27_RadioButton.Visible = mZaznacz27
             Waga_27_NumericUpDown.Visible = mZaznacz27
             MaxSpeed_27_CheckBox.Visible = mZaznacz27
@@ -258,9 +258,9 @@ Public Class Plansza_fRozjazdAngielski
             With OurRozjazd
 
                 If OneMotor_CheckBox.Checked Then
-                    .Type = Switch.Types.AngDoubleSlip
+                    .Type = Switch.Types.CrossSwitch_1Motor
                 Else
-                    .Type = Switch.Types.AngSingleSlip
+                    .Type = Switch.Types.CrossSwitch_2Motors
                 End If
                 OurSetAfterTypeChange()
                 OurSetDefaultCheckBoxes()
@@ -278,7 +278,7 @@ Public Class Plansza_fRozjazdAngielski
             ' writes Type2. This refreshes visibility but not the default check boxes.
             If Not RadioButton_DoubleSlip.Checked Then Exit Sub
             With OurRozjazd
-                .Type2 = Switch.Types2.AngDoubleSlip
+                .Type2 = Switch.Types2.Normal
                 .Redraw(Nothing)
             End With
             OurSetAfterTypeChange()
@@ -290,7 +290,7 @@ Public Class Plansza_fRozjazdAngielski
         Try
             If Not RadioButton_SingleSlipLeft.Checked Then Exit Sub
             With OurRozjazd
-                .Type2 = Switch.Types2.AngSingleSlipLeft
+                .Type2 = Switch.Types2.SingleSlip_Left
                 .Redraw(Nothing)
             End With
             OurSetAfterTypeChange()
@@ -302,7 +302,7 @@ Public Class Plansza_fRozjazdAngielski
         Try
             If Not RadioButton_SingleSlipRight.Checked Then Exit Sub
             With OurRozjazd
-                .Type2 = Switch.Types2.AngSingleSlipRight
+                .Type2 = Switch.Types2.SingleSlip_Right
                 .Redraw(Nothing)
             End With
             OurSetAfterTypeChange()
@@ -323,7 +323,7 @@ Public Class Plansza_fRozjazdAngielski
 
             With OurRozjazd
                 If Me.Default_26_RadioButton.Checked Then
-                    If .Type = Switch.Types.AngDoubleSlip Then
+                    If .Type = Switch.Types.CrossSwitch_1Motor Then
                         .NoStraightIsDefault(0) = False
                     Else
                         .NoStraightIsDefault(0) = True
@@ -344,7 +344,7 @@ Public Class Plansza_fRozjazdAngielski
         Try
             With OurRozjazd
                 If Me.Default_27_RadioButton.Checked Then
-                    If .Type = Switch.Types.AngDoubleSlip Then
+                    If .Type = Switch.Types.CrossSwitch_1Motor Then
                         .NoStraightIsDefault(0) = True
                     Else
                         .NoStraightIsDefault(0) = True
@@ -362,7 +362,7 @@ Public Class Plansza_fRozjazdAngielski
 
             With OurRozjazd
                 If Me.Default_36_RadioButton.Checked Then
-                    If .Type = Switch.Types.AngDoubleSlip Then
+                    If .Type = Switch.Types.CrossSwitch_1Motor Then
                         .NoStraightIsDefault(0) = True
                     Else
                         .NoStraightIsDefault(0) = False
@@ -379,7 +379,7 @@ Public Class Plansza_fRozjazdAngielski
         Try
             With OurRozjazd
                 If Me.Default_37_RadioButton.Checked Then
-                    If .Type = Switch.Types.AngDoubleSlip Then
+                    If .Type = Switch.Types.CrossSwitch_1Motor Then
                         .NoStraightIsDefault(0) = False
                     Else
                         .NoStraightIsDefault(0) = False
@@ -406,14 +406,14 @@ Public Class Plansza_fRozjazdAngielski
     End Sub
     Private Sub Waga_27_NumericUpDown_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Waga_27_NumericUpDown.Validated
         Try
-            OurRozjazd.SearchWeight(1, Switch.Statuses.OtherThanStraight) = Me.Waga_27_NumericUpDown.Value
+            OurRozjazd.SearchWeight(1, Switch.Statuses.NotStraight) = Me.Waga_27_NumericUpDown.Value
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
     Private Sub Waga_36_NumericUpDown_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Waga_36_NumericUpDown.Validated
         Try
-            OurRozjazd.SearchWeight(0, Switch.Statuses.OtherThanStraight) = Me.Waga_36_NumericUpDown.Value
+            OurRozjazd.SearchWeight(0, Switch.Statuses.NotStraight) = Me.Waga_36_NumericUpDown.Value
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -439,14 +439,14 @@ Public Class Plansza_fRozjazdAngielski
     End Sub
     Private Sub MaxSpeed_27_CheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed_27_CheckBox.CheckedChanged
         Try
-            OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.OtherThanStraight) = Me.MaxSpeed_27_CheckBox.Checked
+            OurRozjazd.MaxSpeed_IsPresent(1, Switch.Statuses.NotStraight) = Me.MaxSpeed_27_CheckBox.Checked
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
     Private Sub MaxSpeed_36_CheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxSpeed_36_CheckBox.CheckedChanged
         Try
-            OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.OtherThanStraight) = Me.MaxSpeed_36_CheckBox.Checked
+            OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.NotStraight) = Me.MaxSpeed_36_CheckBox.Checked
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -471,14 +471,14 @@ Public Class Plansza_fRozjazdAngielski
     End Sub
     Private Sub MaxSpeed_27_NumericUpDown_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxSpeed_27_NumericUpDown.Validated
         Try
-            OurRozjazd.MaxSpeed(1, Switch.Statuses.OtherThanStraight) = Me.MaxSpeed_27_NumericUpDown.Value
+            OurRozjazd.MaxSpeed(1, Switch.Statuses.NotStraight) = Me.MaxSpeed_27_NumericUpDown.Value
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
     Private Sub MaxSpeed_36_NumericUpDown_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxSpeed_36_NumericUpDown.Validated
         Try
-            OurRozjazd.MaxSpeed(0, Switch.Statuses.OtherThanStraight) = Me.MaxSpeed_36_NumericUpDown.Value
+            OurRozjazd.MaxSpeed(0, Switch.Statuses.NotStraight) = Me.MaxSpeed_36_NumericUpDown.Value
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -501,7 +501,7 @@ Public Class Plansza_fRozjazdAngielski
             ' and does nothing.
             If mRodzaj.Rodzaj <> OurRozjazd.RodzajDCC(0) Then
                 ' Trzeba zmienić rodzaj
-                For Each mWiez As WiezSystemAPulpit In OurRozjazd.WieziDoElementowSystemow
+                For Each mWiez As WiezSystemAPulpit In OurRozjazd.BindList
                     ' Sub-item numbers are 1-based (1 = motor 1, 2 = motor 2). RodzajDCC,
                     ' ErrorTime, SwitchingTime and ViceVersa take 0-based indexes.
                     If mWiez.CellSubItemNo_1Base = 1 Then
@@ -531,7 +531,7 @@ Public Class Plansza_fRozjazdAngielski
             ' Same rule for motor 2: sub-item 2, index 1.
             If mRodzaj.Rodzaj <> OurRozjazd.RodzajDCC(1) Then
                 ' Trzeba zmienić rodzaj
-                For Each mWiez As WiezSystemAPulpit In OurRozjazd.WieziDoElementowSystemow
+                For Each mWiez As WiezSystemAPulpit In OurRozjazd.BindList
                     If mWiez.CellSubItemNo_1Base = 2 Then
                         MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
                         For Each mRodzajItem As Switch.RodzajeDCC_Item In Me.ComboBox_z2_Rodzaj.DataSource
@@ -602,7 +602,7 @@ Public Class Plansza_fRozjazdAngielski
             ' mWiez is the loop variable itself. When nothing matches it is left on the last
             ' binding visited, or Nothing for an empty list, so only mIstnieje says whether it is
             ' the match.
-            For Each mWiez In OurRozjazd.WieziDoElementowSystemow
+            For Each mWiez In OurRozjazd.BindList
                 If (mWiez.CellSubItemNo_1Base = mForm.NrPodelementu) And (mWiez.BindType = mForm.BindType) Then
                     mIstnieje = True
                     Exit For
@@ -660,7 +660,7 @@ Public Class Plansza_fRozjazdAngielski
             Dim mRodzajeWiezi As Switch.RodzajeWiezi_Item = Me.ListBox_z1_Wiezi.SelectedItem
             Dim mWiez As WiezSystemAPulpit = Nothing
             Dim mIstnieje As Boolean = False
-            For Each mWiez In OurRozjazd.WieziDoElementowSystemow
+            For Each mWiez In OurRozjazd.BindList
                 If (mWiez.CellSubItemNo_1Base = 1) And (mWiez.BindType = mRodzajeWiezi.mRodzajWiezi) Then
                     mIstnieje = True
                     Exit For
@@ -711,7 +711,7 @@ Public Class Plansza_fRozjazdAngielski
             Dim mWiez As WiezSystemAPulpit = Nothing
             Dim mIstnieje As Boolean = False
 
-            For Each mWiez In OurRozjazd.WieziDoElementowSystemow
+            For Each mWiez In OurRozjazd.BindList
                 If (mWiez.CellSubItemNo_1Base = mForm.NrPodelementu) And (mWiez.BindType = mForm.BindType) Then
                     mIstnieje = True
                     Exit For
@@ -759,7 +759,7 @@ Public Class Plansza_fRozjazdAngielski
             Dim mRodzajeWiezi As Switch.RodzajeWiezi_Item = Me.ListBox_z2_Wiezi.SelectedItem
             Dim mWiez As WiezSystemAPulpit = Nothing
             Dim mIstnieje As Boolean = False
-            For Each mWiez In OurRozjazd.WieziDoElementowSystemow
+            For Each mWiez In OurRozjazd.BindList
                 If (mWiez.CellSubItemNo_1Base = 2) And (mWiez.BindType = mRodzajeWiezi.mRodzajWiezi) Then
                     mIstnieje = True
                     Exit For

@@ -1,4 +1,4 @@
-Imports ExportIds.HelpTopicIds
+Imports VelteVo.ExportIds.HelpTopicIds
 
 Imports WelraTix
 
@@ -94,7 +94,7 @@ Public Class Plansza_fSemafor
             If nowy.Typ <> OurSemafor.Type Then
                 ' Type cannot change while bindings exist. The old item is reselected; that raises
                 ' this handler again with an equal type, which ends it.
-                If OurSemafor.WieziDoElementowSystemow.Count > 0 Then
+                If OurSemafor.BindList.Count > 0 Then
                     MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
                     For Each typ In CType(ComboBox_Typ.DataSource, IEnumerable)
                         Dim typ_item As Semaphore.Typy_Item = CType(typ, Semaphore.Typy_Item)
@@ -121,7 +121,7 @@ Public Class Plansza_fSemafor
             If mInLoad Then Exit Sub
             Dim nowy As Semaphore.RodzajeDCC_Item = CType(ComboBox_Rodzaj.SelectedItem, Semaphore.RodzajeDCC_Item)
             If nowy.Rodzaj <> OurSemafor.DccType Then
-                If OurSemafor.WieziDoElementowSystemow.Count > 0 Then
+                If OurSemafor.BindList.Count > 0 Then
                     MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
                     For Each rodzaj In CType(ComboBox_Rodzaj.DataSource, IEnumerable)
                         Dim rodzaj_item As Semaphore.RodzajeDCC_Item = CType(rodzaj, Semaphore.RodzajeDCC_Item)
@@ -201,7 +201,7 @@ Public Class Plansza_fSemafor
             Dim isWiez As Boolean = False
             ' After the loop, bind holds the last binding even when none matched; only isWiez
             ' tells whether it is the match.
-            For Each w In OurSemafor.WieziDoElementowSystemow
+            For Each w In OurSemafor.BindList
                 bind = CType(w, WiezSystemAPulpit)
                 If bind.BindType = f.BindType Then
                     isWiez = True
@@ -252,7 +252,7 @@ Public Class Plansza_fSemafor
             Dim bind As WiezSystemAPulpit = Nothing
 
             Dim isWiez As Boolean = False
-            For Each w In OurSemafor.WieziDoElementowSystemow
+            For Each w In OurSemafor.BindList
                 bind = CType(w, WiezSystemAPulpit)
                 If bind.BindType = bits_item.mRodzajWiezi Then
                     isWiez = True

@@ -28,7 +28,7 @@ Public Class Plansza_fSemafor2
 
         Dim li As New List(Of LightTypeItem)
 
-        li.Add(New LightTypeItem(My.Resources.Plansza_fSemafor2_Light_Normal, Semaphore2Light.LightTypes.Color))
+        li.Add(New LightTypeItem(My.Resources.Plansza_fSemafor2_Light_Normal, Semaphore2Light.LightTypes.NormalLight))
         li.Add(New LightTypeItem(My.Resources.Plansza_fSemafor2_Light_OneLightBar, Semaphore2Light.LightTypes.OneLightBar))
 
         ' The combo's SelectedValue is bound to LightType2 in the designer. Its items carry the
@@ -109,7 +109,7 @@ Public Class Plansza_fSemafor2
             Dim Bind As BindNameWithType = CType(ListBox_Wiezi.SelectedItem, BindNameWithType)
             Dim PolaczZ As WiezSystemAPulpit = Nothing
             Dim Found As Boolean = False
-            For Each PolaczZ In OurSemaphore2.WieziDoElementowSystemow
+            For Each PolaczZ In OurSemaphore2.BindList
                 ' A binding belongs to a bind name when its Tag is the same object and its
                 ' BindType matches. Found tells a real match apart from the last item the loop
                 ' left in PolaczZ.
@@ -170,7 +170,7 @@ Public Class Plansza_fSemafor2
 
             Dim Prev As WiezSystemAPulpit = Nothing
             Dim Found As Boolean = False
-            For Each Prev In OurSemaphore2.WieziDoElementowSystemow
+            For Each Prev In OurSemaphore2.BindList
                 If Prev.Tag Is Bind.Obj AndAlso Prev.BindType = Bind.BindType Then
                     Found = True
                     Exit For
@@ -502,9 +502,9 @@ Public Class Plansza_fSemafor2
             ' Built once and shared by every signal column.
             If m_ActionList Is Nothing Then
                 m_ActionList = New List(Of ActionItem)
-                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_Off, Semaphore2Matrix.Actions.Off))
-                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_On, Semaphore2Matrix.Actions.On))
-                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_Blinking, Semaphore2Matrix.Actions.Blinking))
+                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_Off, Semaphore2Matrix.Actions.LightOff))
+                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_On, Semaphore2Matrix.Actions.LightOn))
+                m_ActionList.Add(New ActionItem(My.Resources.Plansza_fSemafor2_Matrix_Action_Blinking, Semaphore2Matrix.Actions.LightBlinking))
 
             End If
 

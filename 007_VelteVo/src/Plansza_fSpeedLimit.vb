@@ -17,12 +17,12 @@ Public Class Plansza_fSpeedLimit
         With OurSpeedLimit
             ' Setting Checked fires CheckedChanged, which writes the loaded flag straight back to
             ' the cell.
-            SpeedLimit0_CheckBox.Checked = .IsSpeedLimit(Block.BlockEnds.t0)
-            SpeedLimit1_CheckBox.Checked = .IsSpeedLimit(Block.BlockEnds.t1)
+            SpeedLimit0_CheckBox.Checked = .IsSpeedLimit(Block.BlockEnds.RightTopEnd)
+            SpeedLimit1_CheckBox.Checked = .IsSpeedLimit(Block.BlockEnds.LeftBottomEnd)
             ' Each end's stored limit must lie in 0 to 500 or the Value setter throws; the
             ' assignment also fires ValueChanged, which writes the same number back.
-            SpeedLimit0_NumericUpDown.Value = .SpeedLimit(Block.BlockEnds.t0)
-            SpeedLimit1_NumericUpDown.Value = .SpeedLimit(Block.BlockEnds.t1)
+            SpeedLimit0_NumericUpDown.Value = .SpeedLimit(Block.BlockEnds.RightTopEnd)
+            SpeedLimit1_NumericUpDown.Value = .SpeedLimit(Block.BlockEnds.LeftBottomEnd)
         End With
     End Sub
 
@@ -40,7 +40,7 @@ Public Class Plansza_fSpeedLimit
         Try
             If (OurSpeedLimit Is Nothing) Then Exit Sub
 
-            OurSpeedLimit.IsSpeedLimit(Block.BlockEnds.t0) = SpeedLimit0_CheckBox.Checked
+            OurSpeedLimit.IsSpeedLimit(Block.BlockEnds.RightTopEnd) = SpeedLimit0_CheckBox.Checked
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -51,7 +51,7 @@ Public Class Plansza_fSpeedLimit
         Try
             If (OurSpeedLimit Is Nothing) Then Exit Sub
 
-            OurSpeedLimit.IsSpeedLimit(Block.BlockEnds.t1) = SpeedLimit1_CheckBox.Checked
+            OurSpeedLimit.IsSpeedLimit(Block.BlockEnds.LeftBottomEnd) = SpeedLimit1_CheckBox.Checked
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -63,7 +63,7 @@ Public Class Plansza_fSpeedLimit
             If (OurSpeedLimit Is Nothing) Then Exit Sub
 
             ' Increment only steps the arrows, so a typed 12 is stored as 12.
-            OurSpeedLimit.SpeedLimit(Block.BlockEnds.t0) = Convert.ToInt32(SpeedLimit0_NumericUpDown.Value)
+            OurSpeedLimit.SpeedLimit(Block.BlockEnds.RightTopEnd) = Convert.ToInt32(SpeedLimit0_NumericUpDown.Value)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -74,7 +74,7 @@ Public Class Plansza_fSpeedLimit
         Try
             If (OurSpeedLimit Is Nothing) Then Exit Sub
 
-            OurSpeedLimit.SpeedLimit(Block.BlockEnds.t1) = Convert.ToInt32(SpeedLimit1_NumericUpDown.Value)
+            OurSpeedLimit.SpeedLimit(Block.BlockEnds.LeftBottomEnd) = Convert.ToInt32(SpeedLimit1_NumericUpDown.Value)
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

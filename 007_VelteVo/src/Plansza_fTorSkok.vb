@@ -23,7 +23,7 @@ Public Class Plansza_fTorSkok
                 ' Setting these controls raises their change handlers, which write the same values
                 ' back and redraw.
                 Me.TextBox_Nazwa.Text = .Name
-                If .Type = PlanszaTorSkok.Rodzaje.PunktManewrowy Then
+                If .Type = PlanszaTorSkok.Rodzaje.Przeskok Then
                     Me.RadioButton_Przeskok.Checked = True
                 Else
                     Me.RadioButton_Tunel.Checked = True
@@ -56,7 +56,7 @@ Public Class Plansza_fTorSkok
 
     Private Sub RadioButton_Przeskok_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton_Przeskok.CheckedChanged
         Try
-            Me.PlanszaTorSkok.Type = PlanszaTorSkok.Rodzaje.PunktManewrowy
+            Me.PlanszaTorSkok.Type = PlanszaTorSkok.Rodzaje.Przeskok
             Me.PlanszaTorSkok.Redraw(Nothing)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)

@@ -74,9 +74,9 @@ Public Class Plansza_fUrzadzenie
             Ctl_WFEventList1.myEventOwnerList = Element.EventList
 
             mInLoad = True
-            ModeAll_RadioButton.Checked = (WelraTix.Device.DependentModes.DependentDevice_All = Element.DependentModeT)
-            ModeAny_RadioButton.Checked = (WelraTix.Device.DependentModes.DependentDevice_Any = Element.DependentModeT)
-            ModeNonButThis_RadioButton.Checked = (WelraTix.Device.DependentModes.DependentDevice_NotButThis = Element.DependentModeT)
+            ModeAll_RadioButton.Checked = (WelraTix.Device.DependentModes.All = Element.DependentModeT)
+            ModeAny_RadioButton.Checked = (WelraTix.Device.DependentModes.Any = Element.DependentModeT)
+            ModeNonButThis_RadioButton.Checked = (WelraTix.Device.DependentModes.NonButThisOne = Element.DependentModeT)
             ' Lists every device on every sheet of the engine except this one and those already in
             ' DependentDevices, so no device appears in both lists.
             For Each SheetX In Element.Engine.Sheets
@@ -134,7 +134,7 @@ Public Class Plansza_fUrzadzenie
                 ' A type change is refused while any control-system binding exists. The message is
                 ' shown and the combo is set back to the current type. That re-enters this handler
                 ' with an equal type, which does nothing.
-                If Element.WieziDoElementowSystemow.Count > 0 Then
+                If Element.BindList.Count > 0 Then
                     MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
                     For Each objX In ComboBox_Typ.DataSource
                         Dim itemX As Device.Typy_Item = objX
@@ -158,7 +158,7 @@ Public Class Plansza_fUrzadzenie
             If item.Rodzaj <> Element.DccType Then
                 ' Same rule as for the device type: the DCC kind cannot change while bindings
                 ' exist.
-                If Element.WieziDoElementowSystemow.Count > 0 Then
+                If Element.BindList.Count > 0 Then
                     MessageBox.Show(Me, My.Resources.Plansza_f_Bind_NotEmpty)
                     For Each objX In ComboBox_Rodzaj.DataSource
                         Dim itemX As Device.RodzajeDCC_Item = objX
@@ -244,7 +244,7 @@ Public Class Plansza_fUrzadzenie
             ' Istniejacy holds the last binding scanned even when none matches. Only
             ' IstniejacyJest says whether it has this BindType, and Istniejacy is used only when
             ' that flag is True.
-            For Each itemX As WiezSystemAPulpit In Element.WieziDoElementowSystemow
+            For Each itemX As WiezSystemAPulpit In Element.BindList
                 Istniejacy = itemX
                 If itemX.BindType = dialog.BindType Then
                     IstniejacyJest = True
@@ -288,7 +288,7 @@ Public Class Plansza_fUrzadzenie
             Dim itemRodzajWiezi As Device.RodzajeWiezi_Item = ListBox_Wiezi.SelectedItem
             Dim Istniejaca As WiezSystemAPulpit = Nothing
             Dim IstniejacaJest As Boolean = False
-            For Each itemX As WiezSystemAPulpit In Element.WieziDoElementowSystemow
+            For Each itemX As WiezSystemAPulpit In Element.BindList
                 Istniejaca = itemX
                 If itemX.BindType = itemRodzajWiezi.mRodzajWiezi Then
                     IstniejacaJest = True
@@ -476,7 +476,7 @@ Public Class Plansza_fUrzadzenie
     Private Sub ModeAll_RadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeAll_RadioButton.CheckedChanged
         If mInLoad Then Exit Sub
         Try
-            If ModeAll_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.DependentDevice_All
+            If ModeAll_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.All
         Catch ex As Exception : MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
@@ -484,7 +484,7 @@ Public Class Plansza_fUrzadzenie
     Private Sub ModeAny_RadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeAny_RadioButton.CheckedChanged
         If mInLoad Then Exit Sub
         Try
-            If ModeAny_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.DependentDevice_Any
+            If ModeAny_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.Any
         Catch ex As Exception : MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
@@ -492,7 +492,7 @@ Public Class Plansza_fUrzadzenie
     Private Sub ModeNonButThis_RadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeNonButThis_RadioButton.CheckedChanged
         If mInLoad Then Exit Sub
         Try
-            If ModeNonButThis_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.DependentDevice_NotButThis
+            If ModeNonButThis_RadioButton.Checked Then Element.DependentModeT = WelraTix.Device.DependentModes.NonButThisOne
         Catch ex As Exception : MessageBox.Show(Me, ex.Message)
         End Try
     End Sub

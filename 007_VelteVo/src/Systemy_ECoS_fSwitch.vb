@@ -4,7 +4,7 @@ Imports WelraTix
 Public Class Systemy_ECoS_fSwitch
     Inherits Systemy_fWiezi_ParametryPanel
 
-    Public element As ECoS.ECoSSwitch
+    Public element As WelraTix.ECoS.ECoSSwitch
     Public Sub New()
         ' To jest wymagane przez projektanta.
         InitializeComponent()
@@ -17,7 +17,7 @@ Public Class Systemy_ECoS_fSwitch
     ''' the change handlers, which write back to it.
     ''' </summary>
     Public Overrides Sub WczytajDane(elem As SystemElementBaza)
-        element = DirectCast(elem, ECoS.ECoSSwitch)
+        element = DirectCast(elem, WelraTix.ECoS.ECoSSwitch)
 
         TextBox_Nazwa.Text = element.Nazwa
         TextBox_SystemDCC.Text = element.System.ToString

@@ -1,7 +1,7 @@
 Imports WelraTix
 Public Class Systemy_HSI88_fFeedback
     Inherits Systemy_fWiezi_ParametryPanel
-    Public element As HSI88.HSI88Feedback
+    Public element As WelraTix.HSI88.HSI88Feedback
 
     Overrides Sub WczytajDane(ByVal elem As WelraTix.SystemElementBaza)
         ' Assigned first: each control set below raises its change handler, which writes the value

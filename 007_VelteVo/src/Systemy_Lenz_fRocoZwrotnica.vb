@@ -6,11 +6,11 @@ Imports WelraTix
 Public Class Systemy_Lenz_fRocoZwrotnica
     Inherits Systemy_fWiezi_ParametryPanel
 
-    Public element As Lenz.LenzZwrotnicaRoco
+    Public element As WelraTix.Lenz.LenzZwrotnicaRoco
     Public Overrides Sub WczytajDane(ByVal elem As SystemElementBaza)
         ' Assign element before filling the controls, because each control setter below fires its
         ' change handler, which writes back through element.
-        element = CType(elem, Lenz.LenzZwrotnicaRoco)
+        element = CType(elem, WelraTix.Lenz.LenzZwrotnicaRoco)
 
         'wczytanie nazwy
         TextBox_Nazwa.Text = element.Nazwa

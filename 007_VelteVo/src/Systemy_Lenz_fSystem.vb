@@ -156,13 +156,13 @@ Public Class Systemy_Lenz_fSystem
                     ' The model may change BaudRate when the type changes, so the shown speed is
                     ' reloaded.
                     ComboBox_Predkosc.Text = m_System.BaudRate
-                    WaitTimeAfterNoRespondCommand_NumericUpDown.Enabled = it.mRodzaj = WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LenzSerialR3
+                    WaitTimeAfterNoRespondCommand_NumericUpDown.Enabled = it.mRodzaj = WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LI101F
                     ' The wait time applies only to LenzSerialR3. For other types it is forced to
                     ' 0, and ValueChanged saves that 0.
-                    If Not it.mRodzaj = WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LenzSerialR3 Then WaitTimeAfterNoRespondCommand_NumericUpDown.Value = 0
+                    If Not it.mRodzaj = WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LI101F Then WaitTimeAfterNoRespondCommand_NumericUpDown.Value = 0
                     ' True for every type except LenzEthernet: serial port and speed are enabled,
                     ' network address and port are disabled.
-                    Dim val As Boolean = (it.mRodzaj <> WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LenzEthernet)
+                    Dim val As Boolean = (it.mRodzaj <> WelraTix.Lenz.LenzSystem.RodzajeUrzadzen.LINet)
                     ComboBox_Com.Enabled = val
                     ComboBox_Predkosc.Enabled = val
                     NetPort_TextBox.Enabled = Not val

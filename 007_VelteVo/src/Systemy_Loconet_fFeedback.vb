@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class Systemy_Loconet_fFeedback : Inherits Systemy_fWiezi_ParametryPanel
 
-    Public element As WelraTix.Loconet.Feedback
+    Public element As WelraTix.Loconet.f
     ''' <summary>
     ''' Set while WczytajDane fills the controls, so the change handlers it triggers don't write
     ''' values back and start another reload.

@@ -37,16 +37,16 @@ Public Class LenzFabryka
         ' defaults.
         Select Case Type
             Case Types.Lenz_LI101F
-                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIU_LI101F
+                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LI101F
             Case Types.Lenz_LIUSB
-                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIU_USB
+                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIUSB
             Case Types.Lenz_LINET
-                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIU_LINET
+                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LINet
             Case Types.Martinezo
-                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIU_LI101F
+                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LI101F
                 l.BaudRate = 9600
             Case Types.GenLI
-                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LIU_LI101F
+                l.RodzajUrzadzenia = LenzSystem.RodzajeUrzadzen.LI101F
                 l.BaudRate = 9600
                 l.WaitTimeAfterNoRespondCommand = 30
         End Select

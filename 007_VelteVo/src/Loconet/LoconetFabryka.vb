@@ -26,7 +26,7 @@ Public Class LoconetFabryka
             Return New Systemy_Loconet_fZwrotnica()
         ElseIf TypeOf elem Is WelraTix.Loconet.DecoderAccessory Then
             Return New Systemy_Loconet_fDekAkces()
-        ElseIf TypeOf elem Is WelraTix.Loconet.Feedback Then
+        ElseIf TypeOf elem Is WelraTix.Loconet.f Then
             Return New Systemy_Loconet_fFeedback
         Else
             Return Nothing

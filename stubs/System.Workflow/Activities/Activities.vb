@@ -38,6 +38,7 @@ Namespace System.Workflow.Activities
     End Class
 
     ''' <summary>The root of a sequential workflow.</summary>
+    <Global.System.ComponentModel.Designer(GetType(ComponentModel.Design.SequentialActivityDesigner), GetType(Global.System.ComponentModel.Design.IRootDesigner))>
     Public Class SequentialWorkflowActivity
         Inherits SequenceActivity
 
@@ -50,6 +51,8 @@ Namespace System.Workflow.Activities
     End Class
 
     ''' <summary>Runs the first enabled branch whose condition holds (a branch without one always does).</summary>
+    <Global.System.ComponentModel.Designer(GetType(IfElseDesigner), GetType(Global.System.ComponentModel.Design.IDesigner))>
+    <Global.System.ComponentModel.ToolboxItem(GetType(IfElseToolboxItem))>
     Public Class IfElseActivity
         Inherits CompositeActivity
         Implements IActivityEventListener(Of ActivityExecutionStatusChangedEventArgs)
@@ -101,6 +104,7 @@ Namespace System.Workflow.Activities
     End Class
 
     ''' <summary>Runs a fresh copy of its first enabled child, in a spawned context, while the condition holds.</summary>
+    <Global.System.ComponentModel.Designer(GetType(WhileDesigner), GetType(Global.System.ComponentModel.Design.IDesigner))>
     Public Class WhileActivity
         Inherits CompositeActivity
         Implements IActivityEventListener(Of ActivityExecutionStatusChangedEventArgs)

@@ -59,6 +59,7 @@ Namespace System.Workflow.ComponentModel
         Public MustOverride Function Evaluate(ByVal activity As Activity, ByVal provider As IServiceProvider) As Boolean
     End Class
 
+    <Designer(GetType(Design.ActivityDesigner), GetType(Global.System.ComponentModel.Design.IDesigner))>
     Public Class Activity
         Inherits DependencyObject
 
@@ -177,6 +178,7 @@ Namespace System.Workflow.ComponentModel
         End Function
     End Class
 
+    <Designer(GetType(Design.SequentialActivityDesigner), GetType(Global.System.ComponentModel.Design.IDesigner))>
     Public Class CompositeActivity
         Inherits Activity
 
