@@ -94,15 +94,18 @@ Public Class Train_List
             End If
         End If
 
-        ' Turntables holding this train are released before removal.
-        For Each turn As Turntable In Me.Engine.Turntables
-            If turn.Train Is item Then
-                turn.Train = Nothing
-            End If
-        Next
+        ' Turntables holding this train are released before removal; a train that MoveItem only
+        ' moves keeps them, and its events and groups.
+        If Not Me.IsInMoving Then
+            For Each turn As Turntable In Me.Engine.Turntables
+                If turn.Train Is item Then
+                    turn.Train = Nothing
+                End If
+            Next
+        End If
 
         Try
-            item.BeforeDelete()
+            If Not Me.IsInMoving Then item.BeforeDelete()
 
 
             ' The removed train is stored before the base call because the ItemDeleted event is

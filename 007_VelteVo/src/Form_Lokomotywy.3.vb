@@ -42,7 +42,6 @@ Partial Public Class Form_Lokomotywy
       MyBase.OnLoad(e)
 
       Me.Ctl_WFEventList1.myEngine = Engine
-      For Each c As Control In TabPage9.Controls : Console.WriteLine("EXP " & c.Name & " " & c.IsHandleCreated) : Next 'EXPERIMENT
 
       If myLocomotywa IsNot Nothing Then
         ' Matches by reference with Is, so only the very same instance is selected; if none

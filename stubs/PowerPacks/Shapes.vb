@@ -74,19 +74,33 @@ Public Class ShapeCollection
   End Sub
 End Class
 
-' The shapes are drawn on the container, which lies (transparent) over its parent's area.
+' The shapes are drawn on the parent, under its other controls; the container itself stays hidden
+' (Mono cannot show sibling windows through a transparent one).
 Public Class ShapeContainer
   Inherits Control
   Public ReadOnly Property Shapes As ShapeCollection
+  Private m_Parent As Control
   Public Sub New()
     Shapes = New ShapeCollection(Me)
-    SetStyle(ControlStyles.SupportsTransparentBackColor Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
-    BackColor = Color.Transparent
+    MyBase.Visible = False
   End Sub
-  Protected Overrides Sub OnPaint(e As PaintEventArgs)
-    MyBase.OnPaint(e)
+  Protected Overrides Sub SetVisibleCore(value As Boolean)
+    MyBase.SetVisibleCore(False)
+  End Sub
+  Public Shadows Sub Invalidate()
+    If m_Parent IsNot Nothing Then m_Parent.Invalidate()
+  End Sub
+  Protected Overrides Sub OnParentChanged(e As EventArgs)
+    MyBase.OnParentChanged(e)
+    If m_Parent IsNot Nothing Then RemoveHandler m_Parent.Paint, AddressOf Parent_Paint
+    m_Parent = Parent
+    If m_Parent IsNot Nothing Then AddHandler m_Parent.Paint, AddressOf Parent_Paint
+  End Sub
+  Private Sub Parent_Paint(sender As Object, e As PaintEventArgs)
+    e.Graphics.TranslateTransform(Left, Top)
     For Each s As Shape In Shapes
       s.Paint(e.Graphics)
     Next
+    e.Graphics.TranslateTransform(-Left, -Top)
   End Sub
 End Class

@@ -95,4 +95,18 @@ Public Class DccEngineFileTests
                     [Is].EqualTo({"BR 52/52/80", "ET 22/22/0"}))
     End Sub
 
+    <Test>
+    Public Sub Trains_MoveUp_KeepsTheTrainsGroups()
+        Dim e = NewEngine()
+        AddTrain(e, "BR 52")
+        Dim t = AddTrain(e, "ET 22")
+        Dim g As New TrainGroup("Towarowe")
+        e.TrainGroups.Add(g)
+        t.TrainGroups.Add(g)
+
+        Assert.That(e.Trains.MoveUp(t), [Is].True)
+        Assert.That(e.Trains.IndexOf(t), [Is].EqualTo(0))
+        Assert.That(t.TrainGroups.Count, [Is].EqualTo(1))
+    End Sub
+
 End Class
