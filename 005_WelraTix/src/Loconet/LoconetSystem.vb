@@ -421,10 +421,11 @@ Public Class LoconetSystem
                                     zmiany = zmiany Or Train.SendChanges_Flags.Func0to4
                                 End If
                             Next
+                            ' Index 0 to 3 holds functions 5 to 8, as in SendLocChanges.
                             functs = pls.Functions5to8
                             For a7 As Integer = 5 To 8
-                                If Loc.FunctionStatus(a7) <> (functs(a7) = OnOffState.ON) Then
-                                    Loc.FunctionStatus(a7) = functs(a7) = OnOffState.ON
+                                If Loc.FunctionStatus(a7) <> (functs(a7 - 5) = OnOffState.ON) Then
+                                    Loc.FunctionStatus(a7) = functs(a7 - 5) = OnOffState.ON
                                     zmiany = zmiany Or Train.SendChanges_Flags.Func5to8
                                 End If
                             Next
@@ -500,8 +501,8 @@ Public Class LoconetSystem
                 Engine.Log_Exception(ex, Nazwa)
             End Try
             'Jak trzeba to przekaż sygnał zakończenia
-            If TypeOf p.Tag Is EndOfJobCallback Then
-                Dim callback As EndOfJobCallback = p.Tag
+            If tag IsNot Nothing AndAlso tag.callback IsNot Nothing Then
+                Dim callback As EndOfJobCallback = tag.callback
                 If wyjatek Is Nothing Then
                     callback.CallCallback(przekaz_tag)
                 Else
