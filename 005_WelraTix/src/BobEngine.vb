@@ -381,7 +381,10 @@ Public Class BobEngine
             Dim GuidStr As String = ""
             ' On NT-family systems with a Windows identity, the machine SID is used. Otherwise
             ' the Windows ProductId from the registry is used.
-            If Environment.OSVersion.Platform > PlatformID.Win32Windows AndAlso TypeOf My.User.CurrentPrincipal.Identity Is System.Security.Principal.WindowsIdentity Then
+            If File.Exists("/etc/machine-id") Then
+                ' Linux (Mono) has no machine SID to look up (no advapi32): its machine id is used.
+                GuidStr = File.ReadAllText("/etc/machine-id").Trim()
+            ElseIf Environment.OSVersion.Platform > PlatformID.Win32Windows AndAlso TypeOf My.User.CurrentPrincipal.Identity Is System.Security.Principal.WindowsIdentity Then
 
                 ' Get computer name
                 Dim lpSystemName As String
@@ -464,12 +467,12 @@ Public Class BobEngine
 
     Private Function Pliki_Baza() As String
         Dim foldername As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-        foldername = foldername & "\Velvator Software"
+        foldername = Path.Combine(foldername, "Velvator Software")
         If (Not System.IO.Directory.Exists(foldername)) Then
             System.IO.Directory.CreateDirectory(foldername)
         End If
 
-        foldername = foldername & "\VelteVo"
+        foldername = Path.Combine(foldername, "VelteVo")
         If (Not System.IO.Directory.Exists(foldername)) Then
             System.IO.Directory.CreateDirectory(foldername)
         End If
@@ -478,13 +481,13 @@ Public Class BobEngine
     End Function
 
     Private Function Pliki_Zgloszenie() As String
-        Return Pliki_Baza() & "\VelteVo.gbbmsg"
+        Return Path.Combine(Pliki_Baza(), "VelteVo.gbbmsg")
     End Function
 
     Private Function Plik_Licencja() As String
         ' The major version is part of the file name, e.g. "_1.lic". A new Wersja looks for a
         ' different licence file.
-        Return Pliki_Baza() & "\VelteVo_" & Wersja & ".lic"
+        Return Path.Combine(Pliki_Baza(), "VelteVo_" & Wersja & ".lic")
     End Function
 
 
@@ -493,8 +496,8 @@ Public Class BobEngine
         filename = System.Reflection.Assembly.GetExecutingAssembly.Location
         ' The block list is read from the folder of the running assembly, not from the data
         ' folder.
-        filename = filename.Substring(0, filename.LastIndexOf("\"))
-        filename = filename & "\VelteVoPakiet.blk"
+        filename = Path.GetDirectoryName(filename)
+        filename = Path.Combine(filename, "VelteVoPakiet.blk")
 
         Return filename
     End Function

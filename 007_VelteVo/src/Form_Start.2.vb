@@ -182,6 +182,10 @@ Partial Public Class Form_Start
     Private Sub StworzZakladki(Optional ByVal aktualny As WelraTix.Sheet = Nothing)
 
         'Usunięcie zakładek
+        ' Under Mono, removing the page whose board holds the focus moves the focus to the tab
+        ' control while its selection still points at that page, which throws; so the tab control
+        ' takes the focus first.
+        TabControl.Select()
         TabControl.TabPages.Clear()
         If Me.Engine Is Nothing Then Exit Sub
 
