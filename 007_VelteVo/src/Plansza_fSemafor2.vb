@@ -16,6 +16,10 @@ Public Class Plansza_fSemafor2
         End Get
         Set(ByVal value As Semaphore2)
             Semaphore2_BindingSource.DataSource = value
+            ' Mono drops a DataMember that InitializeComponent sets before its DataSource; on .NET
+            ' these are the same values again and change nothing.
+            Lights_BindingSource.DataMember = "Lights"
+            Speeds_BindingSource.DataMember = "Signals"
         End Set
     End Property
 
@@ -480,8 +484,7 @@ Public Class Plansza_fSemafor2
         Private m_Value As Integer
 
         ''' <summary>
-        ''' Value is an Integer so it matches the Integer action values the matrix puts into its
-        ''' cells.
+        ''' The matrix cells show Name; the change handler finds the item by it and stores Value.
         ''' </summary>
         Public Sub New(Name As String, Value As Semaphore2Matrix.Actions)
             m_Name = Name
@@ -521,9 +524,9 @@ Public Class Plansza_fSemafor2
             For Each Signal In OurSemaphore2.Cfg.Signals
                 Dim colTypeTor As New DataGridViewComboBoxColumn
                 colTypeTor.DefaultCellStyle = New DataGridViewCellStyle
-                colTypeTor.DataSource = m_ActionList
-                colTypeTor.DisplayMember = "Name"
-                colTypeTor.ValueMember = "Value"
+                ' The cells hold the action names: Mono's combo cells neither show nor parse a
+                ' ValueMember.
+                colTypeTor.Items.AddRange(m_ActionList.Select(Function(a) a.Name).ToArray())
 
                 colTypeTor.HeaderText = Signal.FullName
                 colTypeTor.DisplayStyleForCurrentCellOnly = True
@@ -541,12 +544,12 @@ Public Class Plansza_fSemafor2
                 obArr(0) = Light.Name
                 Dim i As Integer = 1
                 For Each Signal In OurSemaphore2.Cfg.Signals
-                    ' A light with no entry for a signal shows 0, the same value the change
-                    ' handler reads as "no entry".
-                    obArr(i) = 0
+                    ' A light with no entry for a signal shows the first action (off, 0), the same
+                    ' value the change handler reads as "no entry".
+                    obArr(i) = m_ActionList(0).Name
                     For Each matrix In Light.Speeds
                         If matrix.Signal Is Signal Then
-                            obArr(i) = CInt(matrix.Action)
+                            obArr(i) = m_ActionList.Find(Function(a) a.Value = CInt(matrix.Action)).Name
                             Exit For
                         End If
                     Next
@@ -581,7 +584,7 @@ Public Class Plansza_fSemafor2
                 End If
             Next
 
-            Dim Text As Integer = CType(Matrix_DataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, Integer)
+            Dim Text As Integer = m_ActionList.Find(Function(a) a.Name = CStr(Matrix_DataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)).Value
 
             ' A value of 0 means the light has no entry for this signal, so an existing entry is
             ' dropped rather than stored. Any other value creates the entry or updates its action.

@@ -1,0 +1,183 @@
+Imports System.Windows.Forms
+Imports WelraTix
+Imports VelteVo
+
+' Every window and user control of the program, made as its caller makes it (a new engine given
+' the way the caller gives it), shown once and closed. A missing resource, a broken layout or a
+' binding error fails the test, whether it is thrown or shown in a message box.
+' Not here: Form_Start (the main window, started by its own tests), and the parts of a window
+' shown with it (Form_Lokomotywy_Groups, AutoPrzejazd_Groups_Ctrl, Plansza_Lokomotywy,
+' Plansza_cLoc*Part and SolvaVan's controls inside the dialogs), and ElnoTra's windows (its own
+' tests show them).
+<TestFixture>
+Public Class FormsTests
+
+    Private Class NoLog
+        Implements CydaRio.ILog
+        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
+        End Sub
+        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
+        End Sub
+    End Class
+
+    ' Signals are placed on a track and replace it with a new cell, so the cell is read back.
+    Private Shared Function Tor(e As DccEngine, el As CellBase) As CellBase
+        e.Sheets(0).Cells_Set(0, 0, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom))
+        e.Sheets(0).Cells_Set(0, 0, el)
+        Return e.Sheets(0).Cells_Get(0, 0)
+    End Function
+
+    ' Binding dialogs list the DCC systems of the engine: one Lenz system.
+    Private Shared Function ZSystemem(e As DccEngine) As DccEngine
+        CType(ListaFabrykSystemow.WezListe()(0), FabrykaSystemu).Nowy().Engine = e
+        Return e
+    End Function
+
+    Private Shared Function Blok(e As DccEngine) As Block
+        Dim b As New Block With {.Engine = e}
+        Tor(e, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom)).Block = b
+        Return b
+    End Function
+
+    Private Shared Function Zwrotnica(e As DccEngine) As Switch
+        Return Tor(e, New Switch(Corners.Corner7_Left, Corners.Corner3_Right, Corners.Corner2_RightTop))
+    End Function
+
+    Private Shared ReadOnly Okna As New Dictionary(Of String, Func(Of DccEngine, Control)) From {
+        {"AutoPrzejazd__Form", Function(e) New AutoPrzejazd__Form With {.Engine = e}},
+        {"AutoPrzejazd_Bloki_Form", Function(e) New AutoPrzejazd_Bloki_Form With {.Engine = e, .AutoPrzejazd = New AutoRun With {.Engine = e}}},
+        {"Ctl_DCCBindings", Function(e) New Ctl_DCCBindings With {.OurEngine = e, .OurPolaczenieZDCC = Blok(e), .OurCellSubItemNo = 1}},
+        {"Ctl_DCCBindongs_PolaczZ", Function(e) New Ctl_DCCBindongs_PolaczZ With {.Engine = ZSystemem(e), .Element = Zwrotnica(e), .NrPodelementu = 1}},
+        {"Form_About", Function(e) New Form_About},
+        {"Form_Bob", Function(e) New Form_Bob With {.bob = e.Bob}},
+        {"Form_CVSet", Function(e) New Form_CVSet With {.myCVSet = e.CVSets.AddNew()}},
+        {"Form_CVSetCVValue", Function(e) New Form_CVSetCVValue With {.myList = New CVSetCV().Values}},
+        {"Form_CVSets", Function(e) New Form_CVSets With {.ourEngine = e}},
+        {"Form_CVSets_ImportFromInternet", Function(e) New Form_CVSets_ImportFromInternet},
+        {"Form_CVSets_ImportFromJmri", Function(e) New Form_CVSets_ImportFromJmri},
+        {"Form_Clock", Function(e) New Form_Clock With {.ourEngine = e}},
+        {"Form_EdytorCV", Function(e) New Form_EdytorCV With {.Engine = e}},
+        {"Form_Gauges", Function(e) New Form_Gauges With {.Engine = e}},
+        {"Form_Lok_XMLEksport", Function(e) New Form_Lok_XMLEksport With {.myEngine = e}},
+        {"Form_Lok_XMLImport", Function(e) New Form_Lok_XMLImport With {.myEngine = e}},
+        {"Form_Lokomotywy", Function(e) New Form_Lokomotywy With {.Engine = e, .AktLokomotywa = e.CurrentTrainUI}},
+        {"Form_Parametry", Function(e) New Form_Parametry With {.DccEngine = e}},
+        {"Form_Profilowanie", Function(e) New Form_Profilowanie With {.Engine = e}},
+        {"Form_Profilowanie2", Function(e) New Form_Profilowanie2 With {.AktLokomotywa = e.Trains.AddNew()}},
+        {"Form_ProfilowanieWizard", Function(e) New Form_ProfilowanieWizard With {.OurCurrLoc = e.Trains.AddNew()}},
+        {"Form_Start_OpenRemote", Function(e) New Form_Start_OpenRemote},
+        {"Form_TrainGroups", Function(e) New Form_TrainGroups With {.OurTrainGroups = e.TrainGroups}},
+        {"Form_TrainTabs", Function(e) New Form_TrainTabs With {.OurTrainTabs = e.TrainTabs}},
+        {"ListaLokomotywDlg", Function(e) New ListaLokomotywDlg With {.Engine = e}},
+        {"Plansza_cLocTouchPanel", Function(e) New Plansza_cLocTouchPanel With {.OurEngine = e}},
+        {"Plansza_cLokOld", Function(e) New Plansza_cLokOld With {.OurTrain = e.Trains.AddNew()}},
+        {"Plansza_fBindEngine", Function(e) New Plansza_fBindEngine With {.ourEngine = e, .ourStartForm = New Form_Start}},
+        {"Plansza_fBlok", Function(e) New Plansza_fBlok With {.PlanszaBlok = Blok(e), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
+        {"Plansza_fPolaczZ", Function(e) New Plansza_fPolaczZ With {.Element = Zwrotnica(e), .Engine = ZSystemem(e), .NrPodelementu = 1}},
+        {"Plansza_fRoutes", Function(e) New Plansza_fRoutes With {.OurEngine = e}},
+        {"Plansza_fRozjazd", Function(e) New Plansza_fRozjazd With {.OurRozjazd = Zwrotnica(e), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
+        {"Plansza_fRozjazdAngielski", Function(e) New Plansza_fRozjazdAngielski With {.OurRozjazd = Tor(e, New Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner0_LeftTop, Corners.Corner4_RightBottom, Switch.Types.CrossSwitch_1Motor, Switch.Types2.Normal)), .OurListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
+        {"Plansza_fSemafor", Function(e) New Plansza_fSemafor With {.OurSemafor = Tor(e, New Semaphore(1, 5, True)), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
+        {"Plansza_fSemafor2", Function(e) New Plansza_fSemafor2 With {.OurSemaphore2 = Tor(e, New Semaphore2(1, 5, True, 0))}},
+        {"Plansza_fSpeedLimit", Function(e) New Plansza_fSpeedLimit With {.OurSpeedLimit = Tor(e, New SpeedLimitCell(Corners.Corner1_Top, Corners.Corner5_Bottom))}},
+        {"Plansza_fTorSkok", Function(e) New Plansza_fTorSkok With {.PlanszaTorSkok = Tor(e, New PlanszaTorSkok(Corners.Corner1_Top))}},
+        {"Plansza_fTorSkrzyzowane", Function(e) New Plansza_fTorSkrzyzowane With {.PlanszaTor = Tor(e, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner3_Right, Corners.Corner7_Left))}},
+        {"Plansza_fUrzadzenie", Function(e) New Plansza_fUrzadzenie With {.Element = Tor(e, New Device()), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
+        {"Plansza_fZakladki", Function(e) New Plansza_fZakladki With {.Engine = e}},
+        {"PlanszaCtrl", Function(e) New PlanszaCtrl With {.Sheet = e.Sheets(0)}},
+        {"SRCPServer_fPodglad", Function(e) New SRCPServer_fPodglad With {.Engine = e}},
+        {"Systemy_fDodaj", Function(e) New Systemy_fDodaj},
+        {"Systemy_fElementy", Function(e) New Systemy_fElementy With {.Engine = e}},
+        {"Systemy_fPodglad", Function(e) New Systemy_fPodglad With {.Engine = e}},
+        {"Systemy_fSystemy", Function(e) New Systemy_fSystemy With {.Engine = e}},
+        {"TimeTables_Form", Function(e) New TimeTables_Form With {.Engine = e}},
+        {"TimeTables_Form2", Function(e) New TimeTables_Form2 With {.Engine = e}}
+    }
+
+    Public Shared ReadOnly Property Nazwy As IEnumerable(Of String)
+        Get
+            Return Okna.Keys
+        End Get
+    End Property
+
+    Private m_Bledy As List(Of String)
+
+    Private Sub Blad(sender As Object, e As Threading.ThreadExceptionEventArgs)
+        m_Bledy.Add(e.Exception.ToString())
+    End Sub
+
+    ''' <summary>
+    ''' Shows c (in a window of its own if it is a control) and closes it; every message box or
+    ''' other modal window it opens is closed and counted as an error with its text.
+    ''' </summary>
+    Private Function Pokaz(c As Control, Optional poPokazaniu As Action = Nothing) As List(Of String)
+        m_Bledy = New List(Of String)
+        Dim f As Form = TryCast(c, Form)
+        If f Is Nothing Then
+            f = New Form With {.Size = New Drawing.Size(800, 600)}
+            c.Dock = DockStyle.Fill
+            f.Controls.Add(c)
+        End If
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each m As Form In Application.OpenForms
+                                   If m.Modal Then
+                                       Dim tekst = m.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       m_Bledy.Add(m.Text & ": " & If(tekst Is Nothing, "", CStr(tekst.GetValue(m))))
+                                       m.DialogResult = DialogResult.Cancel
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        AddHandler Application.ThreadException, AddressOf Blad
+        t.Start()
+        Try
+            f.Show()
+            Application.DoEvents()
+            If poPokazaniu IsNot Nothing Then poPokazaniu()
+            f.Refresh()
+            f.Close()
+            Application.DoEvents()
+        Catch ex As Exception
+            m_Bledy.Add(ex.ToString())
+        Finally
+            t.Dispose()
+            RemoveHandler Application.ThreadException, AddressOf Blad
+            f.Dispose()
+        End Try
+        Return m_Bledy
+    End Function
+
+    Private Shared Function NowyEngine() As DccEngine
+        Dim e As New DccEngine()
+        e.Init(New NoLog, True)
+        Return e
+    End Function
+
+    <Test, Timeout(20000)>
+    Public Sub Okno_OtwieraSieBezBledu(<ValueSource(NameOf(Nazwy))> nazwa As String)
+        Assert.That(Pokaz(Okna(nazwa)(NowyEngine())), [Is].Empty)
+    End Sub
+
+    ' The settings panel of each DCC system and of each element it can make, as Systemy_fSystemy
+    ' and the element dialogs get them from the factories.
+    <Test, Timeout(60000)>
+    Public Sub PanelSystemu_OtwieraSieBezBledu()
+        Dim bledy As New List(Of String)
+        For Each fab As FabrykaSystemu In ListaFabrykSystemow.WezListe()
+            Dim s As SystemBaza = fab.Nowy()
+            Dim p As Systemy_fSystemy_ParametryPanel = fab.WezPodformuKonfiguracji(New Systemy_fSystemy With {.Engine = NowyEngine()}, s)
+            bledy.AddRange(Pokaz(p, Sub() p.WczytajDane(s)).Select(Function(b) s.Nazwa & ": " & b))
+            For Each rodzaj As SystemBaza.DccItemTypes In [Enum].GetValues(GetType(SystemBaza.DccItemTypes))
+                For Each el As SystemElementBaza In s.PodajListeNowychElementow(rodzaj)
+                    el.System = s
+                    Dim pe As Systemy_fWiezi_ParametryPanel = fab.WezPodformuKonfiguracjiElementu(Nothing, el)
+                    If pe Is Nothing Then Continue For
+                    bledy.AddRange(Pokaz(pe, Sub() pe.WczytajDane(el)).Select(Function(b) el.ToString() & ": " & b))
+                Next
+            Next
+        Next
+        Assert.That(bledy, [Is].Empty)
+    End Sub
+
+End Class
