@@ -7,13 +7,6 @@ Imports VelteVo
 <TestFixture>
 Public Class WindowsTests
 
-    Private Class NoLog
-        Implements CydaRio.ILog
-        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
-        End Sub
-        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
-        End Sub
-    End Class
 
     Private m_Engine As DccEngine
     Private m_Form As Form

@@ -6,13 +6,6 @@ Imports WelraTix
 <TestFixture>
 Public Class DccEngineFileTests
 
-    Private Class NoLog
-        Implements CydaRio.ILog
-        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
-        End Sub
-        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
-        End Sub
-    End Class
 
     Private m_Dir As String
 

@@ -9,13 +9,6 @@ Imports VelteVo
 <TestFixture>
 Public Class ElementDialogsTests
 
-    Private Class NoLog
-        Implements CydaRio.ILog
-        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
-        End Sub
-        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
-        End Sub
-    End Class
 
     Private Class Plansza
         Inherits PlanszaCtrl

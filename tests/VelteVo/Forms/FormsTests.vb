@@ -12,13 +12,6 @@ Imports VelteVo
 <TestFixture>
 Public Class FormsTests
 
-    Private Class NoLog
-        Implements CydaRio.ILog
-        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
-        End Sub
-        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
-        End Sub
-    End Class
 
     ' Signals are placed on a track and replace it with a new cell, so the cell is read back.
     Private Shared Function Tor(e As DccEngine, el As CellBase) As CellBase
