@@ -338,10 +338,11 @@ Public Class Plansza_cLokOld
             End If
 
             ' Tytuł
-            If (Label_NazwaGorna.Visible = True) Then
-                ' Visible reads False while this panel or any parent is hidden, so the title is
-                ' rebuilt only while shown. At speed 12 with a profile it ends in " V=12 (40)"; at
-                ' 0 it is the name alone.
+            If (.ShowUI(Train.ShowUIType.ShowUI_Picture) = False) Then
+                ' The title line shows without a picture (Chowaj_Wykonaj). Its Visible is not
+                ' asked: it reads False while any parent is hidden, and under Mono the panel loads
+                ' while the engine list is still hidden, which left the designer text. At speed 12
+                ' with a profile it ends in " V=12 (40)"; at 0 it is the name alone.
                 Dim sb As New StringBuilder
                 sb.Append(.Name)
                 If (OurTrain.Speed > 0) Then
@@ -353,7 +354,7 @@ Public Class Plansza_cLokOld
             End If
 
             Me.Label_Nazwa.Text = .Name
-            If (Me.Label_Nazwa2.Visible = True) Then
+            If (.ShowUI(Train.ShowUIType.ShowUI_Picture) = True) Then
                 ' Examples: address 3 backwards at 12 gives "3:  <-12"; forwards at 12 with a
                 ' profile gives "3: 12 (40)->".
                 Dim sb As New StringBuilder
