@@ -1,0 +1,17 @@
+' Stand-in for an HSI-88 feedback module (see Program.vb): its frames on a serial pty.
+Public Class Hsi88Station
+    Inherits Station
+
+    Public Sub New(ByVal args() As String)
+    End Sub
+
+    Public Overrides Sub Start()
+        Throw New NotImplementedException
+    End Sub
+
+    Public Overrides Sub SetFeedback(ByVal address As Integer, ByVal isOn As Boolean)
+    End Sub
+
+    Public Overrides Sub SetPower(ByVal isOn As Boolean)
+    End Sub
+End Class

@@ -1,0 +1,17 @@
+' Stand-in for a Lenz XpressNet command station (see Program.vb): LI-Net on TCP, LI101F or LIUSB on a serial pty.
+Public Class LenzStation
+    Inherits Station
+
+    Public Sub New(ByVal args() As String)
+    End Sub
+
+    Public Overrides Sub Start()
+        Throw New NotImplementedException
+    End Sub
+
+    Public Overrides Sub SetFeedback(ByVal address As Integer, ByVal isOn As Boolean)
+    End Sub
+
+    Public Overrides Sub SetPower(ByVal isOn As Boolean)
+    End Sub
+End Class
