@@ -123,7 +123,11 @@ Public Class ToolboxSrv
 
     Public ReadOnly Property CategoryNames() As CategoryNameCollection Implements IToolboxService.CategoryNames
         Get
-            Return New CategoryNameCollection((From n As TreeNode In m_Tree.Nodes Select n.Text).ToArray)
+            Dim l As New List(Of String)
+            For Each n As TreeNode In m_Tree.Nodes
+                l.Add(n.Text)
+            Next
+            Return New CategoryNameCollection(l.ToArray)
         End Get
     End Property
 
@@ -164,7 +168,14 @@ Public Class ToolboxSrv
     End Function
 
     Public Function GetToolboxItems(ByVal category As String) As ToolboxItemCollection Implements IToolboxService.GetToolboxItems
-        Return New ToolboxItemCollection((From n As TreeNode In m_Tree.Nodes Where n.Text = category From i As TreeNode In n.Nodes Select DirectCast(i.Tag, ToolboxItem)).ToArray)
+        Dim l As New List(Of ToolboxItem)
+        For Each n As TreeNode In m_Tree.Nodes
+            If n.Text <> category Then Continue For
+            For Each i As TreeNode In n.Nodes
+                l.Add(DirectCast(i.Tag, ToolboxItem))
+            Next
+        Next
+        Return New ToolboxItemCollection(l.ToArray)
     End Function
 
     Public Function GetToolboxItems(ByVal category As String, ByVal host As IDesignerHost) As ToolboxItemCollection Implements IToolboxService.GetToolboxItems

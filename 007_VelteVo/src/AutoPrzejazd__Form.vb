@@ -349,8 +349,8 @@ Public Class AutoPrzejazd__Form
                 End If
                 CheckBox_BlokWjazdowy0.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.RightTopEnd)
                 CheckBox_BlokWjazdowy1.Checked = blok.BlokWjazdowy(WelraTix.Block.BlockEnds.LeftBottomEnd)
-                ' The exit settings are crossed: column 0 shows end One and column 1 shows end
-                ' Zero. The same holds for WymaganaRezerwacjaWyjazdu and PokazWMenu. The save
+                ' The exit settings are crossed: column 0 shows end LeftBottomEnd and column 1
+                ' shows end RightTopEnd. The same holds for WymaganaRezerwacjaWyjazdu and PokazWMenu. The save
                 ' handlers below use the same crossing, and load and save must stay paired.
                 CheckBox_BlokWyjazdowy0.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.LeftBottomEnd)
                 CheckBox_BlokWyjazdowy1.Checked = blok.BlokWyjazdowy(WelraTix.Block.BlockEnds.RightTopEnd)

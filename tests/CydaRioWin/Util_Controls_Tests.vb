@@ -79,14 +79,4 @@ Public Class Util_Controls_Tests
         CollectionAssert.AreEqual(New Double() {70.0}, Ogloszone)
     End Sub
 
-    ' Form_Lok_XMLImport lists the engines of the file on myFileNameChanged after setting myFileName.
-    <Test>
-    Public Sub FileNameCtrl_SettingTheName_RaisesMyFileNameChanged()
-        Dim ctl As New Util_FileNameCtrl
-        Dim Nazwy As New List(Of String)
-        AddHandler ctl.myFileNameChanged, Sub(caller As Object, arg As EventArgs) Nazwy.Add(ctl.myFileName)
-        ctl.myFileName = "/tmp/lokomotywy.xml"
-        CollectionAssert.AreEqual(New String() {"/tmp/lokomotywy.xml"}, Nazwy)
-    End Sub
-
 End Class

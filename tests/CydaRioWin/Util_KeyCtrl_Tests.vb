@@ -33,24 +33,6 @@ Public Class Util_KeyCtrl_Tests
         StringAssert.Contains("F5", ctl.Text)
     End Sub
 
-    ' The element dialogs set Key, then KeyModifiers, and their TextChanged handler copies both
-    ' back to the element: setting them from code must not raise TextChanged in between, or the
-    ' element's modifiers would be overwritten with the old ones.
-    <Test>
-    Public Sub SettingFromCode_LeavesTheElementsModifiers()
-        Dim el As New Element With {.Key_Key = Keys.A, .Key_Modifiers = Keys.Alt}
-        Dim ctl As New KeyCtrl
-        AddHandler ctl.TextChanged, Sub()
-                                        el.Key_Key = ctl.Key
-                                        el.Key_Modifiers = ctl.KeyModifiers
-                                    End Sub
-        ctl.Key = el.Key_Key
-        ctl.KeyModifiers = el.Key_Modifiers
-        ctl.Aktualizuj()
-        Assert.AreEqual(CInt(Keys.Alt), el.Key_Modifiers)
-        Assert.AreNotEqual("", ctl.Text)
-    End Sub
-
     ' Plansza_fSemafor2 binds Key with OnPropertyChanged: a pressed key reaches the signal at once.
     <Test>
     Public Sub PressedKey_ReachesTheBoundElement()

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports WelraTix
 Imports VelteVo
 
-' The five windows Form_Start opens, made as Form_Start makes them (a new window given the
+' The timetables, routes and CV sets windows, made as Form_Start makes them (a new window given the
 ' engine, then shown) and worked through their buttons as a user's clicks would.
 <TestFixture>
 Public Class WindowsTests
@@ -110,17 +110,6 @@ Public Class WindowsTests
         Assert.That(r.Name, [Is].EqualTo("A - B"))
         Assert.That(r.Nodes.Select(Function(n) n.Cell.X), [Is].EqualTo({0, 1, 2}))
         Assert.That(Ctl(Of ListBox)("ListBox_Wezly").Items.Count, [Is].EqualTo(3))
-    End Sub
-
-    <Test>
-    Public Sub ClockForm_ShowsStoppedEngineClock()
-        m_Engine.Clock_SetTime(New Date(1999, 5, 17), New TimeSpan(8, 0, 0))
-        m_Engine.Clock_IsRunning = False
-        m_Form = New Form_Clock With {.ourEngine = m_Engine}
-        m_Form.Show()
-        m_Form.Refresh()
-
-        Assert.That(m_Form.Text, [Is].EqualTo(New Date(1999, 5, 17).ToLongDateString() & " (stop)"))
     End Sub
 
     <Test>

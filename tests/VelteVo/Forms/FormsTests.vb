@@ -2,10 +2,12 @@ Imports System.Windows.Forms
 Imports WelraTix
 Imports VelteVo
 
-' Every window and user control of the program, made as its caller makes it (a new engine given
-' the way the caller gives it), shown once and closed. A missing resource, a broken layout or a
-' binding error fails the test, whether it is thrown or shown in a message box.
-' Not here: Form_Start (the main window, started by its own tests), and the parts of a window
+' Every window and user control of the program that no other test opens, made as its caller
+' makes it (a new engine given the way the caller gives it), shown once and closed. A missing
+' resource, a broken layout or a binding error fails the test, whether it is thrown or shown in a
+' message box.
+' Not here: the windows other tests open (Form_Start, Form_About, Form_Lokomotywy, the element
+' dialogs, the routes, timetables and CV sets windows, Plansza_cLokOld, PlanszaCtrl), the parts of a window
 ' shown with it (Form_Lokomotywy_Groups, AutoPrzejazd_Groups_Ctrl, Plansza_Lokomotywy,
 ' Plansza_cLoc*Part and SolvaVan's controls inside the dialogs), and ElnoTra's windows (its own
 ' tests show them).
@@ -41,11 +43,9 @@ Public Class FormsTests
         {"AutoPrzejazd_Bloki_Form", Function(e) New AutoPrzejazd_Bloki_Form With {.Engine = e, .AutoPrzejazd = New AutoRun With {.Engine = e}}},
         {"Ctl_DCCBindings", Function(e) New Ctl_DCCBindings With {.OurEngine = e, .OurPolaczenieZDCC = Blok(e), .OurCellSubItemNo = 1}},
         {"Ctl_DCCBindongs_PolaczZ", Function(e) New Ctl_DCCBindongs_PolaczZ With {.Engine = ZSystemem(e), .Element = Zwrotnica(e), .NrPodelementu = 1}},
-        {"Form_About", Function(e) New Form_About},
         {"Form_Bob", Function(e) New Form_Bob With {.bob = e.Bob}},
         {"Form_CVSet", Function(e) New Form_CVSet With {.myCVSet = e.CVSets.AddNew()}},
         {"Form_CVSetCVValue", Function(e) New Form_CVSetCVValue With {.myList = New CVSetCV().Values}},
-        {"Form_CVSets", Function(e) New Form_CVSets With {.ourEngine = e}},
         {"Form_CVSets_ImportFromInternet", Function(e) New Form_CVSets_ImportFromInternet},
         {"Form_CVSets_ImportFromJmri", Function(e) New Form_CVSets_ImportFromJmri},
         {"Form_Clock", Function(e) New Form_Clock With {.ourEngine = e}},
@@ -53,7 +53,6 @@ Public Class FormsTests
         {"Form_Gauges", Function(e) New Form_Gauges With {.Engine = e}},
         {"Form_Lok_XMLEksport", Function(e) New Form_Lok_XMLEksport With {.myEngine = e}},
         {"Form_Lok_XMLImport", Function(e) New Form_Lok_XMLImport With {.myEngine = e}},
-        {"Form_Lokomotywy", Function(e) New Form_Lokomotywy With {.Engine = e, .AktLokomotywa = e.CurrentTrainUI}},
         {"Form_Parametry", Function(e) New Form_Parametry With {.DccEngine = e}},
         {"Form_Profilowanie", Function(e) New Form_Profilowanie With {.Engine = e}},
         {"Form_Profilowanie2", Function(e) New Form_Profilowanie2 With {.AktLokomotywa = e.Trains.AddNew()}},
@@ -63,28 +62,14 @@ Public Class FormsTests
         {"Form_TrainTabs", Function(e) New Form_TrainTabs With {.OurTrainTabs = e.TrainTabs}},
         {"ListaLokomotywDlg", Function(e) New ListaLokomotywDlg With {.Engine = e}},
         {"Plansza_cLocTouchPanel", Function(e) New Plansza_cLocTouchPanel With {.OurEngine = e}},
-        {"Plansza_cLokOld", Function(e) New Plansza_cLokOld With {.OurTrain = e.Trains.AddNew()}},
         {"Plansza_fBindEngine", Function(e) New Plansza_fBindEngine With {.ourEngine = e, .ourStartForm = New Form_Start}},
-        {"Plansza_fBlok", Function(e) New Plansza_fBlok With {.PlanszaBlok = Blok(e), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
         {"Plansza_fPolaczZ", Function(e) New Plansza_fPolaczZ With {.Element = Zwrotnica(e), .Engine = ZSystemem(e), .NrPodelementu = 1}},
-        {"Plansza_fRoutes", Function(e) New Plansza_fRoutes With {.OurEngine = e}},
-        {"Plansza_fRozjazd", Function(e) New Plansza_fRozjazd With {.OurRozjazd = Zwrotnica(e), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
-        {"Plansza_fRozjazdAngielski", Function(e) New Plansza_fRozjazdAngielski With {.OurRozjazd = Tor(e, New Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner0_LeftTop, Corners.Corner4_RightBottom, Switch.Types.CrossSwitch_1Motor, Switch.Types2.Normal)), .OurListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
-        {"Plansza_fSemafor", Function(e) New Plansza_fSemafor With {.OurSemafor = Tor(e, New Semaphore(1, 5, True)), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
-        {"Plansza_fSemafor2", Function(e) New Plansza_fSemafor2 With {.OurSemaphore2 = Tor(e, New Semaphore2(1, 5, True, 0))}},
-        {"Plansza_fSpeedLimit", Function(e) New Plansza_fSpeedLimit With {.OurSpeedLimit = Tor(e, New SpeedLimitCell(Corners.Corner1_Top, Corners.Corner5_Bottom))}},
-        {"Plansza_fTorSkok", Function(e) New Plansza_fTorSkok With {.PlanszaTorSkok = Tor(e, New PlanszaTorSkok(Corners.Corner1_Top))}},
-        {"Plansza_fTorSkrzyzowane", Function(e) New Plansza_fTorSkrzyzowane With {.PlanszaTor = Tor(e, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner3_Right, Corners.Corner7_Left))}},
-        {"Plansza_fUrzadzenie", Function(e) New Plansza_fUrzadzenie With {.Element = Tor(e, New Device()), .ListaFabrykSystemow = ListaFabrykSystemow.WezListe()}},
         {"Plansza_fZakladki", Function(e) New Plansza_fZakladki With {.Engine = e}},
-        {"PlanszaCtrl", Function(e) New PlanszaCtrl With {.Sheet = e.Sheets(0)}},
         {"SRCPServer_fPodglad", Function(e) New SRCPServer_fPodglad With {.Engine = e}},
         {"Systemy_fDodaj", Function(e) New Systemy_fDodaj},
         {"Systemy_fElementy", Function(e) New Systemy_fElementy With {.Engine = e}},
         {"Systemy_fPodglad", Function(e) New Systemy_fPodglad With {.Engine = e}},
-        {"Systemy_fSystemy", Function(e) New Systemy_fSystemy With {.Engine = e}},
-        {"TimeTables_Form", Function(e) New TimeTables_Form With {.Engine = e}},
-        {"TimeTables_Form2", Function(e) New TimeTables_Form2 With {.Engine = e}}
+        {"Systemy_fSystemy", Function(e) New Systemy_fSystemy With {.Engine = e}}
     }
 
     Public Shared ReadOnly Property Nazwy As IEnumerable(Of String)

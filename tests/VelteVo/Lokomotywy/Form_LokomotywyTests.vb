@@ -60,9 +60,13 @@ Public Class Form_LokomotywyTests
         For i = 1 To 3
             Ctl(Of Button)("Button_Dodaj").PerformClick()
         Next
+        Dim g As New TrainGroup("Freight")
+        m_Engine.TrainGroups.Add(g)
+        m_Engine.Trains(2).TrainGroups.Add(g)
         Ctl(Of Button)("Button_WGore").PerformClick()
 
         Assert.That(Names(), [Is].EqualTo({"New engine", "New engine3", "New engine2"}))
+        Assert.That(m_Engine.Trains(1).TrainGroups, [Is].EqualTo({g}))
         Assert.That(Ctl(Of ListBox)("ListBox_Lokomotywy").SelectedItem, [Is].SameAs(m_Engine.Trains(1)))
     End Sub
 
