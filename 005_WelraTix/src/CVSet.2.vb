@@ -698,7 +698,7 @@ End Class
         End Set
     End Property
     ''' <summary>value</summary>
-    Private m_Wartosc As String
+    Private m_Wartosc As String = "0"
     ''' <summary>value</summary>
     Public Property Wartosc() As Integer
         Get

@@ -230,9 +230,9 @@ Imports System.Xml, CommBase
   End Class
   Public Shared Function WWW_Velvator_ImportList() As List(Of WWW_Velvator_FileInfo)
     Dim fn As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\VelteVo_FileList.xml"
-    ' Arguments: no credentials, progress UI shown, 100 second timeout, and any earlier download
-    ' at the same temp path is overwritten.
-    My.Computer.Network.DownloadFile(WWW_URL & WWW_FILELIST, fn, "", "", True, 100000, True) 'Teraz hasło nie jest wymagane!
+    ' Arguments: no credentials, no progress UI (Mono's dialog throws), 100 second timeout, and any
+    ' earlier download at the same temp path is overwritten.
+    My.Computer.Network.DownloadFile(WWW_URL & WWW_FILELIST, fn, "", "", False, 100000, True) 'Teraz hasło nie jest wymagane!
     Dim l As New List(Of WWW_Velvator_FileInfo)
     Using x As System.Xml.XmlReader = System.Xml.XmlReader.Create(fn)
       x.ReadStartElement("Files")
@@ -257,7 +257,7 @@ Imports System.Xml, CommBase
   Public Shared Function WWW_Velvator_Import(ByVal FileInfo As WWW_Velvator_FileInfo) As CVSet
     Dim fn As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\VelteVo_File"
     ' A relative Url is resolved against WWW_URL.
-    My.Computer.Network.DownloadFile(New Uri(New Uri(WWW_URL), FileInfo.Url), fn, "", "", True, 100000, True) 'Teraz hasło nie jest wymagane!
+    My.Computer.Network.DownloadFile(New Uri(New Uri(WWW_URL), FileInfo.Url), fn, "", "", False, 100000, True) 'Teraz hasło nie jest wymagane!
     Select Case FileInfo.Format
       Case "XML" : Return XMLLoad(fn)
       ' The list entry's name becomes the set name, since a Prolok file carries none.
@@ -283,7 +283,7 @@ Imports System.Xml, CommBase
   Public Shared Function WWW_JMRI_ImportList() As List(Of WWW_JMRI_FileInfo)
     'http://jmri.sourceforge.net/xml/decoderIndex.xml
     Dim fn As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\JRMI_FileList.xml"
-    My.Computer.Network.DownloadFile(JMRI_URL & JMRI_FILELIST, fn, "", "", True, 100000, True)
+    My.Computer.Network.DownloadFile(JMRI_URL & JMRI_FILELIST, fn, "", "", False, 100000, True)
     Dim l As New List(Of WWW_JMRI_FileInfo)
     Using x As New XmlTextReader(fn)
       ' With no resolver, no external DTD or entity is fetched while parsing.
@@ -337,7 +337,7 @@ Imports System.Xml, CommBase
   Public Shared Function WWW_JMRI_Import(ByVal FileInfo As WWW_JMRI_FileInfo) As CVSet
     Dim fn As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\JMRI_File.xml"
     ' FileInfo.Url is already absolute, so the base URI is ignored when the two are combined.
-    My.Computer.Network.DownloadFile(New Uri(New Uri(WWW_URL), FileInfo.Url), fn, "", "", True, 100000, True)
+    My.Computer.Network.DownloadFile(New Uri(New Uri(WWW_URL), FileInfo.Url), fn, "", "", False, 100000, True)
     Return ImportFromJMRIXML(fn)
   End Function
   Public Shared Function ImportFromJMRIXML(ByVal FileName As String) As CVSet
