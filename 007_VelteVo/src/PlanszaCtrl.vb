@@ -33,6 +33,7 @@ Public Class PlanszaCtrl
     Private m_Mysz As Point                                       'położenie myszy
     Private m_ZX As Integer = -1, m_ZY As Integer = -1            'pole chwycone do przesunięcia
     Private m_MyszElement As CellBase   'element, który dostał OnMouseMove
+    Private m_DoDialogu As CellBase     'element, którego okno otworzy OnMouseUp
     Private Shared ReadOnly m_Klawisze As New KeysConverter
 
     Public Sub New()
@@ -271,7 +272,7 @@ Public Class PlanszaCtrl
             Select Case m_TrybKursora
                 Case TrybyKursora.trybBrak
                     If m_Sheet.Engine.EditMode Then
-                        If e.Clicks > 1 AndAlso el IsNot Nothing Then OtworzDialog(el)
+                        If e.Clicks > 1 AndAlso el IsNot Nothing Then m_DoDialogu = el
                     ElseIf el IsNot Nothing Then
                         Dim r As Rectangle = Prostokat(el.X, el.Y, 1, 1)
                         ' False means the element can't be switched now: a single click beeps.
@@ -284,7 +285,7 @@ Public Class PlanszaCtrl
                         If Not m_Sheet.Cells_Set(x, y, m_NowyElement.Clone()) Then Beep()
                     End If
                 Case TrybyKursora.trybZmianaElementu
-                    If el IsNot Nothing Then OtworzDialog(el)
+                    If el IsNot Nothing Then m_DoDialogu = el
                 Case TrybyKursora.trybDelete
                     If el IsNot Nothing Then
                         Dim b As Block = el.Block
@@ -337,11 +338,15 @@ Public Class PlanszaCtrl
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
         MyBase.OnMouseUp(e)
         m_Uchwyt = Nothing
-        If m_ZX < 0 Then Exit Sub
+        ' A dialog opens on the button-up: opened on the button-down, under Mono it keeps that
+        ' click's button-up from the board, and the next click then comes as a double click.
+        Dim el As CellBase = m_DoDialogu
+        m_DoDialogu = Nothing
+        If m_ZX < 0 AndAlso el Is Nothing Then Exit Sub
         Try
             Dim x, y As Integer
             Pole(e.Location, x, y)
-            m_Sheet.Cells_Move(m_ZX, m_ZY, x, y)
+            If el IsNot Nothing Then OtworzDialog(el) Else m_Sheet.Cells_Move(m_ZX, m_ZY, x, y)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         Finally

@@ -635,6 +635,12 @@ Public Class Plansza_fSemafor2
 
 #Region "Prędkości"
 
+    ' Mono doesn't read the speed boxes' Enabled bindings again when a radio button writes the type.
+    Private Sub SpeedLimit_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.CheckedChanged, RadioButton9.CheckedChanged
+        TextBox1.Enabled = RadioButton2.Checked
+        TextBox2.Enabled = RadioButton9.Checked
+    End Sub
+
     Private Sub Signals_BindingNavigatorMoveUpItem_Click(sender As Object, e As EventArgs) Handles Signals_BindingNavigatorMoveUpItem.Click
         Try
             Dim L As Semaphore2Signal = CType(Speeds_BindingSource.Current, Semaphore2Signal)

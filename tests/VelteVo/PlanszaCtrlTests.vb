@@ -141,4 +141,45 @@ Public Class PlanszaCtrlTests
         Assert.That(sw.Status(0), [Is].Not.EqualTo(przed))
     End Sub
 
+    ' Real mouse events (xdotool on the test's X display) on the board in a shown window: under
+    ' Mono the button-up of a double click that opened a dialog was lost, so the next single click
+    ' came as a double click (a dialog again in design mode, no switching in run mode).
+    <Test, Timeout(30000)>
+    Public Sub DialogZDwukliku_NastepnyKlikJestPojedynczy()
+        Dim sw As New Switch(Corners.Corner7_Left, Corners.Corner3_Right, Corners.Corner2_RightTop)
+        m_Sheet.Cells_Set(1, 1, sw)
+        m_Sheet.Cells_Set(3, 1, sw.Clone())
+        Dim dialogi As Integer = 0
+        Using f As New Form With {.ClientSize = m_Plansza.Size}, t As New System.Windows.Forms.Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms
+                                       If d.Modal Then dialogi += 1 : d.Close() : Exit For
+                                   Next
+                               End Sub
+            f.Controls.Add(m_Plansza)
+            f.Show()
+            t.Start()
+            Mysz(1, 1, 2)
+            Mysz(3, 1, 1)
+            m_Sheet.Engine.EditMode = False
+            Dim przed = sw.Status(0)
+            Mysz(1, 1, 1)
+            Assert.That(dialogi, [Is].EqualTo(1))
+            Assert.That(sw.Status(0), [Is].Not.EqualTo(przed))
+        End Using
+    End Sub
+
+    ' Clicks the middle of cell (x, y) with the X pointer, and lets the board take the events.
+    Private Sub Mysz(x As Integer, y As Integer, klikniecia As Integer)
+        Application.DoEvents()
+        Dim p = m_Plansza.PointToScreen(New Point(40 * x + 20, 40 * y + 20))
+        Using xdo = Process.Start("xdotool", String.Format("mousemove {0} {1} click --repeat {2} 1", p.X, p.Y, klikniecia))
+            Dim koniec = Date.Now.AddSeconds(1)
+            While Not xdo.HasExited OrElse Date.Now < koniec
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+        End Using
+    End Sub
+
 End Class

@@ -84,15 +84,20 @@ Public Class ElementDialogsTests
         Assert.That(wElemencie(sheet.Cells_Get(1, 1)), [Is].EqualTo(wartosc))
     End Sub
 
-    ' The new signal's matrix: choosing "on" for a light under a signal gives the light that action,
-    ' and the matrix is built again when its tab is chosen again.
-    <Test, Timeout(20000)>
-    Public Sub Semafor2_Macierz_ZapisujeAkcjeSwiatla()
+    ' A new signal on a track of a new engine's sheet.
+    Private Shared Function NowySemafor2() As Semaphore2
         Dim engine As New DccEngine()
         engine.Init(New NoLog, True)
         engine.Sheets(0).Cells_Set(0, 0, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom))
         engine.Sheets(0).Cells_Set(0, 0, New Semaphore2(Corners.Corner1_Top, Corners.Corner5_Bottom, True, 0))
-        Dim s As Semaphore2 = engine.Sheets(0).Cells_Get(0, 0)
+        Return engine.Sheets(0).Cells_Get(0, 0)
+    End Function
+
+    ' The new signal's matrix: choosing "on" for a light under a signal gives the light that action,
+    ' and the matrix is built again when its tab is chosen again.
+    <Test, Timeout(20000)>
+    Public Sub Semafor2_Macierz_ZapisujeAkcjeSwiatla()
+        Dim s = NowySemafor2()
         Dim swiatlo = s.Cfg.Lights.AddNew()
         s.Cfg.Signals.AddNew()
         Using f As New Plansza_fSemafor2 With {.OurSemaphore2 = s}
@@ -109,6 +114,27 @@ Public Class ElementDialogsTests
             Assert.That(swiatlo.Speeds.Single().Action, [Is].EqualTo(Semaphore2Matrix.Actions.LightOn))
             Assert.That(macierz.Rows(0).Cells(1).Value, [Is].EqualTo(CType(macierz.Columns(1), DataGridViewComboBoxColumn).Items(1)))
         End Using
+    End Sub
+
+    ' The new signal's Signals tab: choosing "Speed limit" for this signal and for the next one
+    ' enables each speed box at once, and the speed typed there is the signal's.
+    <Test, Timeout(20000)>
+    Public Sub Semafor2_OgraniczeniePredkosci_WlaczaPole()
+        Dim s = NowySemafor2()
+        Dim sygnal = s.Cfg.Signals.AddNew()
+        Using f As New Plansza_fSemafor2 With {.OurSemaphore2 = s}
+            f.Show()
+            Dim zakladki = CType(f.Controls.Find("TabControl1", True)(0), TabControl)
+            zakladki.SelectedTab = zakladki.TabPages("Signals_TabPage")
+            For Each rp In {({"RadioButton2", "TextBox1"}), ({"RadioButton9", "TextBox2"})}
+                CType(f.Controls.Find(rp(0), True)(0), RadioButton).PerformClick()
+                Dim pole = f.Controls.Find(rp(1), True)(0)
+                Assert.That(pole.Enabled, [Is].True, rp(1))
+                pole.Text = "60"
+            Next
+            f.ValidateChildren()
+        End Using
+        Assert.That({sygnal.ThisSignalSpeedLimit, sygnal.NextSignalSpeedLimit}, [Is].EqualTo({60, 60}))
     End Sub
 
 End Class
