@@ -918,7 +918,7 @@ Partial Public Class DccEngine
         End If
         sb.Append(l.Speed)
         sb.Append(" ")
-        sb.Append(l(Not l.DriveForward))
+        sb.Append(l.SpeedMaxSteps)
         For k As Integer = 0 To 28
             sb.Append(" ")
             If l.FunctionStatus(k) Then

@@ -204,10 +204,10 @@ Public Class SRCPServer
 #Region "Server work methods"
     ' Main method (not working windows)
     Private Sub SRCPServer_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles m_BackgroundWorker.DoWork
-        ' Created on the worker thread and bound on all interfaces. ExclusiveAddressUse keeps
-        ' other sockets off the port. If Start throws, the worker completes with the error.
+        ' Created on the worker thread and bound on all interfaces. The default address use
+        ' keeps a second listener off the port and lets a restart bind while closed connections
+        ' wait in TIME-WAIT. If Start throws, the worker completes with the error.
         m_listener = New TcpListener(IPAddress.Any, m_Port)
-        m_listener.ExclusiveAddressUse = True
         m_listener.Start()
 
         ' Loop infinitely 
@@ -228,6 +228,11 @@ Public Class SRCPServer
         If m_listener IsNot Nothing Then
             m_listener.Stop()
             m_listener = Nothing
+        End If
+        ' An error while still Running is a failed start (or a lost listener), not a stop.
+        If e.Error IsNot Nothing AndAlso m_Status = Statuses.Running Then
+            m_Engine.Log.Send("SRCP server: " & e.Error.Message, CydaRio.ILog.MessageType.Error)
+            StopServer()
         End If
     End Sub
 

@@ -307,7 +307,7 @@ Friend Class SRCPServer_Channel
                Send(sw, Nothing, 423, "Unsupported operation, yet")
             ElseIf ss.StartsWith("TERM 0 TIME") Then
                Server.IsTimeOn = False
-               Send(sw, Nothing, 102, "INFO TIME", True)
+               Send(sw, Nothing, 102, "INFO 0 TIME", True)
 
             ElseIf ss.StartsWith("GET 0 DESCRIPTION") Then
                If cmds.GetUpperBound(0) = 2 Then
