@@ -39,11 +39,6 @@ Namespace ECoS
 #Region "Obsługa zdarzeń"
 
         ''' <summary>
-        ''' Starts at -1, so the first report of any other state raises an event.
-        ''' </summary>
-        Private m_Stan As Integer = -1
-
-        ''' <summary>
         ''' Repeated reports of the same state are dropped and raise no event.
         ''' </summary>
         Public Sub Feedback(ByVal NowyStan As Integer)
