@@ -506,7 +506,7 @@ Namespace HSI88
             ' hex joined by colons, for example 02:01.
             If dlugosc = 0 Then Return ""
             Dim b As String
-            b = CStr(Asc(CStr(buf(0)))) & ": "
+            b = Chr(buf(0)) & ": "
             For i As Integer = 1 To dlugosc - 1
                 b = b & buf(i).ToString("x2")
                 If i <> dlugosc - 1 Then b = b & ":"
@@ -552,7 +552,6 @@ Namespace HSI88
             End If
         End Function
 
-        Private m_Stan As Integer
         Public Sub Feedback(ByVal Nowystan As Integer)
             ' Only a change of state is passed on, so repeated reports of the same state raise
             ' nothing.

@@ -549,8 +549,15 @@ Public Class LoconetSystem
             Me.Send(New PkSetLocoAdr(lok.Address), False, arg)
             If Asynchronicznie Then Return
             ' A failure reported through the callback, such as a LongAck, is thrown to the caller
-            ' here.
-            Dim blad As Exception = arg.callback.WaitForEndOfJob(2000, Nazwa)
+            ' here. The answer is taken by PrzetworzPakiety, posted to the main thread, so on that
+            ' thread it runs here while waiting; once called back, the wait gives the callback's
+            ' own exception (or Nothing), else a new time-out one.
+            Dim blad As Exception
+            Dim koniec As Date = Now.AddMilliseconds(2000)
+            Do
+                If Engine.IsMainThread Then PrzetworzPakiety(Nothing)
+                blad = arg.callback.WaitForEndOfJob(10, Nazwa)
+            Loop Until blad Is arg.callback.WasException OrElse Now > koniec
             If blad IsNot Nothing Then Throw blad
             Return
         End If
