@@ -1,0 +1,26 @@
+Imports WelraTix
+
+' An HSI-88 system through the program's own DccEngine and HSI88System, added and connected as
+' Systemy_fSystemy and Form_Start do, against the stand-in "DccStations hsi88" on a socat pty pair.
+<TestFixture>
+Public Class Hsi88Tests
+
+    <Test>
+    Public Sub Connect_Feedback()
+        Using pair As New PtyPair("COM6"), station As New StationProcess("hsi88", pair.StationEnd)
+            Dim e As New DccEngine()
+            e.Init(New NoLog, True)
+            Dim s As New HSI88.HSI88System With {.Port = "COM6"}
+            s(HSI88.HSI88System.RodzajePodlaczen.Lewy) = 2
+            s.Engine = e
+            Dim fb As New HSI88.HSI88Feedback With {.System = s, .Adres = 2, .SubAdres = 9}
+
+            Assert.That(e.ConnectToDCCSystems())
+            station.WaitFor("modules: 2 left")
+            station.Command("fb 26 on")
+            Assert.That(Of Integer)(Function() fb.Stan, [Is].EqualTo(1).After(5000, 50))
+            e.DisconnectFromDCCSystems()
+        End Using
+    End Sub
+
+End Class
