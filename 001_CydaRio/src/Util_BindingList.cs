@@ -87,7 +87,8 @@ namespace CydaRio
 
         // Items that refer back to their owner may still be missing from the array while the
         // constructor runs: the formatter fills them in by the end of the deserialization.
-        // Setting each item again also hooks its PropertyChanged.
+        // Setting each item again also hooks its PropertyChanged; subclasses hook their own
+        // handlers to the loaded items in OnItemsLoaded, not in their constructor.
         void IDeserializationCallback.OnDeserialization(object sender)
         {
             if (m_LoadedItems == null)
@@ -102,6 +103,12 @@ namespace CydaRio
             }
             RaiseListChangedEvents = raise;
             m_LoadedItems = null;
+            OnItemsLoaded();
+        }
+
+        /// <summary>Called once the items restored by LoadFrom are all in place.</summary>
+        protected virtual void OnItemsLoaded()
+        {
         }
 
         protected void SaveTo(SerializationInfo info)

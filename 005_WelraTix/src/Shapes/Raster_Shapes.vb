@@ -276,8 +276,10 @@ Namespace Shapes
             MyBase.LoadFrom(info)
 
             Dim a = info.GetInt32("Wersja2")
+        End Sub
 
-            ' Each loaded item gets its change events forwarded, as inserted items do.
+        ' Each loaded item gets its change events forwarded, as inserted items do.
+        Protected Overrides Sub OnItemsLoaded()
             For Each itm As ShapeBase In Me
                 AddHandler itm.OnBeforeChanged_Event, AddressOf RaiseBeforeChanged
                 AddHandler itm.OnAfterChanged_Event, AddressOf RaiseAfterChanged

@@ -17,8 +17,10 @@ Public Class RelativePointList
         MyBase.new()
         LoadFrom(info)
         Dim W As Integer = info.GetInt32("Wersja2")
-        ' Loaded points get the same subscriptions that InsertItem gives, so their changes are
-        ' forwarded.
+    End Sub
+    ' Loaded points get the same subscriptions that InsertItem gives, so their changes are
+    ' forwarded.
+    Protected Overrides Sub OnItemsLoaded()
         For Each o As RelativePoint In Me
             AddHandler o.OnBeforeChanged, AddressOf RaiseBeforeChanged
             AddHandler o.OnAfterChanged, AddressOf RaiseAfterChanged
