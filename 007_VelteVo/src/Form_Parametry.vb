@@ -92,8 +92,8 @@ Public Class Form_Parametry
             TransferTable_BelkaColor_Color.Color = .Parameters.TransferTable_BelkaColor
             TransferTable_BudkaColor_Color.Color = .Parameters.TransferTable_BudkaColor
             TransferTable_BelkaEcho_Color.Color = .Parameters.TransferTable_BelkaEcho
-            TransferTable_BudkaEcho_Color.Color = .Parameters.Turntable_BudkaEcho
-            TransferTable_odcinekColor_Color.Color = .Parameters.Turntable_odcinekColor
+            TransferTable_BudkaEcho_Color.Color = .Parameters.TransferTable_BudkaEcho
+            TransferTable_odcinekColor_Color.Color = .Parameters.TransferTable_odcinekColor
 
             'ComboBox z jezykami
             Dim list As List(Of Form_Start.Lang_Info) = Form_Start.Lang_GetList
@@ -213,8 +213,8 @@ Public Class Form_Parametry
          .Parameters.TransferTable_BelkaColor = TransferTable_BelkaColor_Color.Color
          .Parameters.TransferTable_BudkaColor = TransferTable_BudkaColor_Color.Color
          .Parameters.TransferTable_BelkaEcho = TransferTable_BelkaEcho_Color.Color
-         .Parameters.Turntable_BudkaEcho = TransferTable_BudkaEcho_Color.Color
-         .Parameters.Turntable_odcinekColor = TransferTable_odcinekColor_Color.Color
+         .Parameters.TransferTable_BudkaEcho = TransferTable_BudkaEcho_Color.Color
+         .Parameters.TransferTable_odcinekColor = TransferTable_odcinekColor_Color.Color
          ' Redraws the main window so the new colours show at once.
          OdswiezKolory()
       End With

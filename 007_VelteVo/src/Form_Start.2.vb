@@ -109,6 +109,8 @@ Partial Public Class Form_Start
 #Region " New() "
     Public Sub New()
         InitializeComponent()
+        ' Mono's TextBox holds a built-in ContextMenu, which it shows instead of LogContextMenuStrip.
+        Log_TextBox.ContextMenu = Nothing
         'Aktualny rozmiar i pozycja okna.
         Me.OnLoad_UstawRozmiarOkna()
     End Sub

@@ -206,7 +206,7 @@ Partial Public Class Form_Start
 
     Private Sub Www_VelteVoToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Www_VelteVoToolStripMenuItem.Click
         Try
-            System.Diagnostics.Process.Start(WWW_PROGRAM)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", WWW_PROGRAM) Else Process.Start(WWW_PROGRAM)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -214,7 +214,7 @@ Partial Public Class Form_Start
 
     Private Sub Www_ForumToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Www_ForumToolStripMenuItem.Click
         Try
-            System.Diagnostics.Process.Start(WWW_FORUM)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", WWW_FORUM) Else Process.Start(WWW_FORUM)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
