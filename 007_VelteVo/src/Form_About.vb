@@ -53,7 +53,7 @@ Public Class Form_About
     Private Sub LinkLabel1_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Try
             ' A failed start shows the message instead of throwing.
-            System.Diagnostics.Process.Start(LinkLabel1.Text)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", LinkLabel1.Text) Else Process.Start(LinkLabel1.Text)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try

@@ -117,7 +117,7 @@ Public Class Form_Bob
 
         Try
             ' Any failure to open the link is shown as a message instead of being thrown.
-            Process.Start( LinkLabel1.Text )
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", LinkLabel1.Text) Else Process.Start(LinkLabel1.Text)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
