@@ -581,13 +581,13 @@ NieJadę2:
     End Function
 
 
-    Public Function CreateToCell(ByVal DocelowyElement As CellBase, ByVal ZKierunku As Corners) As Boolean
+    Public Function CreateToCell(ByVal DocelowyElement As CellBase, ByVal ZKierunku As Corners, Optional ByVal BezZapisanych As Boolean = False) As Boolean
         If Nodes.Count = 0 Then Throw New NotSupportedException(My.Resources.EnginePassage_FindTo_NoEmpty)
 
-        ' Clones are grown only when no stored route has a node on the last cell. Otherwise only
-        ' stored routes through that cell are followed, and the part of one after that cell is
-        ' copied.
-        If DirectCast(DirectCast(Nodes(Nodes.Count - 1), RouteNode).Cell, CellBase).RouteNodes.Count = 0 Then
+        ' Clones are grown only when no stored route has a node on the last cell, or always with
+        ' BezZapisanych (a new route to be stored). Otherwise only stored routes through that cell
+        ' are followed, and the part of one after that cell is copied.
+        If BezZapisanych OrElse DirectCast(DirectCast(Nodes(Nodes.Count - 1), RouteNode).Cell, CellBase).RouteNodes.Count = 0 Then
             'Wyszukanie dojazdu
             Dim DoJazdy As New List(Of Route)
             DoJazdy.Add(Clone(True))

@@ -1,10 +1,10 @@
 Imports WelraTix
 
 ''' <summary>
-''' The engine's stored routes (Engine.Routes). A new route is searched from an end of one block into
-''' an end of another, as Block.SetPassageToBlock searches it. Set throws the route's switches
-''' (Routes_SetRoute) and then highlights it on the board, which the engine allows only outside
-''' edit mode.
+''' The engine's stored routes (Engine.Routes). A new route is searched over the track from an end
+''' of one block into an end of another, whatever routes are already stored there. Set throws the
+''' route's switches (Routes_SetRoute) and then highlights it on the board, which the engine allows
+''' only outside edit mode.
 ''' </summary>
 Public Class Plansza_fRoutes
 
@@ -77,7 +77,7 @@ Public Class Plansza_fRoutes
             ' The search runs on a temporary route, which stays out of Engine.Routes.
             Dim tmp As New Route(True, OurEngine)
             Dim wp0 As New RouteNode(tmp, bZ.CellEnd(kZ), bZ.Cell_Corner(kZ, False), bZ.Cell_Corner(kZ, True))
-            If Not tmp.CreateToCell(bDo.CellEnd(kDo), bDo.Cell_Corner(kDo, True)) Then
+            If Not tmp.CreateToCell(bDo.CellEnd(kDo), bDo.Cell_Corner(kDo, True), True) Then
                 Throw New ApplicationException("Can't find route from block '" & bZ.Name & "' to block '" & bDo.Name & "'")
             End If
             ' The new route joins the list before its nodes, so they are shown here.

@@ -67,10 +67,43 @@ Public Class TimeTables_Form
     End Sub
 
     Private Shared Sub Lista(ByVal col As DataGridViewComboBoxColumn, ByVal zrodlo As Object, ByVal Wyswietl As String, ByVal Wartosc As String)
+        col.CellTemplate = New KomorkaListy
         col.DisplayMember = Wyswietl
         col.ValueMember = Wartosc
         col.DataSource = zrodlo
     End Sub
+
+    ''' <summary>
+    ''' A drop-down cell that shows, selects and takes its item by DisplayMember and gives the entry
+    ''' the item's ValueMember, as .NET's own cell does. Mono's cell shows the value's own text,
+    ''' selects no item and hands back the shown text, which the entry's property refuses (the same
+    ''' Mono behaviour that Plansza_fSemafor2's matrix meets: here too the item is found by its
+    ''' shown name).
+    ''' </summary>
+    Private Class KomorkaListy
+        Inherits DataGridViewComboBoxCell
+
+        Private Function Znajdz(ByVal Pole As String, ByVal Szukane As Object, ByVal Zwroc As String) As Object
+            For Each o As Object In CType(DataSource, IEnumerable)
+                If Object.Equals(CallByName(o, Pole, CallType.Get), Szukane) Then Return CallByName(o, Zwroc, CallType.Get)
+            Next
+            Return Nothing
+        End Function
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As System.ComponentModel.TypeConverter, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Return CStr(Znajdz(ValueMember, value, DisplayMember))
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
+            Return Znajdz(DisplayMember, formattedValue, ValueMember)
+        End Function
+
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            Dim cb As ComboBox = CType(DataGridView.EditingControl, ComboBox)
+            cb.SelectedIndex = cb.FindStringExact(CStr(initialFormattedValue))
+        End Sub
+    End Class
 
     ''' <summary>
     ''' Clears the main window's reference so it does not keep using a closed form.
