@@ -27,18 +27,8 @@ Public Class DdwStation
     End Sub
 
     Public Overrides Sub Start()
-        Dim l As New TcpListener(IPAddress.Loopback, Port)
-        l.Start()
-        Dim t As New Threading.Thread(AddressOf Accept) With {.IsBackground = True}
-        t.Start(l)
+        Listen(Port, AddressOf Session)
         Show("DDW (SRCP 0.8) on port " & Port)
-    End Sub
-
-    Private Sub Accept(ByVal l As Object)
-        Do
-            Dim t As New Threading.Thread(AddressOf Session) With {.IsBackground = True}
-            t.Start(DirectCast(l, TcpListener).AcceptTcpClient())
-        Loop
     End Sub
 
     Private Shared Sub Send(ByVal w As StreamWriter, ByVal line As String)

@@ -34,16 +34,10 @@ Public Class LenzStation
 
     Public Overrides Sub Start()
         If Kind = "net" Then
-            Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, CInt(Where))
-            l.Start()
-            Run(Sub()
-                    Do
-                        Dim c As Net.Sockets.TcpClient = l.AcceptTcpClient()
-                        Show("client connected")
-                        Dim s As IO.Stream = c.GetStream
-                        Run(Sub() Serve(s))
-                    Loop
-                End Sub)
+            Listen(CInt(Where), Sub(c)
+                                    Show("client connected")
+                                    Serve(DirectCast(c, Net.Sockets.TcpClient).GetStream)
+                                End Sub)
         ElseIf Kind = "li101f" OrElse Kind = "liusb" Then
             Dim s As IO.Stream = OpenSerial(Where)
             Run(Sub() Serve(s))

@@ -57,6 +57,19 @@ Public MustInherit Class Station
     ''' <summary>The station's own go (True) or stop (False) key.</summary>
     Public MustOverride Sub SetPower(ByVal isOn As Boolean)
 
+    ''' <summary>Listens on this machine's port; each client is served by session on a thread of its own.</summary>
+    Protected Shared Sub Listen(ByVal port As Integer, ByVal session As Threading.ParameterizedThreadStart)
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, port)
+        l.Start()
+        Dim t As New Threading.Thread(Sub()
+                                          Do
+                                              Dim c As New Threading.Thread(session) With {.IsBackground = True}
+                                              c.Start(l.AcceptTcpClient())
+                                          Loop
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
     ''' <summary>A line on the console, e.g. what the station received.</summary>
     Public Shared Sub Show(ByVal text As String)
         SyncLock GetType(Station)
