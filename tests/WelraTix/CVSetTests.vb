@@ -21,6 +21,8 @@ Public Class CVSetTests
                     Do
                         Dim c = server.GetContext()
                         Dim b = File.ReadAllBytes(DataDir & c.Request.Url.AbsolutePath)
+                        ' No connection left open: under Mono it would keep the test domain from unloading.
+                        c.Response.KeepAlive = False
                         c.Response.OutputStream.Write(b, 0, b.Length)
                         c.Response.Close()
                     Loop
