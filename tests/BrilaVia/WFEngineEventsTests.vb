@@ -45,15 +45,6 @@ Public Class WFEngineEventsTests
         SynchronizationContext.SetSynchronizationContext(Nothing)
     End Sub
 
-    ''' <summary>Pumps the UI messages (runtime threads Send to this thread) until done or 30 s.</summary>
-    Private Shared Sub WaitFor(done As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(30)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-    End Sub
-
     ''' <summary>Adds an event to the list and puts the given activities (XOML) into its workflow.</summary>
     Private Shared Function AddEvent(list As WFEvent_List, activities As String, Optional rules As String = Nothing) As WFEvent
         Dim ev As WFEvent = list.AddNew()
@@ -88,7 +79,7 @@ Public Class WFEngineEventsTests
 
         Assert.That(a.RUN(Block.STARTInfo_Modes.StartTrain, Block.BlockEnds.RightTopEnd, "Test", Nothing), [Is].True)
         b.FeedbackFromDCCItem(1, Nothing, IBindToDCCItem.FeedbackReason.NormalFeedback, Nothing, Nothing)
-        WaitFor(Function() m_Log.Has("BR 52 entered"))
+        WaitFor(Function() m_Log.Has("BR 52 entered"), 30)
 
         Assert.That(b.CurrentTrain, [Is].SameAs(t))
         Assert.That(m_Log.Lines, Has.Some.EqualTo("Log: BR 52 entered"))
@@ -112,10 +103,10 @@ Public Class WFEngineEventsTests
 
         limit.Value = 5
         b.Event_OnBlockEnter.RunEvents(New WFEventContext(m_Engine, Nothing, b))
-        WaitFor(Function() m_Log.Has("high"))
+        WaitFor(Function() m_Log.Has("high"), 30)
         limit.Value = 1
         b.Event_OnBlockEnter.RunEvents(New WFEventContext(m_Engine, Nothing, b))
-        WaitFor(Function() m_Log.Has("low"))
+        WaitFor(Function() m_Log.Has("low"), 30)
 
         Assert.That(m_Log.Lines.Where(Function(l) l.StartsWith("Log:")), [Is].EqualTo({"Log: high", "Log: low"}))
     End Sub

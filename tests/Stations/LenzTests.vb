@@ -44,11 +44,7 @@ Public Class LenzTests
                 t.SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
                 st.WaitFor("loco 3 speed 10 of 28 forward")
                 st.Command("fb 513 on")
-                Dim until As Date = Date.Now.AddSeconds(10)
-                Do While b.SensorLeftBottomStatus <> 1 AndAlso Date.Now < until
-                    Windows.Forms.Application.DoEvents()
-                    Thread.Sleep(20)
-                Loop
+                WaitFor(Function() b.SensorLeftBottomStatus = 1)
                 Assert.That(b.SensorLeftBottomStatus, [Is].EqualTo(1))
                 e.DisconnectFromDCCSystems()
             End Using

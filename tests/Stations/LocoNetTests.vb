@@ -31,10 +31,7 @@ Public Class LocoNetTests
                 t.SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
                 station.WaitFor("slot 1 loco 3: speed 20")
                 station.Command("fb 5 on")
-                Dim until As Date = Now.AddSeconds(5)
-                Do Until fb.Stan = 1 OrElse Now > until
-                    Application.DoEvents()
-                Loop
+                WaitFor(Function() fb.Stan = 1)
                 Assert.That(fb.Stan, [Is].EqualTo(1))
                 e.DisconnectFromDCCSystems()
             End Using

@@ -48,14 +48,6 @@ Public Class SRCPServerTests
         Return e.SRCPServer
     End Function
 
-    Private Shared Sub WaitFor(done As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-    End Sub
-
     ''' <summary>Connects (retrying while the server binds), reads the greeting and sends GO.</summary>
     Private Shared Function Connect(ByRef r As StreamReader) As StreamWriter
         Dim c As TcpClient = Nothing
