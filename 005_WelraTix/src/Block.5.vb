@@ -366,7 +366,7 @@ Partial Public Class Block
             For Each tmp1 In Me.TimeTableBlocks
                 ' Only the running timetable item that is waiting for arrival at this block is
                 ' notified.
-                If tmp1.Block Is Me AndAlso tmp1.BlockType = TimeTableBlock.BlockTypes.EndBlock AndAlso tmp1.TimeTableNode.WaitForTrainEnter AndAlso tmp1.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso tmp1.TimeTableNode.TimeTable.CurrItem Is tmp1.TimeTableNode Then
+                If tmp1.Block Is Me AndAlso tmp1.BlockType = TimeTableBlock.BlockTypes.StartBlock AndAlso tmp1.TimeTableNode.WaitForTrainEnter AndAlso tmp1.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso tmp1.TimeTableNode.TimeTable.CurrItem Is tmp1.TimeTableNode Then
                     tmp1.TimeTableNode.TimeTable.OnTrainArriveOnBlock(timeTmp)
                 End If
             Next

@@ -151,7 +151,7 @@ Partial Public Class Block
             For Each ttb As TimeTableBlock In TimeTableBlocks
                 ' Only timetable stops on this block that do not wait for the train to enter, in a
                 ' running timetable whose current node is this one, are told of the arrival.
-                If ttb.Block Is Me AndAlso ttb.BlockType = TimeTableBlock.BlockTypes.EndBlock AndAlso ttb.TimeTableNode.WaitForTrainEnter = False Then
+                If ttb.Block Is Me AndAlso ttb.BlockType = TimeTableBlock.BlockTypes.StartBlock AndAlso ttb.TimeTableNode.WaitForTrainEnter = False Then
                     Dim tn As TimeTableNode = ttb.TimeTableNode
                     If tn.TimeTable.Status = TimeTable.Statuses.Running AndAlso tn.TimeTable.CurrItem Is tn Then
                         tn.TimeTable.OnTrainArriveOnBlock(Ra)

@@ -23,6 +23,7 @@ Public Class ECoSTests
             AddHandler fb.OnZmianaStanu_Feedback, Sub(c, p) If c.Stan = 1 Then seen.Set()
             Try
                 e.ConnectToDCCSystems()
+                st.WaitFor("request(1000, view)")
                 Dim lok As Train = e.Trains.Single()
                 Assert.That(lok.Name & "/" & lok.Address, [Is].EqualTo("BR52/3"))
                 e.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
@@ -35,6 +36,13 @@ Public Class ECoSTests
 
                 st.Command("fb 5 on")
                 Assert.That(seen.Wait(5000), [Is].True)
+
+                ' A second sync asks for no second view of the loco; disconnecting releases it.
+                s.Loc_SynchList()
+                st.WaitFor("get(1000, func[9]")
+                e.DisconnectFromDCCSystems()
+                Assert.That(st.WaitFor("view"), Does.Contain("release"))
+                st.WaitFor("release(1000, view, control)")
             Finally
                 e.DisconnectFromDCCSystems()
             End Try

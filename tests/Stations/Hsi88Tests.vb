@@ -18,7 +18,8 @@ Public Class Hsi88Tests
             Assert.That(e.ConnectToDCCSystems())
             station.WaitFor("modules: 2 left")
             station.Command("fb 26 on")
-            Assert.That(Of Integer)(Function() fb.Stan, [Is].EqualTo(1).After(5000, 50))
+            WaitFor(Function() fb.Stan = 1, 5)
+            Assert.That(fb.Stan, [Is].EqualTo(1))
             e.DisconnectFromDCCSystems()
         End Using
     End Sub

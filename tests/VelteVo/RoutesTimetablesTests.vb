@@ -130,4 +130,54 @@ Public Class RoutesTimetablesTests
         Assert.That(tt.Nodes(1).TimeMode, [Is].EqualTo(TimeTableNode.TimeModes.WaitTime))
     End Sub
 
+    ' A timetable there and back against the DDW stand-in, with the blocks' sensors on FB 11 and 14:
+    ' Block1 to Block4, back to Block1 once the train has stopped in Block4, then a wait for it to
+    ' come into Block1. Each entry goes on only once the train has arrived in its start block.
+    <Test>
+    Public Sub TimeTable_ThereAndBack_RunsToItsEnd()
+        Using st As New StationProcess("ddw", "12398")
+            Dim s As DDW.DDWSystem = ListaFabrykSystemow.WezListe().OfType(Of DDW.DDWFabryka)().First().Nowy()
+            s.Port = 12398
+            s.Engine = m_Engine
+            For Each i In {0, 3}
+                Dim w As New WiezSystemAPulpit(New WelraTix.DDW.DDWFeedback With {.System = s, .Adres = 11 + i}, m_Blocks(i), 1, 1)
+            Next
+            Dim lok As Train = m_Engine.Trains.AddNew()
+            lok.Address = 3
+            m_Blocks(0).CurrentTrain = lok
+            Dim tt As TimeTable = m_Engine.TimeTables.AddNew()
+            m_Engine.TimeTables.Add(tt)
+            Wpis(tt, TimeTableNode.Types.FromBlockToBlock, TimeTableNode.TimeModes.StartTime, m_Blocks(0), Block.BlockEnds.RightTopEnd, m_Blocks(3), Block.BlockEnds.LeftBottomEnd)
+            Wpis(tt, TimeTableNode.Types.FromBlockToBlock, TimeTableNode.TimeModes.WaitTime, m_Blocks(3), Block.BlockEnds.LeftBottomEnd, m_Blocks(0), Block.BlockEnds.RightTopEnd)
+            Wpis(tt, TimeTableNode.Types.WaitForTrainInBlock, TimeTableNode.TimeModes.WaitTime, m_Blocks(0), Block.BlockEnds.RightTopEnd).WaitForTrainEnter = True
+            Try
+                m_Engine.EditMode = False
+                m_Engine.ConnectToDCCSystems()
+                m_Engine.PowerStatus_Set(DccEngine.PowerStatuses.Status_0Normalny, Nothing)
+                st.Command("fb 11 on")
+                tt.DoSTART(False)
+                WaitFor(Function() lok.Speed > 0)
+                st.Command("fb 14 on")
+                st.Command("fb 11 off")
+                WaitFor(Function() tt.Nodes(1).DepartureTime IsNot Nothing, 30)
+                Assert.That(tt.Nodes(1).ArrivalTime, [Is].Not.Null)
+                st.Command("fb 11 on")
+                st.Command("fb 14 off")
+                WaitFor(Function() tt.Status = TimeTable.Statuses.Stopped, 30)
+                Assert.That(tt.Nodes(2).ArrivalTime, [Is].Not.Null)
+                Assert.That(m_Blocks(0).CurrentTrain, [Is].SameAs(lok))
+            Finally
+                m_Engine.DisconnectFromDCCSystems()
+            End Try
+        End Using
+    End Sub
+
+    Private Function Wpis(tt As TimeTable, typ As TimeTableNode.Types, tryb As TimeTableNode.TimeModes, z As Block, zKonca As Block.BlockEnds, Optional doBloku As Block = Nothing, Optional doKonca As Block.BlockEnds = Nothing) As TimeTableNode
+        Dim n As New TimeTableNode(tt) With {.Type = typ, .TimeMode = tryb, .Time = Nothing}
+        tt.Nodes.Add(n)
+        Dim b As New TimeTableBlock(n, TimeTableBlock.BlockTypes.StartBlock) With {.Block = z, .BlockEnd = zKonca}
+        If doBloku IsNot Nothing Then b = New TimeTableBlock(n, TimeTableBlock.BlockTypes.EndBlock) With {.Block = doBloku, .BlockEnd = doKonca}
+        Return n
+    End Function
+
 End Class

@@ -794,6 +794,7 @@ Public Class ECoSSystem
         If Not Lok.SystemDCC_Connected Then
             'ultimo, richiedo la view
             If Lok.SystemDCC_Id IsNot Nothing Then SendSynch("request(" & Lok.SystemDCC_Id & ", view)", "Set view on Engine: " & Lok.SystemDCC_Id)
+            Lok.SystemDCC_Connected = True
         End If
 
         If Not existing Then
