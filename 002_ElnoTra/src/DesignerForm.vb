@@ -75,9 +75,10 @@ Public Class DesignerForm
 
     Private Sub GlobalVariablesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GlobalVariablesToolStripMenuItem.Click
         Try
-            Dim Gf As New Globals_Form
-            Gf.OurGlobals = OurEngine.GlobalVariables
-            Gf.ShowDialog(Me)
+            Using Gf As New Globals_Form
+                Gf.OurGlobals = OurEngine.GlobalVariables
+                Gf.ShowDialog(Me)
+            End Using
             If (Not OurDesignerCtr Is Nothing) Then
                 If (Not OurDesignerCtr.loader Is Nothing) Then
                     ' Refresh after the dialog so the loaded workflow sees edited globals, but
