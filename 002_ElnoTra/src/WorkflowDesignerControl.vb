@@ -69,7 +69,6 @@ Public Class WorkflowDesignerControl
     Public Sub LoadWorkflow(ByVal ourWFEvent As WelraTix.WFEvent)
         Me.SuspendLayout()
         Dim designSurface As DesignSurface
-        designSurface = New DesignSurface
         designSurface = New DesignSurface()
 
 
@@ -108,6 +107,9 @@ Public Class WorkflowDesignerControl
                     AddHandler selectionService.SelectionChanged, AddressOf OnSelectionChanged
                 End If
             End If
+        End If
+        If (Me.designSurface IsNot designSurface) Then
+            designSurface.Dispose()
         End If
         Me.ResumeLayout(True)
 
