@@ -177,7 +177,7 @@ Partial Public Class Block_SetPassage
             If Block Is Nothing Then Throw New ApplicationException(String.Format(My.Resources.Block_StartTrain_CantFind, BlockName))
         Else
             ' 1-based: with 8 blocks, 8 selects Blocks(7) and 9 throws CantFind2.
-            If BlockOrdinalNo > wf.Engine.Blocks.Count Then
+            If BlockOrdinalNo < 1 OrElse BlockOrdinalNo > wf.Engine.Blocks.Count Then
                 Throw New ApplicationException(My.Resources.Block_StartTrain_CantFind2)
             End If
             Block = wf.Engine.Blocks(Me.BlockOrdinalNo - 1)
@@ -202,7 +202,7 @@ Partial Public Class Block_SetPassage
             Next
             If Block2 Is Nothing Then Throw New ApplicationException(String.Format(My.Resources.Block_StartTrain_CantFind, Block2Name))
         Else
-            If Block2OrdinalNo > wf.Engine.Blocks.Count Then
+            If Block2OrdinalNo < 1 OrElse Block2OrdinalNo > wf.Engine.Blocks.Count Then
                 Throw New ApplicationException(My.Resources.Block_StartTrain_CantFind2)
             End If
             Block2 = wf.Engine.Blocks(Me.Block2OrdinalNo - 1)
