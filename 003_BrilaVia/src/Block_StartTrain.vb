@@ -131,7 +131,7 @@ Partial Public Class Block_StartTrain
         Else
             ' BlockOrdinalNo is 1-based: with 5 blocks, 5 selects Blocks(4) and 6 throws
             ' CantFind2.
-            If BlockOrdinalNo > wf.Engine.Blocks.Count Then
+            If BlockOrdinalNo < 1 OrElse BlockOrdinalNo > wf.Engine.Blocks.Count Then
                 Throw New ApplicationException(My.Resources.Block_StartTrain_CantFind2)
             End If
             bk = wf.Engine.Blocks(BlockOrdinalNo - 1)
