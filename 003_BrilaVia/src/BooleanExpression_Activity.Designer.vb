@@ -6,7 +6,7 @@ Partial Public Class BooleanExpression_Activity
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Sub InitializeComponent()
-        Me.Name = "VariableSet_Activity"
+        Me.Name = "BooleanExpression_Activity"
     End Sub
 
 #End Region

@@ -261,6 +261,7 @@ Public Class DoubleExpression_Activity
         ' arguments.
         WfBase.ActiveBlock = oldb
         WfBase.ActiveTrain = oldt
+        Try
         If Not String.IsNullOrEmpty(SaveAs_ActiveBlockName) Then
             WfBase.ActiveBlock = WfBase.Engine.BlockByName(SaveAs_ActiveBlockName)
         End If
@@ -275,10 +276,12 @@ Public Class DoubleExpression_Activity
         ' the Boolean and Double outputs are already written.
         SaveAsInteger = value
         SaveAsString = value.ToString
+        Finally
         ' This restore runs on both paths, so later activities see the block and train that were
         ' active before this one ran.
         WfBase.ActiveBlock = oldb
         WfBase.ActiveTrain = oldt
+        End Try
         Return ActivityExecutionStatus.Closed
     End Function
 
@@ -303,6 +306,6 @@ Public Class DoubleExpression_Activity
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Sub InitializeComponent()
-        Me.Name = "VariableSet_Activity"
+        Me.Name = "DoubleExpression_Activity"
     End Sub
 End Class

@@ -15,7 +15,7 @@ Partial Public Class IntegerExpression_Activity
 #Region "Designer generated code - do not modify"
     <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
     Private Sub InitializeComponent()
-        Me.Name = "VariableSet_Activity"
+        Me.Name = "IntegerExpression_Activity"
                 
     End Sub
 
