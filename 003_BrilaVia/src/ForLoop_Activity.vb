@@ -182,8 +182,9 @@ Public Class ForLoop_Activity
                 Dim childContext As ActivityExecutionContext = context.ExecutionContextManager.CreateExecutionContext(Me.EnabledActivities(0))
                 childContext.Activity.RegisterForStatusChange(Activity.ClosedEvent, DirectCast(Me, IActivityEventListener(Of ActivityExecutionStatusChangedEventArgs)))
                 childContext.ExecuteActivity(childContext.Activity)
+                Return True
             End If
-            Return True
+            Return False
         End If
     End Function
 
