@@ -376,6 +376,7 @@ Public Shadows Property Operation4() As Operations
 
         ' The save overrides are independent of the argument overrides. A result can be computed
         ' in one block's context and stored in another's.
+        Try
         If Not String.IsNullOrEmpty(SaveAs_ActiveBlockName) Then
             wf.ActiveBlock = wf.Engine.BlockByName(SaveAs_ActiveBlockName)
         End If
@@ -397,10 +398,12 @@ Public Shadows Property Operation4() As Operations
         ' ArgumentException, and Infinity or values beyond TimeSpan's range throw
         ' OverflowException.
         SaveAsTimeSpan = System.TimeSpan.FromSeconds(result) ' zapisz jako czas w sekundach
+        Finally
         ' Restore the context again so that neither override carries over to later steps that read
         ' ActiveBlock or ActiveTrain.
         wf.ActiveBlock = saveblk
         wf.ActiveTrain = savetrn
+        End Try
         Return ActivityExecutionStatus.Closed
     End Function
 
