@@ -19,7 +19,7 @@ Public Class StringExpression_Activity
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Sub InitializeComponent()
-        Me.Name = "VariableSet_Activity"
+        Me.Name = "StringExpression_Activity"
     End Sub
 
 #End Region
@@ -364,9 +364,12 @@ Public Class StringExpression_Activity
         If (Not String.IsNullOrEmpty(SaveAs_ActiveBlockName)) Then ws.ActiveBlock = ws.Engine.BlockByName(SaveAs_ActiveBlockName)
         If (Not String.IsNullOrEmpty(SaveAs_ActiveTrainName)) Then ws.ActiveTrain = ws.Engine.TrainByName(SaveAs_ActiveTrainName)
 
-        SaveAsBoolean = Boolean.Parse(rvalue)
-        SaveAsDouble = Double.Parse(rvalue)
-        SaveAsInteger = Integer.Parse(rvalue)
+        Dim parsedBoolean As Boolean
+        Dim parsedDouble As Double
+        Dim parsedInteger As Integer
+        If Boolean.TryParse(rvalue, parsedBoolean) Then SaveAsBoolean = parsedBoolean
+        If Double.TryParse(rvalue, parsedDouble) Then SaveAsDouble = parsedDouble
+        If Integer.TryParse(rvalue, parsedInteger) Then SaveAsInteger = parsedInteger
         ' The SaveAs properties are assigned while the SaveAs overrides are active, so the values
         ' go to the named block or train rather than the executing one.
         SaveAsString = rvalue
