@@ -239,7 +239,9 @@ Public Class WFEngine
 
                         ' This list's events were removed while it waited in the queue, so it ends
                         ' here.
-                        result.DoneCallback_SyncCtx.Send(result.DoneCallback, result.EventContext)
+                        If result.DoneCallback IsNot Nothing Then
+                            result.DoneCallback_SyncCtx.Send(result.DoneCallback, result.EventContext)
+                        End If
                     Else
                         'Inicjacja runnera
                         result.CurrEvent = result.EventList(0)
@@ -259,13 +261,21 @@ Public Class WFEngine
         RunEvent(ev, Nothing, ctx)
     End Sub
     Private Sub RunEvent(ByVal ev As WFEvent, ByVal qi As ListItem, ByVal ctx As WFEventContext)
-        If ev Is Nothing OrElse ev.WorkflowXoml Is Nothing Then Exit Sub
+        If ev Is Nothing OrElse ev.WorkflowXoml Is Nothing Then
+            If qi IsNot Nothing Then EndQueueItem(qi)
+            Exit Sub
+        End If
 
         If ev.Engine Is Nothing Then Throw New ArgumentNullException("env.Engine")
 
         ' Runs before every event. When no event has NeedCompile set, CompileAll writes no files
         ' and returns at once.
-        CompileAll(ev.Engine, Nothing)
+        Try
+            CompileAll(ev.Engine, Nothing)
+        Catch
+            If qi IsNot Nothing Then EndQueueItem(qi)
+            Throw
+        End Try
 
         If Not ev.Cache_CompiledType Is Nothing Then
             ' Keys must match public property names of WorkflowBase and the generated Globals
@@ -290,6 +300,21 @@ Public Class WFEngine
             ' nothing.
             If qi IsNot Nothing Then qi.Instance = WFInst
             WFInst.Start()
+        ElseIf qi IsNot Nothing Then
+            EndQueueItem(qi)
+        End If
+    End Sub
+
+    Private Sub EndQueueItem(ByVal qi As ListItem)
+        Monitor.Enter(EventsList)
+        Try
+            EventsList.Remove(qi)
+        Finally
+            Monitor.Exit(EventsList)
+        End Try
+
+        If qi.DoneCallback IsNot Nothing Then
+            qi.DoneCallback_SyncCtx.Send(qi.DoneCallback, qi.EventContext)
         End If
     End Sub
 
