@@ -105,6 +105,7 @@ Public Class ItemValuesSelected
     For Each ips As ItemValuesSelected In l
       If (ips.Values.Count > 0) Then
         For Each Value As ItemValue In ips.Values
+          If (Value Is Nothing) Then Continue For
           If (c) Then c = False Else sb.Append("|")
           sb.Append(ips.Prop.Name)
           sb.Append(":")
