@@ -48,7 +48,7 @@ Public Class Collector
             ' jeœli by³a kolekcja obrazków to przenieœ je do nowej lokalizacji
             If BackUpPath IsNot Nothing AndAlso BackUpPath.Length > 0 Then
                 For Each itm As Item In Items
-                    If itm.SubDir.Length > 0 Then
+                    If itm.SubDir.Length > 0 AndAlso System.IO.Directory.Exists(Item.SubDir_FullPath(BackUpPath, itm.SubDir)) Then
                         Item.CopySubDir( _
                             Item.SubDir_FullPath(BackUpPath, itm.SubDir), _
                             Item.SubDir_FullPath(NewPath, itm.SubDir), _
@@ -342,7 +342,9 @@ Public Class Collector
 
     Shared Function LoadFromFile(ByVal FileName As String) As Collector
         ' nowy formater
-        Return LoadFromStream(New System.IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read))
+        Using fs As New System.IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            Return LoadFromStream(fs)
+        End Using
     End Function
 
     Shared Function LoadFromStream(ByVal str As IO.Stream) As Collector
@@ -606,7 +608,7 @@ Public Class Collector
                                 For Each asso As ItemAssociation In itm.Assocations
                                     If asso.ItemValue.ItemProperty Is prop Then
                                         ' Znalezliœmy ...
-                                        f.Write(asso.ItemValue.Value)
+                                        CSVString(f, Convert.ToString(asso.ItemValue.Value))
                                         Exit For
                                     End If
                                 Next
@@ -651,6 +653,7 @@ Public Class Collector
             For Each pv As ItemValuesSelected In f
                 Dim Count As Integer = 0
                 For Each v As ItemValue In pv.Values
+                    If v Is Nothing Then Continue For
                     Count += v.Assocations.Count
                 Next
                 pv.Count = Count
@@ -658,6 +661,7 @@ Public Class Collector
             f.Sort(AddressOf Comparison_PropItemCount)
 
             For Each v As ItemValue In f.Item(0).Values
+                If v Is Nothing Then Continue For
                 For Each a As ItemAssociation In v.Assocations
                     BackGrupa.Add(a.Item)
                 Next
@@ -670,6 +674,7 @@ Public Class Collector
                     ' Przez kolekcje values
                     Dim AssoFound As Boolean = False
                     For Each v As ItemValue In f.Item(p).Values
+                        If v Is Nothing Then Continue For
                         If v.Assocations.Count < itm.Assocations.Count Then
                             For Each asso As ItemAssociation In v.Assocations
                                 If itm Is asso.Item Then
