@@ -81,11 +81,15 @@ Public Class ItemProperty_List
             m_Group.Collector.Dirty = True
         End If
         If Me.IsInMoving = False Then
-            If Me.Group Is Nothing Then
+            If Me.Group IsNot Nothing Then
+                Dim removedShowProperties As New System.Collections.Generic.List(Of SymeDor.ShowProperty)
                 For Each showProperty As SymeDor.ShowProperty In m_Group.Collector.ShowProperties
                     If showProperty.ItemProperty Is v Then
-                        m_Group.Collector.ShowProperties.Remove(showProperty)
+                        removedShowProperties.Add(showProperty)
                     End If
+                Next
+                For Each showProperty As SymeDor.ShowProperty In removedShowProperties
+                    m_Group.Collector.ShowProperties.Remove(showProperty)
                 Next
                 v.m_Group = Nothing
             End If
