@@ -48,7 +48,7 @@ Imports System.Drawing.Design
             ' On a read-only collector the assignment is ignored without an error.
             If m_Collector.IsReadOnly Then Exit Property
 
-            If value IsNot Nothing AndAlso Parent IsNot Nothing AndAlso value.Collector IsNot Parent.Collector Then
+            If value IsNot Nothing AndAlso value.Collector IsNot m_Collector Then
                 Throw New ArgumentException( _
                     "Parent from other Collector!")
             End If
