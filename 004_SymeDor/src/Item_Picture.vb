@@ -141,7 +141,7 @@ Public Class ItemPicture_List
 #Region " Konstruktory "
     Public ReadOnly Property ItemRef() As Item
         Get
-            Return m_ItemRef
+            Return m_Item
         End Get
     End Property
 
