@@ -85,12 +85,13 @@ Imports System.Xml
     End Get
     Set(ByVal value As String)
       ' Renaming the folder first copies its files into the new folder and deletes them from the
-      ' old one. Only then does the name change. A blank old name or a missing base path skips the
-      ' move. VB string comparison treats Nothing and "" as equal, so swapping one for the other
-      ' is no change.
+      ' old one. Only then does the name change. A blank old or new name, a missing old folder or a
+      ' missing base path skips the move. VB string comparison treats Nothing and "" as equal, so
+      ' swapping one for the other is no change.
       If m_SubDir <> value AndAlso Not m_Collector.IsReadOnly Then
         'zmiana subdir - czy w obecnym jest coś
-        If (Me.SubDir.Length > 0) AndAlso (Not Me.Collector.BasePath Is Nothing) Then
+        If (Me.SubDir.Length > 0) AndAlso (Not Me.Collector.BasePath Is Nothing) AndAlso Not String.IsNullOrEmpty(value) _
+        AndAlso System.IO.Directory.Exists(SubDir_FullPath(Me.Collector.BasePath, Me.SubDir)) Then
           CopySubDir(SubDir_FullPath(Me.Collector.BasePath, Me.SubDir), SubDir_FullPath(Me.Collector.BasePath, value), True, True)
         End If
         m_SubDir = value
@@ -428,6 +429,7 @@ Imports System.Xml
     If value Is Nothing Then
       If Not itmA Is Nothing Then
         itmA.Item.Assocations.Remove(itmA)
+        UstawDirty()
       End If
     Else
       If itmA Is Nothing Then
@@ -450,7 +452,7 @@ Imports System.Xml
   Public Sub SetValue_One_FromObject(ByVal p As ItemProperty, ByVal value As Object)
     If Me.Collector.IsReadOnly Then Return
     Dim itm As ItemValue = Nothing
-    If (p.Type = ItemPropertyTypes.Type_Color) AndAlso p.AutoAddNewValues AndAlso (TypeOf value Is Drawing.Color) Then
+    If (p.Type = ItemPropertyTypes.Type_Color) AndAlso (TypeOf value Is Drawing.Color) Then
       'ielsi kolor
       If Not value Is Nothing Then
         For Each val As ItemValue In p.Values
