@@ -140,8 +140,9 @@ Public Class ItemProperty
             If value = m_AutoAddNewValues OrElse m_Collector.IsReadOnly Then Exit Property
             m_AutoAddNewValues = value
             ' Setting AutoAddNewValues also sets AutoDeleteValues to the same value, so the two
-            ' flags move together. UstawDirty is reached only through the AutoDeleteValues setter.
-            AutoDeleteValues = value
+            ' flags move together. UstawDirty is called directly when AutoDeleteValues already
+            ' holds the value, otherwise through the AutoDeleteValues setter.
+            If value = m_AutoDeleteValues Then UstawDirty() Else AutoDeleteValues = value
         End Set
     End Property
     ''' <summary>
@@ -284,7 +285,7 @@ Public Class ItemProperty
             Return m_CantBeDeleted
         End Get
         Set(ByVal value As Boolean)
-            If value = m_CantBeDeleted OrElse m_Collector.IsReadOnly Then Exit Property
+            If value = m_CantBeDeleted OrElse m_CantBeDeleted OrElse m_Collector.IsReadOnly Then Exit Property
             m_CantBeDeleted = value
             UstawDirty()
         End Set
