@@ -220,7 +220,8 @@ Public Class ReportGroupField_List
             item.Section = Me.m_Section
             MyBase.InsertItem(index, item)
         Catch ex As System.Exception
-            MyBase.RemoveItem(index)
+            Dim insertedAt As Integer = Me.IndexOf(item)
+            If insertedAt >= 0 Then MyBase.RemoveItem(insertedAt)
             item.Section = Nothing
             Throw
         End Try
