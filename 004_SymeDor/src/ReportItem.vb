@@ -344,9 +344,9 @@ Public Class ReportItem
         End Get
         Set(ByVal Value As LinearGradientMode)
             If Value <> m_TextFillMode Then
-                OnPropertyChanging("TextMode", Value)
+                OnPropertyChanging("TextFillMode", Value)
                 m_TextFillMode = Value
-                OnPropertyChanged("TextMode")
+                OnPropertyChanged("TextFillMode")
             End If
         End Set
     End Property
@@ -379,9 +379,9 @@ Public Class ReportItem
             ' Nothing throws, but an empty name is accepted.
             If Value Is Nothing Then Throw New ArgumentNullException("TextFont")
             If m_TextFontName <> Value Then
-                OnPropertyChanging("TextFont", Value)
+                OnPropertyChanging("TextFontName", Value)
                 m_TextFontName = Value
-                OnPropertyChanged("TextFont")
+                OnPropertyChanged("TextFontName")
             End If
         End Set
     End Property
@@ -394,9 +394,9 @@ Public Class ReportItem
         End Get
         Set(ByVal Value As Boolean)
             If m_TextStrikeout <> Value Then
-                OnPropertyChanging("TextOverline", Value)
+                OnPropertyChanging("TextStrikeout", Value)
                 m_TextStrikeout = Value
-                OnPropertyChanged("TextOverline")
+                OnPropertyChanged("TextStrikeout")
             End If
         End Set
     End Property
@@ -773,7 +773,7 @@ Public Class ReportItem_List
 
                 MyBase.InsertItem(index, item)
             Catch ex As Exception
-                MyBase.RemoveItem(index)
+                If index < Me.Count AndAlso Me(index) Is item Then MyBase.RemoveItem(index)
                 item.Section = Nothing
                 Throw
             End Try
