@@ -252,7 +252,7 @@ Public Class ReportSection_List
       item.Report = m_Report
       MyBase.InsertItem(index, item)
     Catch ex As Exception
-      MyBase.RemoveItem(index)
+      If (index < Count AndAlso Me(index) Is item) Then MyBase.RemoveItem(index)
       item.Report = Nothing
       Throw
     End Try
@@ -344,7 +344,7 @@ Public Class Report_List
       item.Collector = m_Collector
       MyBase.InsertItem(index, item)
     Catch ex As Exception
-      MyBase.RemoveItem(index)
+      If (index < Count AndAlso Me(index) Is item) Then MyBase.RemoveItem(index)
       item.Collector = Nothing
       Throw
     End Try
