@@ -459,7 +459,10 @@ Public Class AutoRun
                     Me.AktLokomotywa = WskazanyBlok.CurrentOrVirtualTrain
                 End If
             Else
-                If Me.Bloki.Count = 0 Then Exit Sub
+                If Me.Bloki.Count = 0 Then
+                    Me.Wykonaj_Koniec(False)
+                    Exit Sub
+                End If
                 ' A random starting index spreads the first departures. The index is advanced
                 ' before it is read, so the block after it is tried first.
                 Me.AktNrBloku = DccEngine.Rand(Me.Bloki.Count)
@@ -888,6 +891,7 @@ Public Class AutoRun
                 Dim timer2 As New Timer.TimerWpis( _
                         Timer.TimerWpis.FlagList.Normal, _
                 AddressOf Wykonaj_Runde)
+                Me.m_Timer = timer2
                 Engine.Timer.Dodaj(timer2, Date.Now)
             Else
                 ' Routes are set starting with the first leg on the stack.
@@ -982,7 +986,7 @@ Public Class AutoRun
         If arg.WasException IsNot Nothing Then
             Me.Log(My.Resources.AutoPrzejazdy_UstawPrzebieg_CantApply)
             Me.Engine.Log_Exception(arg.WasException, "SetRoute: ")
-            Me.Wykonaj_NastepnyRaz(False)
+            If Me.isRunning Then Me.Wykonaj_NastepnyRaz(False)
             Exit Sub
         End If
 
