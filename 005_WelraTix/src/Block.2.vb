@@ -349,7 +349,7 @@ Partial Public Class Block
                     If CurrentTrainStatus <> TrainStatuses.StopOrMissing Then Throw New ApplicationException(My.Resources.PlanszaBlok_SetDir2_LocoOnMove) 'Zabezpieczenie przed obroceniem lok na bloku w ktorym jedzie
                     Dim oldVal As BlockEnds = m_CurrentTrainRunningDirection
                     m_CurrentTrainRunningDirection = value
-                    If m_CurrentTrainRunningDirection <> value Then
+                    If oldVal <> value Then
                         Engine.SRCPSever_SendToInfos(New IRemoteClient.ClientToServerMessage(IRemoteClient.ClientToServerMessage.Operations.Block_Status, Me, Me.CurrentTrainStatus, Me.CurrentTrainRunningDirection), Nothing)
                     End If
                 End SyncLock
