@@ -178,10 +178,8 @@ Partial Public Class Block
             m_SignalSetDelay_Max = info.GetInt32("SignalSetDelay_Max")
         End If
 
-        ' This branch compares with VERSION rather than a fixed number, so raising VERSION makes
-        ' streams written at the previous version skip these two lists and get fresh empty ones
-        ' instead.
-        If Wersja >= VERSION Then
+        ' The feedback lists were added in version 20, so older streams get fresh empty ones instead.
+        If Wersja >= 20 Then
             Event_OnFeedbackOn = DirectCast(info.GetValue("Event_OnFeedbackOn", GetType(WFEvent_List)), WFEvent_List)
             If Event_OnFeedbackOn Is Nothing Then
                 Event_OnFeedbackOn = New WFEvent_List(m_Engine, EventList, My.Resources.PlanszaBlok_Event_OnFeedbackOn_Name)
