@@ -15,7 +15,7 @@ Partial Public Class Block
         If Engine IsNot Nothing Then
             Engine.CheckMainThread()
         End If
-        If Engine.isRemoteMode Then
+        If Engine IsNot Nothing AndAlso Engine.isRemoteMode Then
             Return
         End If
         Select Case CurrentTrainStatus
@@ -94,13 +94,11 @@ Partial Public Class Block
         Return Info.ret
     End Function
     Public Sub RUN(ByVal info As STARTInfo)
-        If Engine IsNot Nothing AndAlso Engine.isRemoteMode Then
-            If info.ServerCtx Is Nothing OrElse info.ServerCtx.isFromRemoteServer = False Then
+        If Engine IsNot Nothing AndAlso Engine.isRemoteMode AndAlso (info.ServerCtx Is Nothing OrElse info.ServerCtx.isFromRemoteServer = False) Then
                 Engine.RemoteClient_SendOperationToServer(New IRemoteClient.ClientToServerMessage(IRemoteClient.ClientToServerMessage.Operations.Block_Run, Me, _
                                                                                                   IIf(info.Direction = STARTInfo_Direction.LeftBottomEnd, BlockEnds.LeftBottomEnd, BlockEnds.RightTopEnd), _
                                                                                                   info.Mode))
                 Return
-            End If
         Else
             ' SynchronizationContext.Send runs RUN_OnMainThread synchronously, so info.ret is
             ' already filled in when the caller reads it.
