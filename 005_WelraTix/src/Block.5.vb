@@ -346,7 +346,7 @@ Partial Public Class Block
 
         If Me.CurrentTrain IsNot Nothing Then
             ' Events run in this order: the block's BeforeBlockEnter, then the train's
-            ' OnBlockEnter, then the main entry handling.
+            ' BeforeBlockEnter, then the main entry handling.
             Event_BeforeBlockEnter.RunEvents(AddressOf Ruch_OnWjechanoDoBloku_SecondBeforeEvent, New WFEventContext(Engine, Me.CurrentTrain, Me))
         Else
             Ruch_OnWjechanoDoBloku_Main()
@@ -355,7 +355,7 @@ Partial Public Class Block
 
     Private Sub Ruch_OnWjechanoDoBloku_SecondBeforeEvent(ByVal _Context As Object)
         Dim EventContext As WFEventContext = CType(_Context, WFEventContext)
-        EventContext.ActiveTrain.Event_OnBlockEnter.RunEvents(AddressOf Ruch_OnWjechanoDoBloku_Main, EventContext)
+        EventContext.ActiveTrain.Event_BeforeBlockEnter.RunEvents(AddressOf Ruch_OnWjechanoDoBloku_Main, EventContext)
     End Sub
 
     Private Sub Ruch_OnWjechanoDoBloku_Main(Optional ByVal _Context As Object = Nothing)
@@ -545,7 +545,8 @@ Partial Public Class Block
                         InitSpeed = .Predkosc28ToPredkosc(nextSpeed)
                     ElseIf Me.CurrentTrainRunningDirection = BlockEnds.LeftBottomEnd AndAlso Me.SpeedOnPassingBy_ToLeftBottomEnd <> 0 Then
                         Dim limitSpeed As Integer = Me.SpeedLimitCheck(Me.CurrentTrain, Me.SpeedOnPassingBy_ToLeftBottomEnd, Me.SpeedOnPassingBy_ToLeftBottomEnd_LimitType)
-                        InitSpeed = .PredkoscKmH2Predkosc(limitSpeed, Not .DriveForward)
+                        nextSpeed = .PredkoscKmH2Predkosc28(limitSpeed, Not .DriveForward)
+                        InitSpeed = .Predkosc28ToPredkosc(nextSpeed)
                     End If
 
                     ' The signal's maximum speed caps the pass-through speed when it is lower.
