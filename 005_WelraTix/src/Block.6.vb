@@ -262,6 +262,7 @@ Partial Public Class Block
 
                         If Not jb.CreateToCell(t, WKierunku) Then
                             '...docelowo ustawiony jednym kliknieciem - na skrecany lokomotywownik
+                            jb.Engine = Nothing
 
                             Dim poctki As New List(Of Route.CreateToMultiCells_DestinationCells)
 
@@ -284,6 +285,7 @@ Partial Public Class Block
                             If jb.CreateToMultiCells(poctki.ToArray, ListWsp) Then
                                 jb = ListWsp(0)
                             Else
+                                jb.Engine = Nothing
                                 jb = Nothing
                             End If
                         End If
@@ -311,6 +313,7 @@ Partial Public Class Block
                                 '...looking for more complex/other path
                                 Dim Tn As Turntable = CType(Cells(0), Turntable)
                                 For Each Cornerek As Turntable.CornerInfo In Tn.GetAllCorners
+                                    ls.Engine = Nothing
                                     ls = New Route(True, Engine)
                                     If ls.CreateToBlock(t, Cornerek.Corner, True, True) Then
                                         Exit For
