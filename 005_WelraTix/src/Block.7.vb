@@ -189,6 +189,7 @@ Czytaj1:
         ' posts.
         If Me.Cells.Count <= 2 Then
           ' nie rysuj. Pociąg nie mieści się
+          If ia IsNot Nothing Then ia.Dispose()
           GoTo Czytaj_Train
         End If
 
@@ -318,10 +319,13 @@ Czytaj1:
                                Brushes.Black, _
                                rf, _
                                sf)
+              ft1.Dispose()
+              sf.Dispose()
             End If
           End If
         End If
       End If
+      If ia IsNot Nothing Then ia.Dispose()
 
     End If
 
@@ -352,6 +356,7 @@ Czytaj_Train:
                            bshNazwa, _
                            CType(AktY2 + 1, Single), _
                            CType(wnetrze.Y + par.HalfLineWidth + 1, Single))
+          bshNazwa.Dispose()
 
           bshNazwa = New SolidBrush(Color.FromArgb(153, 0, 0, 0))
           par.g.DrawString(Me.Name, _
@@ -359,6 +364,8 @@ Czytaj_Train:
                            bshNazwa, _
                            CType(AktY2, Single), _
                            CType(wnetrze.Y + par.HalfLineWidth, Single))
+          bshNazwa.Dispose()
+          ft1.Dispose()
 
         Else
           Dim Przesuniecie, AktY2 As Integer
@@ -381,6 +388,7 @@ Czytaj_Train:
                                  wnetrze.Height - ft1.Height - 1, Single), _
                            CType(AktY2 + 1, Single), _
                            sf)
+          bshNazwa.Dispose()
           bshNazwa = New SolidBrush(Color.FromArgb(153, 0, 0, 0))
           par.g.DrawString(Me.Name, _
                            ft1, _
@@ -389,6 +397,9 @@ Czytaj_Train:
                                  wnetrze.Height - ft1.Height, Single), _
                            CType(AktY2, Single), _
                            sf)
+          bshNazwa.Dispose()
+          ft1.Dispose()
+          sf.Dispose()
         End If
       End If
 
@@ -551,7 +562,7 @@ Czytaj_Train:
       ' Same rule as the right/top post: stop at the corner, or cut flat when the block does not
       ' stop there.
       If Not Me.DontStopOnEnd(BlockEnds.LeftBottomEnd) Then
-        tor.Rog2Point(tor.Corner1b, wnetrze, AktX, AktY, 0, Srednica, False)
+        tor.Rog2Point(tor.Corner1b, wnetrze, AktX, AktY, 0, 0, False)
         pts1(AktIdx).X = AktX
         pts1(AktIdx).Y = AktY
         pts2(AktIdx2) = pts1(AktIdx)
@@ -598,6 +609,10 @@ Czytaj_Train:
     End If
 #End Region
 
+    pn.Dispose()
+    pnZ.Dispose()
+    bsh.Dispose()
+    bshZ.Dispose()
 
     Exit Sub
 
