@@ -148,6 +148,7 @@ Imports CydaRio
                 End If
             Next
         End If
+        Me.UstawDirty()
     End Sub
 
     ''' <summary>
@@ -1032,12 +1033,20 @@ End Class  ' ===================================================================
         Dim i As CVSetCV = CType(ee.NewObject, CVSetCV)
         Dim n As Integer = 1
 
-        For Each t As CVSetCV In Me
-            ' The new number is one above the highest in this group and never below 1. Numbers 2,
-            ' 5 and 29 give 30, and an empty group gives 1. An entry at Integer.MaxValue makes the
-            ' addition throw OverflowException.
-            If t.Numer >= n Then n = t.Numer + 1
-        Next
+        ' The new number is one above the highest in every group of the owning CVSet (only this
+        ' group while it is in no list) and never below 1. Numbers 2, 5 and 29 give 30, and no
+        ' entries give 1. An entry at Integer.MaxValue makes the addition throw OverflowException.
+        If Not Me.Group Is Nothing AndAlso Not Me.Group.Lista Is Nothing Then
+            For Each gr As CVSetGroup In Me.Group.Lista
+                For Each t As CVSetCV In gr.CVs
+                    If t.Numer >= n Then n = t.Numer + 1
+                Next
+            Next
+        Else
+            For Each t As CVSetCV In Me
+                If t.Numer >= n Then n = t.Numer + 1
+            Next
+        End If
         i.Numer = n
 
         MyBase.OnAddingNew(ee)
