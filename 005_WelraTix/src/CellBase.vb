@@ -1007,6 +1007,7 @@ Public MustInherit Class CellBase
             par.g.DrawLine(Pen, Punkty(5), Punkty(6))
             par.g.DrawLine(Pen, Punkty(4), Punkty(3))
         End If
+        Pen.Dispose() : Brush.Dispose()
     End Sub
 
     Protected Sub Rysuj_PolKreski(ByVal par As Sheet_DrawParam, ByVal wnetrze As Rectangle, ByVal rogA As Corners)
@@ -1024,6 +1025,7 @@ Public MustInherit Class CellBase
         par.g.FillPolygon(Brush, Punkty)
         par.g.DrawLine(Pen, Punkty(2), Punkty(3))
         par.g.DrawLine(Pen, Punkty(4), Punkty(0))
+        Pen.Dispose() : Brush.Dispose()
     End Sub
 
 
@@ -1123,6 +1125,7 @@ Public MustInherit Class CellBase
             End If
 
         End If
+        Pen.Dispose() : Brush.Dispose()
     End Sub
 
     ''' <summary>
