@@ -909,15 +909,15 @@ Namespace DDW
                 ' The read fills only the free tail of the buffer. A complete line is always taken
                 ' out above before the next read.
                 ile = kanal.Read(bufIn, bufInDlug, UBound(bufIn) - bufInDlug + 1)
+                ' A read of zero bytes while the buffer had free space means the server closed the socket.
+                ' The empty string is the signal that Odbierz(ByRef) turns into code 699.
+                If ile = 0 AndAlso UBound(bufIn) - bufInDlug + 1 > 0 Then
+                    Return ""
+                End If
                 ' When the buffer had no free space, it grows to twice its length plus one (2001
                 ' -> 4003 bytes) and keeps the bytes already received.
                 If UBound(bufIn) - bufInDlug + 1 = 0 Then
                     ReDim Preserve bufIn(bufIn.Length * 2)
-                End If
-                ' A read of zero bytes with nothing buffered means the server closed the socket.
-                ' The empty string is the signal that Odbierz(ByRef) turns into code 699.
-                If ile + bufInDlug = 0 Then
-                    Return ""
                 End If
                 ' A backslash before LF or CR LF marks a continued line, so those bytes become
                 ' spaces and the two lines join into one reply. CR and tab also become spaces. The
@@ -930,7 +930,8 @@ Namespace DDW
                     If i > 1 AndAlso bufIn(i) = 10 AndAlso bufIn(i - 1) = 13 AndAlso bufIn(i - 2) = 92 Then
                         bufIn(i) = 32 : bufIn(i - 1) = 32 : bufIn(i - 2) = 32
                     End If
-                    If bufIn(i) = 13 OrElse bufIn(i) = 9 Then bufIn(i) = 32 ' Zamieniamy tabulatory na spacje, gdyż w DDW miejscami zdarzają się tabulatory jako seperatory.
+                    If bufIn(i) = 9 OrElse (bufIn(i) = 13 AndAlso Not (i > 0 AndAlso bufIn(i - 1) = 92)) Then bufIn(i) = 32 ' Zamieniamy tabulatory na spacje, gdyż w DDW miejscami zdarzają się tabulatory jako seperatory.
+                    If i > 0 AndAlso bufIn(i) <> 10 AndAlso bufIn(i - 1) = 13 Then bufIn(i - 1) = 32
                 Next
                 bufInDlug += ile
             Loop
@@ -949,6 +950,7 @@ Namespace DDW
                     Dim spacja1 As Integer = buf.IndexOf(" "c)
                     If spacja1 > 0 Then
                         Dim spacja2 As Integer = buf.IndexOf(" "c, spacja1 + 1)
+                        If spacja2 < 0 Then spacja2 = buf.Length
                         Dim tmp As String = buf.Substring(spacja1 + 1, spacja2 - spacja1 - 1)
                         If IsNumeric(tmp) Then
                             BufOdp = New Odpowiedz(buf, CInt(tmp))
@@ -971,9 +973,9 @@ Namespace DDW
                     Return True
                 Else
                     ' With NieZglaszajWyjatku the error is only logged and the loop reads the next
-                    ' line instead of returning. The info channel uses this so that one bad line
-                    ' does not end it.
-                    If Not NieZglaszajWyjatku Then Me.DDWSystem.ThrowBlad(BufOdp)
+                    ' line instead of returning, except a lost connection (699), which always
+                    ' throws. The info channel uses this so that one bad line does not end it.
+                    If Not NieZglaszajWyjatku OrElse BufOdp.Numer = 699 Then Me.DDWSystem.ThrowBlad(BufOdp)
                     Me.DDWSystem.Engine.Log.Send(Me.DDWSystem.Nazwa & ": " & BufOdp.Bufor, CydaRio.ILog.MessageType.Error130_WrongDataFromDevice)
                 End If
             Loop
