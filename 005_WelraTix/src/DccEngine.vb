@@ -1400,6 +1400,7 @@ ELSE_block: x.Skip()
             End If
             s.Append(ex.Message)
             If ex.InnerException IsNot Nothing Then
+                ex = ex.InnerException
                 While ex IsNot Nothing
                     s.Append(" (")
                     s.Append(ex.Message)
