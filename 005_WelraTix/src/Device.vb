@@ -954,6 +954,7 @@ Public Class Device
         ' failed change.
         Dim LastParamStanu As ParametryStanu = Me.ParamStanu : Me.ParamStanu = Nothing
         Dim okBw As WiezSystemAPulpit = Nothing
+        If LastParamStanu IsNot Nothing Then
         For Each bw As WiezSystemAPulpit In Me.BindList  'Bind Wyjscia - Change State
             Select Case bw.BindType
                 Case 1
@@ -964,6 +965,7 @@ Public Class Device
                     If CInt(LastParamStanu.ZmianaStanu_OczekiwanyStan) = CInt(Statuses.StatusOff) Then bw.ElementSystemu.ZmianaStanu(0, True, bw, Me, LastParamStanu.ZmianaStanu_SynchStanu, Nothing) : okBw = bw
             End Select
         Next
+        End If
         ' The JestBlad mark makes CanChangeRealState return CanNot_Error until a later state is
         ' applied with BrakBledu.
         Me.PokazBladWgWiezi(okBw, WarningTypes.JestBlad) : Me.Redraw(Nothing)
@@ -1102,7 +1104,9 @@ Public Class Device
         Dim br As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(If(Me.RealStatus = Statuses.StatusOff, Me.ColorOff, Me.ColorOn))
         par.g.FillPolygon(br, p)
         par.g.DrawPolygon(pne, p)
-        par.g.DrawPolygon(New System.Drawing.Pen(System.Drawing.Color.Black, 0), p)
+        Dim pneB As New System.Drawing.Pen(System.Drawing.Color.Black, 0)
+        par.g.DrawPolygon(pneB, p)
+        pneB.Dispose() : pne.Dispose() : br.Dispose()
 
         ' For example, FontSize 10 at 150 percent draws at 15. The name is placed at the bottom
         ' edge, one font height up.
@@ -1112,6 +1116,7 @@ Public Class Device
             par.g.DrawString(KeyName, fo, br, New PointF(CSng(wnetrze.X), CSng(wnetrze.Y)))
         End If
         par.g.DrawString(Me.Name, fo, br, New PointF(CSng(wnetrze.X), CSng(wnetrze.Y + wnetrze.Height - fo.Height)))
+        br.Dispose() : fo.Dispose()
     End Sub
 #End Region
 
