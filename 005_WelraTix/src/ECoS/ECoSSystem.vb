@@ -375,6 +375,7 @@ Public Class ECoSSystem
                         itm = OutputQueue.Dequeue
                     End SyncLock
                     ' Set before sending so that a reply arriving at once can be matched.
+                    itm.StartTime = DateTime.Now
                     CurrentItem = itm
                     SendInternal(itm)
                 Loop
@@ -926,7 +927,7 @@ Public Class ECoSSystem
                 If (flags And Train.SendChanges_Flags.Speed) Then
                     ' An ordinary speed change cancels a pending emergency stop, so no stop
                     ' command is sent below.
-                    If Not (flags And Train.SendChanges_Flags.EmergencyStop) Then 'si vitesse SAUF emergencystop
+                    If CInt(flags And Train.SendChanges_Flags.EmergencyStop) = 0 Then 'si vitesse SAUF emergencystop
                         If lok.EmergencyStop Then
                             lok.EmergencyStop = False
                             flags = flags And (Not Train.SendChanges_Flags.EmergencyStop)
