@@ -155,9 +155,9 @@ End Class
         ' SubAdres 1–4 map to bits 0–3 of Bufor(3), 5–8 to bits 0–3 of Bufor(4); SubAdres 3 tests
         ' mask 4.
         If Me.SubAdres >= 5 Then
-            If (Pakiet.Bufor(4) And (1 << (Me.SubAdres - 5))) Xor (Me.Odwrotnie) Then nowy = 1 Else nowy = 0
+            If ((Pakiet.Bufor(4) And (1 << (Me.SubAdres - 5))) <> 0) Xor (Me.Odwrotnie) Then nowy = 1 Else nowy = 0
         Else
-            If (Pakiet.Bufor(3) And (1 << (Me.SubAdres - 1))) Xor (Me.Odwrotnie) Then nowy = 1 Else nowy = 0
+            If ((Pakiet.Bufor(3) And (1 << (Me.SubAdres - 1))) <> 0) Xor (Me.Odwrotnie) Then nowy = 1 Else nowy = 0
         End If
 
         If m_Stan <> nowy Then
