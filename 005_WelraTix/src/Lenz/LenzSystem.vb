@@ -616,7 +616,7 @@ Namespace Lenz
                         If sd.outlen = NowyItem.outlen AndAlso ArrayEqual(sd.outbuf, NowyItem.outbuf, TryUpdateQueue_Len) AndAlso _
                             sd.odplen = NowyItem.odplen AndAlso ArrayEqual(sd.odpbuf, NowyItem.odpbuf, sd.odplen) AndAlso _
                             sd.OdpMozeBycStand = NowyItem.OdpMozeBycStand Then
-                            Array.Copy(sd.outbuf, NowyItem.outbuf, sd.outlen)
+                            Array.Copy(NowyItem.outbuf, sd.outbuf, sd.outlen)
                             sd.callback.Add(callback)
                             Dodaj_Nowy = False
                             Exit For
