@@ -87,7 +87,7 @@ Namespace Lenz
                     End If
                 Next
             End If
-            MyBase.Rozlacz()
+            Return MyBase.Rozlacz()
         End Function
         Friend Sub OdczytajStanZDCC()
             ' New Byte(16) holds 17 elements, but only the first 4 are sent.
