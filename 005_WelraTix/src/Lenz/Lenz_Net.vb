@@ -43,10 +43,11 @@ Public Class Lenz_Net
 
     Public Sub Close() Implements ILenzSubdriver.Close
         If TcpKanal IsNot Nothing Then
-            TcpKanal.Flush()
-            TcpKanal.Close()
-            TcpKanal.Dispose()
+            Dim kanal As NetworkStream = TcpKanal
             TcpKanal = Nothing
+            kanal.Flush()
+            kanal.Close()
+            kanal.Dispose()
         End If
 
         If tcpClient IsNot Nothing Then
