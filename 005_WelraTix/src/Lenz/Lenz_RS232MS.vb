@@ -57,9 +57,18 @@ Public Class Lenz_RS232MS
     ''' messages. With nothing buffered, an empty array and length 0 are raised.
     ''' </summary>
     Private Sub SerialPort_DataReceived(sender As Object, e As System.IO.Ports.SerialDataReceivedEventArgs)
-        Dim dbLen As Integer = SP.BytesToRead
-        Dim ReadBuffer(dbLen - 1) As Byte
-        SP.Read(ReadBuffer, 0, dbLen)
+        Dim Port As IO.Ports.SerialPort = TryCast(sender, IO.Ports.SerialPort)
+        If Port Is Nothing Then Return
+        Dim dbLen As Integer
+        Dim ReadBuffer() As Byte
+        Try
+            dbLen = Port.BytesToRead
+            ReDim ReadBuffer(dbLen - 1)
+            Port.Read(ReadBuffer, 0, dbLen)
+        Catch ex As InvalidOperationException
+            ' The port was closed while this event was being handled.
+            Return
+        End Try
         RaiseEvent DataReceived(ReadBuffer, dbLen)
     End Sub
 
