@@ -18,9 +18,13 @@ Public Class DecoderSwitch
 
     Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         MyBase.New(info, context, RodzajeAdresowania.Akcesoria, 1, 0, 0)
-        info.GetInt32("Wersja3")
-        ' Read unconditionally, so data without the Odwrotnie key makes GetBoolean throw.
-        Me._Odwrotnie = info.GetBoolean("Odwrotnie")
+        Dim wersja As Integer = info.GetInt32("Wersja3")
+        ' Data from versions before 2 has no Odwrotnie key, so the flag defaults to False.
+        If wersja >= 2 Then
+            Me._Odwrotnie = info.GetBoolean("Odwrotnie")
+        Else
+            Me._Odwrotnie = False
+        End If
     End Sub
 
     <Global.System.Security.Permissions.SecurityPermission(Global.System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
