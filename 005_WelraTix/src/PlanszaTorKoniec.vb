@@ -72,7 +72,9 @@ Public Class PlanszaTorKoniec
     Rog2Point2(_Rog, wnetrze, x, y, -3 * par.HalfLineWidth, wnetrze.Width \ 2 - ofset)
     wsp(1).X = x : wsp(1).Y = y
 
-    par.g.DrawLine(New Pen(Color.Black, par.HalfLineWidth), wsp(0), wsp(1))
+    Using pioro As New Pen(Color.Black, par.HalfLineWidth)
+      par.g.DrawLine(pioro, wsp(0), wsp(1))
+    End Using
   End Sub
 #End Region
 
