@@ -134,7 +134,7 @@ Public Class PlanszaTorSkok
   Public Overrides Sub HandleOnDraw(ByVal par As Sheet_DrawParam, ByVal wnetrze As Rectangle, ByVal keyName As String)
     Rysuj_PolKreski(par, wnetrze, m_Corner)
     Dim wX, wY As Integer
-    Dim p As New Pen(Sheet.Engine.Parameters.Skok_Kreski, par.HalfLineWidth)
+    Using p As New Pen(Sheet.Engine.Parameters.Skok_Kreski, par.HalfLineWidth)
 
     Dim wage As Integer = 3
     Dim szerokosc As Integer = wnetrze.Width \ 2
@@ -168,6 +168,7 @@ Public Class PlanszaTorSkok
       pp(2).X = wX : pp(2).Y = wY
       par.g.DrawPolygon(p, pp)
     End If
+    End Using
   End Sub
 #End Region
 
