@@ -181,8 +181,8 @@ Imports System.Text
 
                 'System
                 If mEngine.Systemy.Count > 0 Then
-                    mSystem(0) = CType(mEngine.Systemy(0), SystemBaza)
-                    mSystem(1) = CType(mEngine.Systemy(0), SystemBaza)
+                    Me.System(0) = CType(mEngine.Systemy(0), SystemBaza)
+                    Me.System(1) = CType(mEngine.Systemy(0), SystemBaza)
                 End If
 
                 UstawDirty()
