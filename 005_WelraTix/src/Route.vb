@@ -673,7 +673,7 @@ NastępnyZElementu:
                                             DaneDoJazdy_jeszczeJazda = False
                                             GoTo NieJadę
                                         End If
-                                        For OOO As Integer = 0 To UBound(GK) - 1
+                                        For OOO As Integer = 0 To UBound(GK)
                                             Dim KieDoZwr As Corners = GK(OOO).KierunekDo
                                             If Elem.EnterCorner = KieDoZwr Or Elem.LeaveCorner = KieDoZwr Then
                                                 'Był na jakikolwiek wyjeździe
@@ -848,6 +848,7 @@ NieJadę:
                                     NowyElement = False
                                     GoTo NieJadę2
                                 End If
+                                Element = Element.Block.CellEnd(1 - BlEnd)
                                 WyjechanoZBloku = True
                             End If
 
