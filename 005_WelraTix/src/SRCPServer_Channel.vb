@@ -137,7 +137,7 @@ Friend Class SRCPServer_Channel
 
             l = "SET PROTOCOL SRCP "
             If ss.StartsWith(l) Then
-               If ss.Substring(l.Length, 3) = "0.8" Then
+               If ss.Substring(l.Length).StartsWith("0.8", StringComparison.Ordinal) Then
                   Send(sw, Nothing, 201, "OK PROTOCOL SRCP")
                Else
                   Send(sw, Nothing, 400, "ERROR unsupported protocol")
@@ -146,10 +146,10 @@ Friend Class SRCPServer_Channel
 
                l = "SET PROTOCOL GBBEXT "
                If ss.StartsWith(l) Then
-                  If ss.Substring(l.Length, 3) = "0.1" Then
+                  If ss.Substring(l.Length).StartsWith("0.1", StringComparison.Ordinal) Then
                      VelvatorExtVersion = 1
                      Send(sw, Nothing, 201, "OK PROTOCOL GBBEXT 0.1")
-                  ElseIf ss.Substring(l.Length, 3) = "0.2" Then
+                  ElseIf ss.Substring(l.Length).StartsWith("0.2", StringComparison.Ordinal) Then
                      VelvatorExtVersion = 2
                      Send(sw, Nothing, 201, "OK PROTOCOL GBBEXT 0.2")
                   Else
@@ -337,7 +337,7 @@ Friend Class SRCPServer_Channel
                   Else
                      Send(sw, Nothing, 100, "INFO 1 DESCRIPTION " & BUS_1_GROUPS)
                   End If
-               ElseIf cmds.GetUpperBound(0) <= 4 AndAlso _
+               ElseIf cmds.GetUpperBound(0) >= 4 AndAlso _
                       (cmds(3) = "GL") Then
                   'INFO 1 DESCRIPTION GL <loc nr> N 2 [maxspd]
                   Dim l As Train = FindLoc(cmds(4), sw)
@@ -439,9 +439,12 @@ Friend Class SRCPServer_Channel
       Dim b2 As New Bitmap(w, h)
       Dim g As Graphics = Graphics.FromImage(b2)
       g.DrawImage(b, 0, 0, w, h)
+      g.Dispose()
+      b.Dispose()
 
       Dim ms As New MemoryStream
       b2.Save(ms, ImageFormat.Jpeg)
+      b2.Dispose()
       Dim ss2() As Byte = ms.GetBuffer
       Dim sb As New StringBuilder
       sb.Append("INFO 1 GL ")
@@ -481,6 +484,7 @@ Friend Class SRCPServer_Channel
       Next
 
       Send(sw, Nothing, 150, sb.ToString)
+      ms.Dispose()
 
    End Sub
    Private Sub GL_Send101Info(ByVal sw As StreamWriter, _
@@ -607,7 +611,11 @@ Friend Class SRCPServer_Channel
 
    Private Sub RunInfoMode(ByVal sw As StreamWriter)
       Send(sw, Nothing, 100, "INFO 0 DESCRIPTION " & BUS_0_GROUPS)
-      Send(sw, Nothing, 100, "INFO 1 DESCRIPTION " & BUS_1_GROUPS)
+      If VelvatorExtVersion >= 2 Then
+         Send(sw, Nothing, 100, "INFO 1 DESCRIPTION " & BUS_1_GROUPS_v2)
+      Else
+         Send(sw, Nothing, 100, "INFO 1 DESCRIPTION " & BUS_1_GROUPS)
+      End If
 
       For Each l As Train In m_Server.Engine.Trains
          Send(sw, Nothing, 100, Engine.SRCP_GL_100Info(l))
@@ -727,7 +735,7 @@ Friend Class SRCPServer_Channel
                    Optional ByVal OnlyIfVelvatorExOn As Boolean = False)
       Dim s As New StringBuilder
 
-      Dim dt As Date = Now
+      Dim dt As Date = Date.UtcNow
       Dim ts As TimeSpan = dt.Subtract(New Date(1970, 1, 1))
       s.Append(ts.TotalSeconds.ToString("F4", System.Globalization.CultureInfo.GetCultureInfo("en-US")))
       If VelvatorExtVersion >= 2 AndAlso _
