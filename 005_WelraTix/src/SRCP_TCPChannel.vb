@@ -133,9 +133,9 @@ restart_bufInDlug:
 
         poczatek = bufInDlug
         Dim dlug As Integer = netStream.Read(bufIn, bufInDlug, UBound(bufIn) - bufInDlug + 1)
-        ' An empty string is returned only when the stream ends with nothing buffered, and callers
+        ' An empty string is returned when the stream ends, and callers
         ' treat that as a lost connection.
-        If dlug + bufInDlug = 0 Then Return ""
+        If dlug = 0 Then Return ""
 
         ' A backslash before LF, or before CRLF, joins two lines: those bytes become spaces, so no
         ' line break is seen there. CR and tab always become spaces.
@@ -148,9 +148,10 @@ restart_bufInDlug:
             If i > 1 AndAlso bufIn(i) = &HA AndAlso bufIn(i - 1) = &HD AndAlso bufIn(i - 2) = &H5C Then
                 bufIn(i) = &H20 : bufIn(i - 1) = &H20 : bufIn(i - 2) = &H20
             End If
-            If bufIn(i) = &HD OrElse bufIn(i) = &H9 Then
+            If bufIn(i) = &H9 OrElse (bufIn(i) = &HD AndAlso Not (i > 0 AndAlso bufIn(i - 1) = &H5C)) Then
                 bufIn(i) = &H20
             End If
+            If i > 0 AndAlso bufIn(i) <> &HA AndAlso bufIn(i - 1) = &HD Then bufIn(i - 1) = &H20
         Next i
 
         bufInDlug += dlug
@@ -197,6 +198,7 @@ restart_bufInDlug:
                 Dim i As Integer = txt.IndexOf(" "c)
                 If i > 0 Then
                     Dim j As Integer = txt.IndexOf(" "c, i + 1)
+                    If j < 0 Then j = txt.Length
                     Dim txt2 As String = txt.Substring(i + 1, j - i - 1)
                     If IsNumeric(txt2) Then
                         Dim OrgChanelID As Integer = 0
@@ -216,12 +218,12 @@ restart_bufInDlug:
             End If
             ' Accepted codes return False without an exception, and these checks run before the
             ' test for codes under 400. Any other code of 400 or above either throws or, with
-            ' NieZglaszajWyjatku, is logged and the next line is read.
+            ' NieZglaszajWyjatku, is logged and the next line is read; a lost connection always throws.
             If BufOdp.Numer = AkceptowalnyBlad1 Then Return False
             If BufOdp.Numer = AkceptowalnyBlad2 Then Return False
             If BufOdp.Numer = AkceptowalnyBlad3 Then Return False
             If BufOdp.Numer < 400 Then Return True
-            If NieZglaszajWyjatku Then
+            If NieZglaszajWyjatku AndAlso BufOdp.Numer <> Odpowiedz.INFO_BRAKPOLACZENIA Then
                 RaiseEvent OnSendErrorToLog(Me, New SendErrorToLogEvent(Name & ": " & BufOdp.Bufor, ILog.MessageType.errorComm))
             Else
                 Throw New ApplicationException(Name & ": " & BufOdp.Bufor)
