@@ -876,7 +876,10 @@ Public Class Semaphore
     ''' </summary>
     Private Sub callback_checkerr(ByVal ret As Object, ByVal callback As EndOfJobCallback)
         If (callback IsNot Nothing) AndAlso (callback.WasException IsNot Nothing) Then
-            Me.PokazBlad(callback.WasException)
+            If Me.ParamStanu IsNot Nothing Then
+                Me.CzyscTimery()
+                Me.PokazBlad(callback.WasException)
+            End If
         End If
     End Sub
 
@@ -1126,6 +1129,9 @@ Public Class Semaphore
                 Else
                     parRet = Me.ParamStanu
                 End If
+                ' The coupled arms stand the same for Go and Slowly, so these positions count as
+                ' Slowly while Slowly is awaited or, with no change pending, is shown.
+                If (Me.Type = Types.Ksztaltowy2Sprzezony) AndAlso (nowyStan = ISemaphore.UISignalTypes.Signal_Go) AndAlso (If(parRet IsNot Nothing, parRet.ZmianaStanu_OczekiwanyStan, Me.CurrSignal) = ISemaphore.UISignalTypes.Signal_Slowly) Then nowyStan = ISemaphore.UISignalTypes.Signal_Slowly
                 If parRet IsNot Nothing Then
                     ' A result that differs from the expected aspect or arm positions is not
                     ' final. Stan is still updated below, but the signal, the timers and the
@@ -1357,7 +1363,8 @@ Public Class Semaphore
 
             End If
 
-
+            pen.Dispose()
+            penEllipsa.Dispose()
         Else
             Dim pen As New Pen(Color.Black)
 
@@ -1427,6 +1434,8 @@ Public Class Semaphore
             poly(3).X = x1 : poly(3).Y = y1
             par.g.DrawPolygon(pen, poly)
             par.g.FillPolygon(Brushes.Black, poly)
+            pen.Dispose()
+            If CurrSignal = ISemaphore.UISignalTypes.Signal_Go Then segmentZielony.Dispose()
         End If
 
         'rysowanie nazwy
@@ -1436,6 +1445,8 @@ Public Class Semaphore
         ' KeyName goes at the top left and the name along the bottom edge.
         If KeyName IsNot Nothing Then par.g.DrawString(KeyName, f, penDuszek, wnetrze.X, wnetrze.Y)
         par.g.DrawString(Me.Name, f, penDuszek, wnetrze.X, wnetrze.Y + wnetrze.Height - f.Height)
+        f.Dispose()
+        penDuszek.Dispose()
 
     End Sub
 
