@@ -1058,6 +1058,10 @@ Imports CydaRio
             If fontS.Size >= 5 Then par.g.DrawString(KeyName, fontS, brush, tx2, ty2)
         End If
         par.g.DrawString(Name, font, brush, px1, py1)
+        font.Dispose()
+        fontS.Dispose()
+        brush.Dispose()
+        p.Dispose()
         '----------------------------------
 
     End Sub
@@ -1079,16 +1083,18 @@ Imports CydaRio
             If y1 > y2 Then Dim tt As Int32 = y1 : y1 = y2 : y2 = tt
             If k Is Nothing OrElse Not k.IsOn Then
                 Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-                par.g.FillEllipse(New SolidBrush(Color.Black), d)
+                par.g.FillEllipse(Brushes.Black, d)
             Else
                 ' White-like colours would vanish on the white frame, so a lit lamp in these
                 ' colours is drawn as an outline instead of a fill.
                 If ColorEq(k.Color, Color.White) OrElse ColorEq(k.Color, Color.WhiteSmoke) OrElse ColorEq(k.Color, Color.Transparent) Then
                     Dim d As Rectangle = Rectangle.FromLTRB(x1 + 1, y1 + 1, x2 - 1, y2 - 1)
-                    par.g.DrawEllipse(New Pen(Color.Black), d)
+                    par.g.DrawEllipse(Pens.Black, d)
                 Else
                     Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-                    par.g.FillEllipse(New SolidBrush(k.Color), d)
+                    Using br As New SolidBrush(k.Color)
+                        par.g.FillEllipse(br, d)
+                    End Using
                 End If
             End If
 
@@ -1098,7 +1104,9 @@ Imports CydaRio
             If x1 > x2 Then Dim tt As Int32 = x1 : x1 = x2 : x2 = tt
             If y1 > y2 Then Dim tt As Int32 = y1 : y1 = y2 : y2 = tt
             Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-            par.g.FillRectangle(New SolidBrush(k.Color), d)
+            Using br As New SolidBrush(k.Color)
+                par.g.FillRectangle(br, d)
+            End Using
         End If
     End Sub
     Private Sub DrawLightV2(ByVal k As Semaphore2Light, ByVal rkon As Corners, ByVal c As Rectangle, ByVal par As Sheet_DrawParam, ByVal bb As Int32, ByVal dd As Int32)
@@ -1114,11 +1122,13 @@ Imports CydaRio
 
             If k Is Nothing OrElse Not k.IsOn Then
                 Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-                par.g.FillEllipse(New SolidBrush(Color.Black), d)
+                par.g.FillEllipse(Brushes.Black, d)
             Else
                 Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-                par.g.FillEllipse(New SolidBrush(k.Color), d)
-                par.g.DrawEllipse(New Pen(Color.Black), d)
+                Using br As New SolidBrush(k.Color)
+                    par.g.FillEllipse(br, d)
+                End Using
+                par.g.DrawEllipse(Pens.Black, d)
             End If
 
         Else
@@ -1128,7 +1138,9 @@ Imports CydaRio
             If x1 > x2 Then Dim tt As Int32 = x1 : x1 = x2 : x2 = tt
             If y1 > y2 Then Dim tt As Int32 = y1 : y1 = y2 : y2 = tt
             Dim d As Rectangle = Rectangle.FromLTRB(x1, y1, x2, y2)
-            par.g.FillRectangle(New SolidBrush(k.Color), d)
+            Using br As New SolidBrush(k.Color)
+                par.g.FillRectangle(br, d)
+            End Using
         End If
     End Sub
 
