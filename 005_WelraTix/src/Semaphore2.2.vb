@@ -409,6 +409,7 @@ Public Class Semaphore2Light
 
             ' The stored name can differ from the one asked for: with "Red" taken by another
             ' lamp, setting "Red" stores "Red2". Read Name back after setting it.
+            m_Name = Nothing
             m_Name = m_Semaphore2Cfg.Lights.MakeNameUnique(value)
             SetDirty()
         End Set

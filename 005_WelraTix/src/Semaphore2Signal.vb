@@ -50,6 +50,7 @@ Public Class Semaphore2Signal
             ' suffix if another signal already uses it.
             If String.IsNullOrEmpty(value) Then Throw New ApplicationException("Invalide name")
             If m_Name <> value Then
+                m_Name = Nothing
                 m_Name = Cfg.Signals.MakeNameUnique(value)
                 SetDirty()
             End If
@@ -126,6 +127,7 @@ Public Class Semaphore2Signal
 
             If value <> m_NextSignalType Then
                 m_NextSignalType = value
+                Call SetDirty()
             End If
         End Set
     End Property
