@@ -220,11 +220,13 @@ Namespace Shapes
         End Sub
 
         Public Overridable Function IsInside(ByVal reg As Rectangle, ByVal par As Sheet_DrawParam) As Boolean
-            Return GetInvalidateRegion(par).IsVisible(reg, par.g)
+            Using rgn As Region = GetInvalidateRegion(par)
+                Return rgn.IsVisible(reg, par.g)
+            End Using
         End Function
 
         Public Function GetPen() As Pen
-            Return New Pen(m_BorderColor)
+            Return New Pen(m_BorderColor, m_BorderWidth)
         End Function
 
         Public Function GetBrush(ByVal par As Sheet_DrawParam) As Brush
@@ -232,7 +234,9 @@ Namespace Shapes
                 Return New SolidBrush(m_FillColor1)
             Else
                 ' The gradient spans the bounds of the shape's invalidate region.
-                Return GetBrush(Rectangle.Round(GetInvalidateRegion(par).GetBounds(par.g)))
+                Using rgn As Region = GetInvalidateRegion(par)
+                    Return GetBrush(Rectangle.Round(rgn.GetBounds(par.g)))
+                End Using
             End If
         End Function
 
@@ -427,12 +431,16 @@ Namespace Shapes
                 Next
 
                 If Filled Then
-                    par.g.FillPolygon(GetBrush(par), p1)
+                    Using br As Brush = GetBrush(par)
+                        par.g.FillPolygon(br, p1)
+                    End Using
                 End If
                 ' DrawLines needs at least two points. A single point can still be filled but is
                 ' not outlined.
                 If iLP >= 2 Then
-                    par.g.DrawLines(GetPen, p1)
+                    Using pn As Pen = GetPen()
+                        par.g.DrawLines(pn, p1)
+                    End Using
                 End If
 
 
@@ -458,16 +466,20 @@ Namespace Shapes
                 End If
             End If
 
-            Return New Region(rp)
+            Dim rgn As New Region(rp)
+            rp.Dispose()
+            Return rgn
         End Function
 
         Public Overrides Function IsInside(ByVal reg As Rectangle, ByVal par As Sheet_DrawParam) As Boolean
             If Points.Count = 2 Then
                 Dim pt1 = Points(0).ToPoint(par.CellSizeInPixels)
                 Dim pt2 = Points(1).ToPoint(par.CellSizeInPixels)
+                If reg.Contains(pt1) OrElse reg.Contains(pt2) Then Return True
 
                 ' This solves y = a1*x + b1 at the left and right edges and hits when y falls
-                ' between Top and Bottom. For example, (0,0) to (10,20) gives a1 = 2 and b1 = 0,
+                ' between Top and Bottom and the edge lies within the segment's X range.
+                ' For example, (0,0) to (10,20) gives a1 = 2 and b1 = 0,
                 ' so Left = 2 gives y = 4. A vertical line skips this block.
                 If pt1.X <> pt2.X Then
                     Dim a1 As Single = (pt1.Y - pt2.Y) / (pt1.X - pt2.X)
@@ -475,10 +487,10 @@ Namespace Shapes
 
                     Dim y_ As Single
                     y_ = reg.Left * a1 + b1
-                    If reg.Top <= y_ AndAlso y_ <= reg.Bottom Then Return True
+                    If reg.Top <= y_ AndAlso y_ <= reg.Bottom AndAlso Math.Min(pt1.X, pt2.X) <= reg.Left AndAlso reg.Left <= Math.Max(pt1.X, pt2.X) Then Return True
 
                     y_ = reg.Right * a1 + b1
-                    If reg.Top <= y_ AndAlso y_ <= reg.Bottom Then Return True
+                    If reg.Top <= y_ AndAlso y_ <= reg.Bottom AndAlso Math.Min(pt1.X, pt2.X) <= reg.Right AndAlso reg.Right <= Math.Max(pt1.X, pt2.X) Then Return True
                 End If
 
                 ' This is the same test with the axes swapped, at the top and bottom edges. A
@@ -489,10 +501,10 @@ Namespace Shapes
 
                     Dim x_ As Single
                     x_ = reg.Top * a1 + b1
-                    If reg.Left <= x_ AndAlso x_ <= reg.Right Then Return True
+                    If reg.Left <= x_ AndAlso x_ <= reg.Right AndAlso Math.Min(pt1.Y, pt2.Y) <= reg.Top AndAlso reg.Top <= Math.Max(pt1.Y, pt2.Y) Then Return True
 
                     x_ = reg.Bottom * a1 + b1
-                    If reg.Left <= x_ AndAlso x_ <= reg.Right Then Return True
+                    If reg.Left <= x_ AndAlso x_ <= reg.Right AndAlso Math.Min(pt1.Y, pt2.Y) <= reg.Bottom AndAlso reg.Bottom <= Math.Max(pt1.Y, pt2.Y) Then Return True
                 End If
             Else
                 ' Shapes that are not two-point lines are hit-tested against their invalidate
@@ -604,9 +616,13 @@ Namespace Shapes
 
 
                 If Filled Then
-                    par.g.FillPie(GetBrush(rp), rp, StartAngle, Angle)
+                    Using br As Brush = GetBrush(rp)
+                        par.g.FillPie(br, rp, StartAngle, Angle)
+                    End Using
                 End If
-                par.g.DrawArc(GetPen, rp, StartAngle, Angle)
+                Using pn As Pen = GetPen()
+                    par.g.DrawArc(pn, rp, StartAngle, Angle)
+                End Using
             End If
         End Sub
 
@@ -630,7 +646,9 @@ Namespace Shapes
                 End If
             End If
 
-            Return New Region(rp)
+            Dim rgn As New Region(rp)
+            rp.Dispose()
+            Return rgn
         End Function
 
         Protected Overrides Sub OnPointListAfterChanged(ByVal sender As Object, ByVal arg As EventArgs)
