@@ -83,9 +83,13 @@ Namespace Shapes
                 Dim rec As New Rectangle(p1.X - (p2.X - p1.X), p1.Y - (p2.Y - p1.Y), (p2.X - p1.X) * 2, (p2.Y - p1.Y) * 2)
 
                 If Me.Filled Then
-                    par.g.FillEllipse(GetBrush(rec), rec)
+                    Using br As Brush = GetBrush(rec)
+                        par.g.FillEllipse(br, rec)
+                    End Using
                 End If
-                par.g.DrawEllipse(GetPen, rec)
+                Using pn As Pen = GetPen()
+                    par.g.DrawEllipse(pn, rec)
+                End Using
             End If
         End Sub
 
@@ -112,7 +116,9 @@ Namespace Shapes
             End If
 
             ' With fewer than two points the path is empty, and so is the region.
-            Return New Region(gp)
+            Dim rgn As New Region(gp)
+            gp.Dispose()
+            Return rgn
         End Function
         Protected Overrides Sub OnPointListAfterChanged(ByVal sender As Object, ByVal arg As System.EventArgs)
             ' DisablePointAutoCorection turns off keeping the shape's size when the centre moves.
@@ -235,7 +241,9 @@ Namespace Shapes
                 Dim rec As New Rectangle(p1.X, p1.Y, p2.X - p1.X, p2.Y - p1.Y)
 
                 If Me.Filled Then
-                    par.g.FillRectangle(GetBrush(rec), rec)
+                    Using br As Brush = GetBrush(rec)
+                        par.g.FillRectangle(br, rec)
+                    End Using
                 End If
 
                 If Not m_Picture Is Nothing Then
@@ -271,7 +279,9 @@ Namespace Shapes
                 End If
 
 
-                par.g.DrawRectangle(GetPen, rec)
+                Using pn As Pen = GetPen()
+                    par.g.DrawRectangle(pn, rec)
+                End Using
             End If
         End Sub
 
@@ -298,7 +308,9 @@ Namespace Shapes
                 gp.AddRectangle(rec)
             End If
 
-            Return New Region(gp)
+            Dim rgn As New Region(gp)
+            gp.Dispose()
+            Return rgn
         End Function
     End Class
 #End Region
@@ -465,7 +477,9 @@ Namespace Shapes
         Public Overrides Sub DrawSelf(ByVal par As Sheet_DrawParam)
             If Not Me.Points.Count < 1 Then
                 ' Points(0) is the top-left corner of the text.
-                par.g.DrawString(Me.Text, GetFont(par.CellSizeInPixels), GetBrush(par), Me.Points(0).ToPoint(par))
+                Using fnt As Font = GetFont(par.CellSizeInPixels), br As Brush = GetBrush(par)
+                    par.g.DrawString(Me.Text, fnt, br, Me.Points(0).ToPoint(par))
+                End Using
             End If
         End Sub
 
@@ -486,14 +500,19 @@ Namespace Shapes
                 If m_FontStrikeout Then
                     f = f Or FontStyle.Strikeout
                 End If
-                Dim fa As New FontFamily(m_FontName)
+                Using fa As New FontFamily(m_FontName)
 
-                ' Style and size must match GetFont, or the invalidated area will not match the
-                ' drawn text.
-                gp.AddString(Me.Text, fa, CType(f, Int32), m_FontSizePercent * par.CellSizeInPixels, Me.Points(0).ToPoint(par), StringFormat.GenericDefault)
+                    ' Style and size must match GetFont, or the invalidated area will not match the
+                    ' drawn text.
+                    If Not Me.Text Is Nothing Then
+                        gp.AddString(Me.Text, fa, CType(f, Int32), m_FontSizePercent * par.CellSizeInPixels, Me.Points(0).ToPoint(par), StringFormat.GenericDefault)
+                    End If
+                End Using
             End If
 
-            Return New Region(gp)
+            Dim rgn As New Region(gp)
+            gp.Dispose()
+            Return rgn
         End Function
 
         Public Function GetFont(ByVal CellSizeInPixels As Integer) As Font
