@@ -614,8 +614,9 @@ Public Class Sheet
         Dim objRouteNodes As List(Of RouteNode) = Nothing
         If e.Width = 1 And e.Height = 1 Then
             ' When a single-slot cell replaces another one, the old cell's route nodes move to the
-            ' new cell, for example from a track to the semaphore built on it.
-            If m_Cells(x)(y) IsNot Nothing Then
+            ' new cell, for example from a track to the semaphore built on it. A larger cell keeps
+            ' its nodes, so Cells_Clear below refuses it while a route uses it.
+            If m_Cells(x)(y) IsNot Nothing AndAlso m_Cells(x)(y).Width = 1 AndAlso m_Cells(x)(y).Height = 1 Then
                 'Jeżeli na nowej pozycji było urządzenie to przenieś punkty wezłowe do nowego
                 objRouteNodes = New List(Of RouteNode)
                 With m_Cells(x)(y) 'Item to delete
