@@ -136,6 +136,8 @@ Public Class SpeedLimitCell
                 par.g.DrawString(s, f, b, wnetrze.X, wnetrze.Y)
             End If
         End If
+        b.Dispose()
+        f.Dispose()
     End Sub
 
     ''' <summary>
