@@ -1854,7 +1854,13 @@ Public Class Switch
     Private Sub Wykonaj_ZmienStanyCB2(ByVal ret As Object, ByVal callback As EndOfJobCallback)
         If (callback.WasException IsNot Nothing) Then
 
-            callback.PrevCallback.CallCallback(Nothing, callback.WasException)
+            If (callback.PrevCallback Is Nothing) Then
+
+                Engine.Log_Exception(callback.WasException, Name)
+            Else
+
+                callback.PrevCallback.CallCallback(Nothing, callback.WasException)
+            End If
             Exit Sub
         End If
 
@@ -2505,6 +2511,8 @@ Public Class Switch
                (wiez.CellSubItemNo_1Base - 1 = p.ZmianaStanu_NrZwrotnicy) AndAlso _
                (wiez.bindtype <> RodzajeWiezi.FeedbackProsto) AndAlso _
                (wiez.bindtype <> RodzajeWiezi.FeedbackWBok) AndAlso _
+               (wiez.bindtype <> RodzajeWiezi.OneFeedback_Straight) AndAlso _
+               (wiez.bindtype <> RodzajeWiezi.OneFeedback_NotStraight) AndAlso _
                (powod <> IBindToDCCItem.FeedbackReason.Autofeedback) AndAlso _
                (RodzajDCC(p.ZmianaStanu_NrZwrotnicy) <> RodzajeDCC.Zwrotnica_DekAkc_ZFB) Then
 
@@ -2793,6 +2801,7 @@ Public Class Switch
                     Rysuj_KreskaObcieta(par, wnetrze, m_Rog1b, m_Rog1a, m_Rog1c)
                 End If
             End If
+            pen_slip.Dispose()
         Else
 
             Throw New ApplicationException("Unknown type!")
@@ -2806,6 +2815,8 @@ Public Class Switch
             par.g.DrawString(KeyName, cz_font, cz, wnetrze.X, wnetrze.Y)
         End If
         par.g.DrawString(Name, cz_font, cz, wnetrze.X, wnetrze.Bottom - cz_font.Height)
+        cz.Dispose()
+        cz_font.Dispose()
     End Sub
 
     Public Structure RodzajeDCC_Item
