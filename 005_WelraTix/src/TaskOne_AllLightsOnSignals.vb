@@ -13,7 +13,7 @@ Public Class TaskOne_AllLightsOnSignals
     If Engine.PowerStatus > 1 Then
       Throw New ApplicationException(My.Resources.Zadanie_SynchUrzadzen_NoConn)
     End If
-    If Engine.RunningTask_Find(Of TaskOne_SynchUrzadzen)() IsNot Nothing Then
+    If Engine.RunningTask_Find(Of TaskOne_AllLightsOnSignals)() IsNot Nothing Then
       Throw New ApplicationException(My.Resources.Zadanie_SynchUrzadzen_NoRerun)
     End If
     MyBase.Start()
@@ -75,6 +75,7 @@ Public Class TaskOne_AllLightsOnSignals
             Dim EndCb As New EndOfJobCallback(Nothing, AddressOf AfterChange)
             EndCb.Param = Elem
             DirectCast(Elem, Semaphore2).SetSignal(ISemaphore.UISignalTypes.SwitchAllLightsOn, EndCb, 0)
+            Exit Sub
           End If
         End If
       Loop
@@ -87,7 +88,7 @@ Public Class TaskOne_AllLightsOnSignals
   End Sub
 
   Private Sub AfterChange(ByVal RetParam As Object, ByVal arg As EndOfJobCallback)
-    If arg.WasException IsNot Nothing Then
+    If arg.WasException IsNot Nothing AndAlso IsRunning Then
       Dim xcb As CellBase = DirectCast(arg.Param, CellBase)
       Odlacz()
       If Engine IsNot Nothing Then Engine.Log_Exception(arg.WasException, xcb.Name)

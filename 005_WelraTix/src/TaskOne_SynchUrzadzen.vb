@@ -117,7 +117,7 @@ Public Class TaskOne_SynchUrzadzen
 
     Private Sub AfterChange(ByVal RetParam As Object, ByVal arg As EndOfJobCallback)
         ' A failing cell stops the whole task after its name is logged.
-        If arg.WasException IsNot Nothing Then
+        If arg.WasException IsNot Nothing AndAlso Me.IsRunning Then
             Dim cell As CellBase = DirectCast(arg.Param, CellBase)
             Odlacz()
             If Me.Engine IsNot Nothing Then
