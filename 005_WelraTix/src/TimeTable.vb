@@ -283,7 +283,7 @@ Public Class TimeTable
         If e.ListChangedType <> ListChangedType.ItemDeleted Then Return
         ' This reacts only when the deleted node was the current one. The node that moved into its
         ' index becomes current, or none if the last node was deleted.
-        If Nodes.IndexOf(Me.CurrItem) >= 0 Then Return   'exists
+        If Me.CurrItem Is Nothing OrElse Nodes.IndexOf(Me.CurrItem) >= 0 Then Return   'exists
 
         If e.NewIndex < Nodes.Count Then
             CurrItem = Nodes.Item(e.NewIndex)
@@ -532,8 +532,8 @@ Public Class TimeTable
     ''' <summary>Zatrzymanie rozkładu</summary>
     Public Sub DoSTOP()
         Try
+            If Status <> Statuses.Paused AndAlso Status <> Statuses.Stopped Then RunningTime_Calculate()
             Status = Statuses.Stopped
-            RunningTime_Calculate()
         Catch ex As Exception
             Engine.Log_Exception(ex, Name)
         End Try
