@@ -175,6 +175,10 @@ Public Class TimeTableBlock_List
         _TimeTableNode = info.GetValue("TimeTableNode", GetType(TimeTableNode))
 
     End Sub
+    ' The type is not stored: the owning node holds this list as its start or end list.
+    Protected Overrides Sub OnItemsLoaded()
+        If TimeTableNode IsNot Nothing AndAlso TimeTableNode.EndBlocks Is Me Then _BlockType = TimeTableBlock.BlockTypes.EndBlock
+    End Sub
 
     ' Serializuje do info
     Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
@@ -345,7 +349,9 @@ Public Class TimeTableNode_List
     End Sub
     Protected Overrides Function AddNewCore() As Object
         ' New steps belong to this list's timetable.
-        Return New TimeTableNode(TimeTable)
+        Dim n As New TimeTableNode(TimeTable)
+        Add(n)
+        Return n
     End Function
 
     '==========================================================
