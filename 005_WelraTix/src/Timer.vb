@@ -111,18 +111,22 @@ Public Class Timer
     End Sub
 
     Public Sub UsunWszystkie(ByVal Type As TimerWpis.FlagList, ByVal ex As Exception)
+        Dim usuniete As New ArrayList
         SyncLock Me
             ' Walks backwards so removals do not shift entries still to be visited.
             For i As Integer = Lista.Count - 1 To 0 Step -1
                 Dim el As TimerWpis = DirectCast(Lista(i), TimerWpis)
                 ' Normal (0) matches every entry; otherwise any shared flag bit matches. Each
-                ' removed entry is signalled with ex while the lock is held.
+                ' removed entry is signalled with ex after the lock is released.
                 If Type = 0 OrElse (el.Flags And Type) <> 0 Then
                     UsunWewnetrzne(el)
-                    CallGdyMinalCzas(el, ex)
+                    usuniete.Add(el)
                 End If
             Next
         End SyncLock
+        For Each el As TimerWpis In usuniete
+            CallGdyMinalCzas(el, ex)
+        Next
         WlaczTimer()
     End Sub
 
