@@ -2712,7 +2712,12 @@ Partial Public Class Train
             kopia.m_Speed_SlowKmH = Me.m_Speed_SlowKmH
             kopia.m_DetectedPointDistanceCm = CType(Me.m_DetectedPointDistanceCm.Clone(), Double())
             kopia.m_Length = Me.m_Length
-            kopia.m_CVs = CType(Me.m_CVs.Clone(), ArrayList)
+            kopia.m_CVs = New ArrayList()
+            For Each item As CVItem In Me.m_CVs
+                Dim nowyCV As New CVItem(item.Numer)
+                nowyCV.Wartosc = item.Wartosc
+                nowyCV.Lokomotywa = kopia
+            Next
             kopia.m_Speed_MaximumKmH = Me.m_Speed_MaximumKmH
             kopia.m_PokazUI = CType(Me.m_PokazUI.Clone(), Boolean())
             kopia.m_CVSet = Me.m_CVSet
@@ -3012,6 +3017,7 @@ Partial Public Class Train
                             lok.Picture = Image.FromStream(ms)
                             lok.m_PictureStream = ms
                             x.Skip()
+                            Continue While
 
                         Case "Speed"
                             s = x.GetAttribute("Max")
