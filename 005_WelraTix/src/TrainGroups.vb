@@ -175,6 +175,7 @@ Public Class TrainGroup
   End Sub
 
   Public Sub New()
+    AddHandler m_Trains.ListChanged, AddressOf Trains_ListChanged
   End Sub
 
   Public Sub New(ByVal Name As String)
