@@ -129,6 +129,7 @@ Partial Public Class Train
 
             If value <> Me.m_TT_AccMaxSpeedPercent(stepNo) Then
                 Me.m_TT_AccMaxSpeedPercent(stepNo) = value
+                Me.SetDirty()
             End If
         End Set
     End Property
@@ -179,7 +180,7 @@ Partial Public Class Train
 
             If value <> Me.m_TrueThrottle_Value Then
                 Me.m_TrueThrottle_Value = value
-                Me.TT_Start()
+                If Me.m_TT_IsOn Then Me.TT_Start()
                 Me.AfterTrainParamsChanged(Me, SendChanges_Flags.TrueThrottle_Value, Nothing)
             End If
         End Set
