@@ -38,6 +38,7 @@ Imports System.Drawing
         Set(ByVal value As Boolean)
             If value <> m_IsVerticalTransfertable Then
                 m_IsVerticalTransfertable = value
+                Tracks_RecreateBinding()
                 Me.SetDirty()
             End If
         End Set
@@ -81,7 +82,9 @@ Imports System.Drawing
                 ReDim Preserve m_Tracks(value - 1)
                 m_Tracks_Count = value
             End If
-            If m_CurrentPosition >= value Then m_CurrentPosition = 0
+            Dim positions As Integer = If(IsTransferTable, value \ 2, value)
+            If m_CurrentPosition >= positions Then m_CurrentPosition = 0
+            If m_RequiredPosition >= positions Then m_RequiredPosition = m_CurrentPosition
             Tracks_RecreateBinding()
             Me.SetDirty()
         End Set
@@ -810,7 +813,7 @@ Imports System.Drawing
             End If
         Else
             'obrotnica
-            i = (i + Tracks_Count) Mod Me.Tracks_Count
+            i = (i + Tracks_Count \ 2) Mod Me.Tracks_Count
             If Me(i).IsPresent Then
                 If (Not TylkoDostepna OrElse CanChangeState(True, 0, Nothing) = CanChangeState_Answer.Yes) Then lst.Add(New CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki() With {.KierunekDo = CType(CInt(Corners.Turntable_TrackNo) + i, Corners), .Preferencja = 0})
             End If
@@ -1741,6 +1744,7 @@ Imports System.Drawing
                 m_Send180TurnToDriver = True
                 ' Example with 24 tracks: position 20 goes to 8.
                 newPosition = (Me.CurrentPosition + Me.Tracks_Count \ 2) Mod Me.Tracks_Count
+                If Me.IsTransferTable Then newPosition = Me.CurrentPosition
 
             Case Operations_UI.StartLeftUpTurn
                 'Poszukiwanie kolejnego toru, na ktory moze pojechac obrotnica
