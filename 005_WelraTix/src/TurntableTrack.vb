@@ -259,7 +259,7 @@ Public Class TurntableTrack
             x.WriteAttributeString("ExitMode", CStr(CInt(Me.ExitMode)))
         End If
         If Me.StopDistanceCorrection.HasValue Then
-            x.WriteAttributeString("StopDistanceCorrection", CStr(Me.StopDistanceCorrection.Value))
+            x.WriteAttributeString("StopDistanceCorrection", XmlConvert.ToString(Me.StopDistanceCorrection.Value))
         End If
         x.WriteEndElement()
     End Sub
