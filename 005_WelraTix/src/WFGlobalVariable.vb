@@ -55,7 +55,11 @@ Public Class WFGlobalVariable
   Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
     info.AddValue("GlobalVariableList", m_WFGlobalVariableList, GetType(WFGlobalVariable_List))
     info.AddValue("Name", m_Name)
-    info.AddValue("Value", m_Value, m_Value.GetType)
+    If m_Value Is Nothing Then
+      info.AddValue("Value", Nothing, GetType(Object))
+    Else
+      info.AddValue("Value", m_Value, m_Value.GetType)
+    End If
     info.AddValue("Type", CInt(m_VariableType))
 
     ' Key names must match the deserializing constructor, which reads every one of them. A missing
@@ -153,6 +157,8 @@ Public Class WFGlobalVariable
         ' Inside a list the name is made unique, so the stored name may differ from the one
         ' assigned, e.g. "Speed" becoming "Speed2".
         If Not Me.WFGlobalVariableList Is Nothing Then
+          ' The current name is cleared first so it does not count as taken.
+          m_Name = Nothing
           m_Name = WFGlobalVariableList.MakeNameUnique(Value)
 
         Else
