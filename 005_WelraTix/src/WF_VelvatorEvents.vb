@@ -76,7 +76,14 @@ Public Class WFEvent : Implements System.Runtime.Serialization.ISerializable
           sb.Chars(a) = "_"c
         End If
       Next
-      m_TypeName = sb.ToString
+      Dim baseType As String = sb.ToString
+      Dim tn As String = baseType
+      Dim cnt As Integer = 1
+      While TypeNameTaken(tn)
+        cnt += 1
+        tn = baseType & CStr(cnt)
+      End While
+      m_TypeName = tn
 
       ' File sync runs after both Name and TypeName are final.
       Name_SynchWithFiles()
@@ -89,6 +96,13 @@ Public Class WFEvent : Implements System.Runtime.Serialization.ISerializable
       Return m_TypeName
     End Get
   End Property
+
+  Private Function TypeNameTaken(ByVal n As String) As Boolean
+    For Each wf As WFEvent In Me.Engine.Events
+      If wf IsNot Me AndAlso wf.TypeName = n Then Return True
+    Next
+    Return False
+  End Function
 
   Public Property WorkflowXoml() As String
     Get
@@ -395,6 +409,7 @@ Public Class WFEvent_List : Inherits Util_BindingList(Of WFEvent)
       Catch ex As Exception
         MyBase.RemoveItem(index)
         If item.Engine.Events.IndexOf(item) >= 0 Then item.Engine.Events.Remove(item)
+        Throw
       End Try
       UstawDirty()
     End If
