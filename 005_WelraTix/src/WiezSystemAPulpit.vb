@@ -78,7 +78,7 @@ Public Class WiezSystemAPulpit
             _ElementSystemu = Nothing
             ' Without Parameters, or with KasujNiepotrzebneElemDCC set, an element whose last link
             ' was just removed is detached from its system.
-            If el.System.Engine.Parameters Is Nothing OrElse el.System.Engine.Parameters.KasujNiepotrzebneElemDCC Then
+            If el.System IsNot Nothing AndAlso el.System.Engine IsNot Nothing AndAlso (el.System.Engine.Parameters Is Nothing OrElse el.System.Engine.Parameters.KasujNiepotrzebneElemDCC) Then
                 If el.WieziDoElementowPulpitow.Count = 0 Then
                     el.System = Nothing
                 End If
