@@ -162,7 +162,10 @@ Partial Public Class Ctl_CVSet_CVTree
                     Nodes.RemoveAt(.NewIndex)
                 Case ComponentModel.ListChangedType.ItemMoved
                     Dim Gr As TreeGroup = Nodes.Item(.OldIndex)
+                    Nodes.RemoveAt(.OldIndex)
                     Nodes.Insert(.NewIndex, Gr)
+                Case ComponentModel.ListChangedType.Reset
+                    FillGroups()
             End Select
         End With
     End Sub
@@ -226,7 +229,13 @@ Partial Public Class Ctl_CVSet_CVTree
                         Nodes.RemoveAt(.NewIndex)
                     Case ComponentModel.ListChangedType.ItemMoved
                         Dim cv As TreeCV = Nodes.Item(.OldIndex)
+                        Nodes.RemoveAt(.OldIndex)
                         Nodes.Insert(.NewIndex, cv)
+                    Case ComponentModel.ListChangedType.Reset
+                        Nodes.Clear()
+                        For Each c As CVSetCV In Grupa.CVs
+                            Nodes.Add(New TreeCV(c))
+                        Next
                 End Select
             End With
         End Sub
