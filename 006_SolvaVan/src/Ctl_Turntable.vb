@@ -81,7 +81,9 @@ Public Class Ctl_Turntable
                                            CInt((Ix - 1) * .Sheet.CellSizeInPixels + .Sheet.CellSizeInPixels \ 3), _
                                            simulRect.Height + 2)
                     End If
+                Next Ix
 
+                For Ix As Integer = 1 To .Height
                     'numery wierszy
                     If .IsTransferTable = False OrElse .IsVerticalTransfertable Then
                         param.g.DrawString(CStr(Ix), param.TurnTable_NumberFont, Brushes.Black, _
@@ -94,6 +96,7 @@ Public Class Ctl_Turntable
                 Next Ix
 
                 .HandleOnDraw(param, simulRect, Nothing)
+                param.TurnTable_NumberFont.Dispose()
             End If
 
             ' narysujmy ramkę ?
