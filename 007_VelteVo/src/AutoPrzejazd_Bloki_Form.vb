@@ -17,6 +17,7 @@ Public Class AutoPrzejazd_Bloki_Form
             ' confirming drops it from the run.
             If (n >= 0) Then CheckedListBox_Bloki.SetItemChecked(n, True)
         Next
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub Button_Zamknij_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Zamknij.Click
