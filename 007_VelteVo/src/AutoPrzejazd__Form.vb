@@ -90,6 +90,7 @@ Public Class AutoPrzejazd__Form
         ComboBox_AutoPrzejazdy_SelectedIndexChanged(Me, Nothing)
         CheckBox_AutoPrzejazd_MoznaZmieniacKierunek_CheckedChanged(Me, Nothing)
         ListBox_Bloki_SelectedIndexChanged(Me, Nothing)
+        MyBase.OnLoad(e)
     End Sub
     ''' <summary>
     ''' Rebuilds the list view in engine order. The combo's data source is cleared and set again so
@@ -107,6 +108,8 @@ Public Class AutoPrzejazd__Form
     ''' </summary>
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         If GlowneOkno IsNot Nothing Then GlowneOkno.OknoAutoPrzejazdy = Nothing
+        RemoveHandler Engine.AutoRuns.ListChanged, AddressOf ListView_AutoPrzejazdy_ListChanged
+        MyBase.OnClosed(e)
     End Sub
 
 
@@ -320,10 +323,11 @@ Public Class AutoPrzejazd__Form
                 If autoprzejazd.isRunning Then
                     MessageBox.Show(Me, My.Resources.Form_AutoPrzedazd_BloksChangingOnRun)
                 Else
-                    Dim frmABF As New AutoPrzejazd_Bloki_Form()
-                    frmABF.Engine = Engine
-                    frmABF.AutoPrzejazd = autoprzejazd
-                    frmABF.ShowDialog(Me)
+                    Using frmABF As New AutoPrzejazd_Bloki_Form()
+                        frmABF.Engine = Engine
+                        frmABF.AutoPrzejazd = autoprzejazd
+                        frmABF.ShowDialog(Me)
+                    End Using
 
                     ' The dialog may add or remove blocks, so the panel state is worked out again
                     ' afterwards.
