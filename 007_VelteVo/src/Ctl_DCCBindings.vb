@@ -65,6 +65,7 @@ Public Class Ctl_DCCBindings
             End If
             ' With no selection, no item or no matching bind, the panel is emptied.
             If IstniejeWiez = False Then
+                If Panel.Controls.Count > 0 Then Panel.Controls.Item(0).Dispose()
                 Panel.Controls.Clear()
             Else
                 Dim NewControl As Systemy_fWiezi_ParametryPanel = CType(ListaFabrykSystemow.WezListe.SzukajPodformuKonfiguracjiElementu(Panel, Wiez.ElementSystemu), Systemy_fWiezi_ParametryPanel)
@@ -77,7 +78,9 @@ Public Class Ctl_DCCBindings
                     If Panel.Controls.Item(0).GetType Is NewControl.GetType Then
                         IstniejeWiez = True
                     Else
+                        Dim Stary As Control = Panel.Controls.Item(0)
                         Panel.Controls.RemoveAt(0)
+                        Stary.Dispose()
                     End If
                 End If
                 If IstniejeWiez = False Then
@@ -96,7 +99,7 @@ Public Class Ctl_DCCBindings
         Try
             If ListBox_Wiezi.SelectedItem Is Nothing OrElse OurPolaczenieZDCC Is Nothing Then Exit Sub
             Dim ItemNew As WelraTix.BindNameWithType = CType(ListBox_Wiezi.SelectedItem, WelraTix.BindNameWithType)
-            Dim Dlg As New Ctl_DCCBindongs_PolaczZ
+            Using Dlg As New Ctl_DCCBindongs_PolaczZ
             Dlg.Element = OurPolaczenieZDCC
             Dlg.Engine = OurEngine
             Dlg.NrPodelementu = OurCellSubItemNo
@@ -147,6 +150,7 @@ Public Class Ctl_DCCBindings
             End If
             ' Refreshes the panel to show the bind as it now stands.
             ListBox_Wiezi_SelectedIndexChanged(Me, New EventArgs)
+            End Using
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
