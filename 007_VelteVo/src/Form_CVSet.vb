@@ -185,6 +185,7 @@ Public Class Form_CVSet
             ' an integer makes Parse throw, and the message is shown below.
             If a.Length = 0 Then Return
             Dim nr As Integer = Integer.Parse(a)
+            If nr < NumericUpDown_CV_Number.Minimum OrElse nr > NumericUpDown_CV_Number.Maximum Then Throw New ArgumentOutOfRangeException("nr")
             ' An existing number is selected instead of creating a second CV with it.
             For Each group As CVSetGroup In myCVSet.Grupy
                 For Each cv As CVSetCV In group.CVs
@@ -372,10 +373,11 @@ Public Class Form_CVSet
         Try
             Dim cv As CVSetCV = TreeView.mySelectedCV
             If Not cv Is Nothing Then
-                Dim f As New Form_CVSetCVValue
-                ' The value dialog works on the selected CV's own Values list.
-                f.myList = cv.Values
-                f.ShowDialog(Me)
+                Using f As New Form_CVSetCVValue
+                    ' The value dialog works on the selected CV's own Values list.
+                    f.myList = cv.Values
+                    f.ShowDialog(Me)
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
