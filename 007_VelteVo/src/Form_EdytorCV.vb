@@ -475,6 +475,9 @@ Public Class Form_EdytorCV
                             Exit For
                         End If
                     Next
+                    If ZnCV Then
+                        Exit For
+                    End If
                 Next
             End If
             If Not ZnCV Then
