@@ -229,6 +229,7 @@ Public Class Form_Gauges : Inherits System.Windows.Forms.Form
                 Temp = Engine.Scales(Idx)
                 Engine.Scales.RemoveAt(Idx)
                 Engine.Scales.Insert(Idx - 1, Temp)
+                Engine.Dirty = True
                 ListBox.SelectedIndex = Idx - 1
             End If
         Catch ex As Exception
@@ -246,6 +247,7 @@ Public Class Form_Gauges : Inherits System.Windows.Forms.Form
                 Temp = Engine.Scales(Idx)
                 Engine.Scales.RemoveAt(Idx)
                 Engine.Scales.Insert(Idx + 1, Temp)
+                Engine.Dirty = True
                 ListBox.SelectedIndex = Idx + 1
             End If
         Catch ex As Exception
