@@ -42,7 +42,7 @@ Public Class Form_Lok_XMLImport
                     ' A root other than Engines throws here; the message is shown and the list
                     ' stays empty.
                     reader.ReadStartElement("Engines")
-                    While reader.NodeType <> XmlNodeType.EndElement
+                    While reader.NodeType <> XmlNodeType.EndElement AndAlso Not reader.EOF
                         If (reader.NodeType = XmlNodeType.Element) AndAlso (reader.Name = "Engine") Then
                             Dim myName As String = reader.GetAttribute("Name")
                             ' Engine elements without a Name attribute are not listed and so
