@@ -69,6 +69,7 @@ Partial Public Class Form_Lokomotywy
       ' if Trains is not a BindingList(Of Train).
       CType(Engine.Trains, BindingList(Of Train)).ResetBindings()
     End If
+    MyBase.OnClosed(e)
   End Sub
 
   Protected Overrides Function ProcessDialogKey(keyData As System.Windows.Forms.Keys) As Boolean
