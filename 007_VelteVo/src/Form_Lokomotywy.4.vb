@@ -87,9 +87,10 @@ Partial Public Class Form_Lokomotywy
     Try
       If AktLokomotywa Is Nothing Then Exit Sub
 
-      Dim W As New Form_Profilowanie2
-      W.AktLokomotywa = AktLokomotywa
-      W.ShowDialog(Me)
+      Using W As New Form_Profilowanie2
+        W.AktLokomotywa = AktLokomotywa
+        W.ShowDialog(Me)
+      End Using
 
       ' The charts are refreshed once the modal dialog returns, whatever way it was closed, so
       ' they show any profile the dialog changed.
@@ -472,9 +473,10 @@ Partial Public Class Form_Lokomotywy
   ''' </summary>
   Private Sub TrainTabs_Button_Click(sender As System.Object, e As System.EventArgs) Handles TrainTabs_Button.Click
     Try
-      Dim f As New Form_TrainTabs
-      f.OurTrainTabs = Engine.TrainTabs
-      f.ShowDialog(Me)
+      Using f As New Form_TrainTabs
+        f.OurTrainTabs = Engine.TrainTabs
+        f.ShowDialog(Me)
+      End Using
     Catch ex As Exception
       MessageBox.Show(Me, ex.Message)
     End Try
