@@ -100,6 +100,7 @@ Public Class Form_Lokomotywy_Groups
             OurTrain.TrainGroups.MoveUp(TheGroup)
 
             RecalcLists()
+            Groups_ListBox.SelectedItem = TheGroup
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -115,6 +116,7 @@ Public Class Form_Lokomotywy_Groups
             OurTrain.TrainGroups.MoveDown(TheGroup)
 
             RecalcLists()
+            Groups_ListBox.SelectedItem = TheGroup
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
