@@ -107,6 +107,7 @@ Public Class Form_Profilowanie
 
         ' This flag stays set while the form is open; OnClosed clears it.
         Engine.JestProfilowanie = True
+        MyBase.OnLoad(e)
     End Sub
 
     Protected Overrides Sub OnClosed(ByVal e As EventArgs)
@@ -115,6 +116,7 @@ Public Class Form_Profilowanie
         Me.Czysc()
         If GlowneOkno IsNot Nothing Then GlowneOkno.OknoProfilowania = Nothing
         Engine.JestProfilowanie = False
+        MyBase.OnClosed(e)
     End Sub
 
     Private Sub Button_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_OK.Click
@@ -145,10 +147,12 @@ Public Class Form_Profilowanie
                 ' The system is set before the sensor because the system handlers refill the
                 ' sensor lists. Those handlers write back to AktMiejsce, which already holds the
                 ' newly selected place.
+                Dim Czujka0 As SystemElementBaza = AktMiejsce.Czujka(0)
+                Dim Czujka1 As SystemElementBaza = AktMiejsce.Czujka(1)
                 ComboBox_System0.SelectedItem = AktMiejsce.System(0)
                 ComboBox_System1.SelectedItem = AktMiejsce.System(1)
-                ComboBox_Czujka0.SelectedItem = AktMiejsce.Czujka(0)
-                ComboBox_Czujka1.SelectedItem = AktMiejsce.Czujka(1)
+                ComboBox_Czujka0.SelectedItem = Czujka0
+                ComboBox_Czujka1.SelectedItem = Czujka1
                 TextBox_Odleglosc0.Text = AktMiejsce.Odleglosc(0)
                 TextBox_Odleglosc1.Text = AktMiejsce.Odleglosc(1)
                 TextBox_Opoznienie0.Text = AktMiejsce.OpoznienieZatrzymania(0)
@@ -322,9 +326,9 @@ Public Class Form_Profilowanie
                 TextBox_Przyspieszanie.Text = AktLokomotywa.Profile_AccelerationCV3
                 TextBox_Zwalnianie.Text = AktLokomotywa.Profile_DecelerationCV4
             End If
-            ' Done-step marks belong to one locomotive. They are cleared only when another
-            ' locomotive, or none, is selected, so refreshing the same locomotive keeps the
-            ' progress.
+            ' Done-step marks belong to one locomotive. They are cleared when another
+            ' locomotive, or none, is selected, or when its profile is deleted, so refreshing the
+            ' same locomotive keeps the progress.
             If PredkosciZrobione_Lok Is Nothing OrElse AktLokomotywa IsNot PredkosciZrobione_Lok Then
                 PredkosciZrobione_Lok = AktLokomotywa
                 For i As Integer = 0 To 28
@@ -398,6 +402,7 @@ Public Class Form_Profilowanie
                     ' The untick sticks only if Profile_Clear has left ProfilePresent False,
                     ' because ItemCheck reverts any mismatch.
                     CheckedListBox_Lokomotywy.SetItemChecked(CheckedListBox_Lokomotywy.SelectedIndex, False)
+                    PredkosciZrobione_Lok = Nothing
                     Me.CheckedListBox_Lokomotywy_SelectedIndexChanged(Me, Nothing)
                 End If
             Catch ex As Exception
@@ -784,9 +789,10 @@ Public Class Form_Profilowanie
             If AktLokomotywa IsNot Nothing Then
                 ' The dialog is modal, and the locomotive view is refreshed afterwards to show any
                 ' edits.
-                Dim frm As New Form_Profilowanie2()
-                frm.AktLokomotywa = AktLokomotywa
-                frm.ShowDialog(Me)
+                Using frm As New Form_Profilowanie2()
+                    frm.AktLokomotywa = AktLokomotywa
+                    frm.ShowDialog(Me)
+                End Using
 
                 Me.CheckedListBox_Lokomotywy_SelectedIndexChanged(Me, Nothing)
             End If
