@@ -125,7 +125,11 @@ Partial Public Class Form_Profilowanie2
             If TextBox.Text.Length > 0 Then
                 If Not IsNumeric(TextBox.Text) Then
                     'przywraca starą wartość
-                    TextBox.Text = Me.AktLokomotywa.Profile_DistanceToStop(NrKrancowki, IsPrzod).Value
+                    If Me.AktLokomotywa.Profile_DistanceToStop(NrKrancowki, IsPrzod).HasValue Then
+                        TextBox.Text = Me.AktLokomotywa.Profile_DistanceToStop(NrKrancowki, IsPrzod).Value
+                    Else
+                        TextBox.Text = Nothing
+                    End If
                 Else
                     Dim Wartosc As Double = CDbl(TextBox.Text)
                     Me.AktLokomotywa.Profile_DistanceToStop(NrKrancowki, IsPrzod) = Wartosc
@@ -155,9 +159,10 @@ Partial Public Class Form_Profilowanie2
 
     Private Sub Calculator_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Calculator_Button.Click
         Try
-            Dim FormWizard As New Form_ProfilowanieWizard
-            FormWizard.OurCurrLoc = Me.AktLokomotywa
-            FormWizard.ShowDialog(Me)
+            Using FormWizard As New Form_ProfilowanieWizard
+                FormWizard.OurCurrLoc = Me.AktLokomotywa
+                FormWizard.ShowDialog(Me)
+            End Using
             ' Reloads the boxes and the checkbox, since the wizard may have rewritten all speeds
             ' and set ProfilePresent.
             FillValues()
