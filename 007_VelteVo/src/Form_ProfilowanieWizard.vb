@@ -29,9 +29,10 @@ Public Class Form_ProfilowanieWizard
                     Next
                     ' The divisor counts gaps, not steps. With item 0, minimum 10 and maximum 37
                     ' there are 27 gaps of 1, so step 1 is 10 and step 28 is 37. With the last
-                    ' item selected the divisor is zero and the Decimal division throws, after the
-                    ' zeroing has already run.
-                    Dim RoznicaKrokow As Double = (Me.MaxSpeed_NumericUpDown.Value - Me.MinSpeed_NumericUpDown.Value) / (28 - Me.FirstSpeedStep_ComboBox.SelectedIndex - 1)
+                    ' item selected there are no gaps, so no division is done and only the top step
+                    ' is set, to the maximum.
+                    Dim LiczbaPrzerw As Integer = 28 - Me.FirstSpeedStep_ComboBox.SelectedIndex - 1
+                    Dim RoznicaKrokow As Double = If(LiczbaPrzerw > 0, CDbl((Me.MaxSpeed_NumericUpDown.Value - Me.MinSpeed_NumericUpDown.Value) / LiczbaPrzerw), 0.0)
                     Dim PoprzedniaWartosc As Double = Me.MinSpeed_NumericUpDown.Value
                     For i = Me.FirstSpeedStep_ComboBox.SelectedIndex + 1 To 28
                         ' The values are written without conversion, so minimum and maximum are in
