@@ -268,7 +268,9 @@ Partial Public Class Form_Start
             ' new layout file.
             SaveState()
 
-            WezUserAppDataRegistry().SetValue(REG_OSTATNIAPLANSZA, NFile)
+            Using reg = WezUserAppDataRegistry()
+                reg.SetValue(REG_OSTATNIAPLANSZA, NFile)
+            End Using
             MRU_Dodaj(NFile)
 
             Log_Send(Form_Start_Wykonaj_Zapisz_Wykonano & " " & NFile, ILog.MessageType.Information)
@@ -306,7 +308,9 @@ Partial Public Class Form_Start
         Finally
             Cursor.Current = Cursors.Arrow
         End Try
-        WezUserAppDataRegistry().SetValue(REG_OSTATNIAPLANSZA, Plik)
+        Using reg = WezUserAppDataRegistry()
+            reg.SetValue(REG_OSTATNIAPLANSZA, Plik)
+        End Using
         MRU_Dodaj(Plik)
 
         'ASSERT: Engine ready to use and first "SaveState" occured.
@@ -348,13 +352,18 @@ Partial Public Class Form_Start
     End Sub
 
     Private Sub Wykonaj_OtworzRemote()
-        Dim form = New Form_Start_OpenRemote()
-        form.ServerAddress_TextBox.Text = CStr(WezUserAppDataRegistry().GetValue(REG_LASTREMOTESERVER))
+        Using form = New Form_Start_OpenRemote()
+            Using reg = WezUserAppDataRegistry()
+                form.ServerAddress_TextBox.Text = CStr(reg.GetValue(REG_LASTREMOTESERVER))
+            End Using
 
-        If form.ShowDialog() <> DialogResult.OK Then Exit Sub
-        WezUserAppDataRegistry().SetValue(REG_LASTREMOTESERVER, form.ServerAddress_TextBox.Text)
+            If form.ShowDialog() <> DialogResult.OK Then Exit Sub
+            Using reg = WezUserAppDataRegistry()
+                reg.SetValue(REG_LASTREMOTESERVER, form.ServerAddress_TextBox.Text)
+            End Using
 
-        Wykonaj_OtworzRemote(form.ServerAddress_TextBox.Text)
+            Wykonaj_OtworzRemote(form.ServerAddress_TextBox.Text)
+        End Using
     End Sub
     Private Sub Wykonaj_OtworzRemote(ByVal ServerAddress As String)
         If Not ZapiszJezeliTrzeba() Then Exit Sub
@@ -557,7 +566,10 @@ Partial Public Class Form_Start
         Lang_Inited = True
 
         Try
-            Dim LangName = CStr(WezUserAppDataRegistry().GetValue("Language", ""))
+            Dim LangName As String
+            Using reg = WezUserAppDataRegistry()
+                LangName = CStr(reg.GetValue("Language", ""))
+            End Using
             ' An empty stored name keeps the system default culture.
             If LangName.Length > 0 Then
                 My.Application.ChangeUICulture(LangName)
@@ -611,7 +623,10 @@ Partial Public Class Form_Start
     ''' <param name="list">lista z której należy wybrać aktualny język.</param>
     ''' <returns></returns>
     Public Shared Function Lang_Get(list As List(Of Lang_Info)) As Lang_Info
-        Dim LangName = CStr(WezUserAppDataRegistry().GetValue("Language", ""))
+        Dim LangName As String
+        Using reg = WezUserAppDataRegistry()
+            LangName = CStr(reg.GetValue("Language", ""))
+        End Using
         Dim aktualnyLang As Lang_Info = Nothing
         For Each lang In list
             If lang.Symbol = LangName Then Return lang
@@ -626,12 +641,14 @@ Partial Public Class Form_Start
     ''' <returns>Jezeli zmiana ustawień powoduje reset aplikacji. </returns>
     Public Shared Function Lang_Set(lang As Lang_Info) As Boolean
         Dim result = False
-        Dim LangName = CStr(WezUserAppDataRegistry().GetValue("Language", ""))
-        ' Reports True only when the stored language actually changed.
-        If LangName <> lang.Symbol Then
-            WezUserAppDataRegistry().SetValue("Language", lang.Symbol)
-            result = True
-        End If
+        Using reg = WezUserAppDataRegistry()
+            Dim LangName = CStr(reg.GetValue("Language", ""))
+            ' Reports True only when the stored language actually changed.
+            If LangName <> lang.Symbol Then
+                reg.SetValue("Language", lang.Symbol)
+                result = True
+            End If
+        End Using
 
         Return result
     End Function
@@ -680,6 +697,7 @@ Partial Public Class Form_Start
             save1 = save2
             If ((save2 = Plik) Or (save2 = "")) Then Exit For
         Next
+        reg.Close()
         MRU_AktualizujMenu()
     End Sub
 
@@ -706,6 +724,7 @@ Partial Public Class Form_Start
             ' iFirst + i puts entry 1 directly under the header, keeping the registry order.
             owner.Items.Insert(iFirst + i, item)
         Next
+        reg.Close()
     End Sub
 
     Private Sub MRU_OnClick(sender As Object, e As EventArgs)
@@ -770,9 +789,10 @@ Partial Public Class Form_Start
 
     Private Sub XMLExport_EnginesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles XMLExport_EnginesToolStripMenuItem.Click
         Try
-            Dim form = New Form_Lok_XMLEksport
-            form.myEngine = m_Engine
-            form.ShowDialog(Me)
+            Using form = New Form_Lok_XMLEksport
+                form.myEngine = m_Engine
+                form.ShowDialog(Me)
+            End Using
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
