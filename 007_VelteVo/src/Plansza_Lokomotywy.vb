@@ -129,6 +129,7 @@ Public Class Plansza_Lokomotywy
             Loop
         Next
         TabControl.TabPages.Clear()
+        Me.m_AktLokomotywa = Nothing
 
         Dim LokDoSelect As Plansza_cLokOld = Nothing
 
@@ -183,24 +184,29 @@ Public Class Plansza_Lokomotywy
             TabControl.SelectedIndex = 0
         End If
 
-        ' When the remembered train has no control, focus goes to the first train on the first
-        ' non-empty tab, which makes it the current train through Lok_OnEnter.
+        Me.TabControl.Show()
+
+        ' When the remembered train has no control, focus goes to the first visible train on
+        ' the first tab that has one, which makes it the current train through Lok_OnEnter.
         If LokDoSelect IsNot Nothing Then
             LokDoSelect.TrackBar.Select()
         Else
             Dim flc As FlowLayoutPanel
+            Dim czyOK As Boolean = False
             For Each tab As TabPage In TabControl.TabPages
                 flc = CType(tab.Controls(0), FlowLayoutPanel)
-                If flc.Controls.Count > 0 Then
-                    TabControl.SelectedTab = tab
+                For Each P As Plansza_cLokOld In flc.Controls
+                    If Not P.OurTrain.Hidden Then
+                        TabControl.SelectedTab = tab
 
-                    CType(flc.Controls(0), Plansza_cLokOld).TrackBar.Select()
-                    Exit For
-                End If
+                        P.TrackBar.Select()
+                        czyOK = True
+                        Exit For
+                    End If
+                Next P
+                If czyOK Then Exit For
             Next tab
         End If
-
-        Me.TabControl.Show()
     End Sub
 
     Private Sub ListChangedHandler(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs)
@@ -216,13 +222,21 @@ Public Class Plansza_Lokomotywy
                 ' pojedyncze kontrolki
                 If e.NewIndex >= 0 AndAlso e.NewIndex < Engine.Trains.Count Then
                     Dim train As Train = Me.Engine.Trains(e.NewIndex)
-                    Dim flc As FlowLayoutPanel = CType(Me.TabControl.TabPages.Item(Me.m_Engine.TrainTabs.IndexOf(train.TrainTab)).Controls(0), FlowLayoutPanel)
+                    Dim tabIdx As Integer = Me.m_Engine.TrainTabs.IndexOf(train.TrainTab)
+                    Dim flc As FlowLayoutPanel
                     Dim tr As Plansza_cLokOld
-                    For Each tr In flc.Controls
-                        If tr.OurTrain Is train Then
-                            tr.RefreshLoc()
-                            Exit For
-                        End If
+                    For Each tabP As TabPage In Me.TabControl.TabPages
+                        flc = CType(tabP.Controls(0), FlowLayoutPanel)
+                        For Each tr In flc.Controls
+                            If tr.OurTrain Is train Then
+                                If Me.TabControl.TabPages.IndexOf(tabP) = tabIdx Then
+                                    tr.RefreshLoc()
+                                Else
+                                    OdswierzListe()
+                                End If
+                                Exit Sub
+                            End If
+                        Next
                     Next
                 End If
             ' A moved item is ignored, so control order follows Trains only after a full rebuild.
@@ -295,8 +309,8 @@ Public Class Plansza_Lokomotywy
         If e.KeyCode = Keys.Down AndAlso Not Me.TabControl.SelectedTab Is Nothing Then
             Dim flc As FlowLayoutPanel = CType(Me.TabControl.SelectedTab.Controls(0), FlowLayoutPanel)
             ' GetChildIndex(..., False) returns -1 when the current control is on another tab, so
-            ' Down then searches from index 0. With none current, the search starts at index 1.
-            Dim Akt As Integer = If(Me.m_AktLokomotywa Is Nothing, 0, flc.Controls.GetChildIndex(Me.m_AktLokomotywa, False))
+            ' Down then searches from index 0. With none current, the search also starts at index 0.
+            Dim Akt As Integer = If(Me.m_AktLokomotywa Is Nothing, -1, flc.Controls.GetChildIndex(Me.m_AktLokomotywa, False))
 
             Dim ActLokomotywa As Plansza_cLokOld
             For ObrocSie As Integer = Akt + 1 To flc.Controls.Count - 1
