@@ -485,7 +485,7 @@ Partial Class Plansza_fRozjazd
         'MaxSpeed4_NumericUpDown
         '
         resources.ApplyResources(Me.MaxSpeed4_NumericUpDown, "MaxSpeed4_NumericUpDown")
-        Me.MaxSpeed4_NumericUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.MaxSpeed4_NumericUpDown.Maximum = New Decimal(New Integer() {1000, 0, 0, 0})
         Me.MaxSpeed4_NumericUpDown.Name = "MaxSpeed4_NumericUpDown"
         '
         'CheckBox_z2_DomyslnieWBok
