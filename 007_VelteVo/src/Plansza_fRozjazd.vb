@@ -61,8 +61,7 @@ Public Class Plansza_fRozjazd
       Me.TextBox_z2_WagaProsto.Text = CStr(OurRozjazd.SearchWeight(1, Switch.Statuses.Straight))
       Me.TextBox_z2_WagaWBok.Text = CStr(OurRozjazd.SearchWeight(1, Switch.Statuses.NotStraight))
 
-      ' Value must lie within each control's range: 0..1000 for MaxSpeed1 and MaxSpeed2, and
-      ' -1..100 for MaxSpeed4, whose Maximum is left at the default.
+      ' Value must lie within each control's range: 0..1000 for MaxSpeed1, MaxSpeed2 and MaxSpeed4.
       Me.MaxSpeed1_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.Straight)
       Me.MaxSpeed1_NumericUpDown.Value = OurRozjazd.MaxSpeed(0, Switch.Statuses.Straight)
       Me.MaxSpeed2_CheckBox.Checked = OurRozjazd.MaxSpeed_IsPresent(0, Switch.Statuses.NotStraight)
@@ -164,6 +163,7 @@ Public Class Plansza_fRozjazd
                 Exit Sub
               End If
             Next
+            Exit Sub
           End If
         Next
         ' Reached only when sub-item 1 has no binding. The binding kinds and times are then
@@ -195,6 +195,7 @@ Public Class Plansza_fRozjazd
                 Exit Sub
               End If
             Next
+            Exit Sub
           End If
         Next
         Me.OurRozjazd.RodzajDCC(1) = zz.Rodzaj
@@ -283,7 +284,7 @@ Public Class Plansza_fRozjazd
 
       Dim sz As Switch.RodzajeWiezi_Item = CType(ListBox_z1_Wiezi.SelectedItem, Switch.RodzajeWiezi_Item)
 
-      Dim p As New Plansza_fPolaczZ
+      Using p As New Plansza_fPolaczZ
       p.Element = Me.OurRozjazd
       p.Engine = Me.OurRozjazd.Engine
       p.NrPodelementu = 1
@@ -327,6 +328,7 @@ Public Class Plansza_fRozjazd
         nowy.System = CType(p.ComboBox_SystemyDCC.SelectedItem, SystemBaza)
         w = New WelraTix.WiezSystemAPulpit(nowy, Me.OurRozjazd, p.NrPodelementu, p.BindType)
       End If
+      End Using
 
       ' Refreshes the parameter panel so it shows the binding just made or removed.
       ListBox_z1_Wiezi_SelectedIndexChanged(Me, New EventArgs)
@@ -362,7 +364,7 @@ Public Class Plansza_fRozjazd
           If Me.Panel_z1.Controls(0).GetType Is cc.GetType Then
             isbind = True
           Else
-            Me.Panel_z1.Controls.RemoveAt(0)
+            Me.Panel_z1.Controls(0).Dispose()
           End If
         End If
         If Not isbind Then
@@ -372,6 +374,7 @@ Public Class Plansza_fRozjazd
         End If
         cc.WczytajDane(w.ElementSystemu)
       Else
+        If Me.Panel_z1.Controls.Count > 0 Then Me.Panel_z1.Controls(0).Dispose()
         Me.Panel_z1.Controls.Clear()
       End If
     Catch ex As Exception
@@ -386,7 +389,7 @@ Public Class Plansza_fRozjazd
 
       Dim sz As Switch.RodzajeWiezi_Item = CType(ListBox_z2_Wiezi.SelectedItem, Switch.RodzajeWiezi_Item)
 
-      Dim p As New Plansza_fPolaczZ
+      Using p As New Plansza_fPolaczZ
       p.Element = Me.OurRozjazd
       p.Engine = Me.OurRozjazd.Engine
       p.NrPodelementu = 2
@@ -425,6 +428,7 @@ Public Class Plansza_fRozjazd
         nowy.System = CType(p.ComboBox_SystemyDCC.SelectedItem, SystemBaza)
         w = New WelraTix.WiezSystemAPulpit(nowy, Me.OurRozjazd, p.NrPodelementu, p.BindType)
       End If
+      End Using
 
       ListBox_z2_Wiezi_SelectedIndexChanged(Me, New EventArgs)
     Catch ex As Exception
@@ -452,7 +456,7 @@ Public Class Plansza_fRozjazd
           If Me.Panel_z2.Controls(0).GetType Is cc.GetType Then
             isbind = True
           Else
-            Me.Panel_z2.Controls.RemoveAt(0)
+            Me.Panel_z2.Controls(0).Dispose()
           End If
         End If
         If Not isbind Then
@@ -462,6 +466,7 @@ Public Class Plansza_fRozjazd
         End If
         cc.WczytajDane(w.ElementSystemu)
       Else
+        If Me.Panel_z2.Controls.Count > 0 Then Me.Panel_z2.Controls(0).Dispose()
         Me.Panel_z2.Controls.Clear()
       End If
     Catch ex As Exception
