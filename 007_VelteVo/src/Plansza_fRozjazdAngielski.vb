@@ -512,6 +512,7 @@ Public Class Plansza_fRozjazdAngielski
                                 Exit Sub
                             End If
                         Next
+                        Exit Sub
 
                     End If
                 Next
@@ -540,6 +541,7 @@ Public Class Plansza_fRozjazdAngielski
                                 Exit Sub
                             End If
                         Next
+                        Exit Sub
 
                     End If
                 Next
@@ -588,7 +590,7 @@ Public Class Plansza_fRozjazdAngielski
             If Me.ListBox_z1_Wiezi.SelectedItem Is Nothing Then Exit Sub
             Dim mRodzajeWiezi As Switch.RodzajeWiezi_Item = Me.ListBox_z1_Wiezi.SelectedItem
 
-            Dim mForm As New Plansza_fPolaczZ
+            Using mForm As New Plansza_fPolaczZ
             mForm.Element = OurRozjazd
             mForm.Engine = OurRozjazd.Engine
             mForm.NrPodelementu = 1
@@ -646,6 +648,7 @@ Public Class Plansza_fRozjazdAngielski
 
             ' Rebuilds the parameter panel so it reflects the new binding.
             Me.ListBox_z1_Wiezi_SelectedIndexChanged(Me, New System.EventArgs)
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -667,6 +670,7 @@ Public Class Plansza_fRozjazdAngielski
                 End If
             Next
             If Not mIstnieje Then
+                If Panel_z1.Controls.Count > 0 Then Panel_z1.Controls(0).Dispose()
                 Panel_z1.Controls.Clear()
             Else
                 Dim mParametryPanel As Systemy_fWiezi_ParametryPanel = ListaFabrykSystemow.WezListe.SzukajPodformuKonfiguracjiElementu(Me.Panel_z1, mWiez.ElementSystemu)
@@ -679,7 +683,7 @@ Public Class Plansza_fRozjazdAngielski
                     If Panel_z1.Controls(0).GetType Is mParametryPanel.GetType Then
                         mIstnieje = True
                     Else
-                        Panel_z1.Controls.RemoveAt(0)
+                        Panel_z1.Controls(0).Dispose()
                     End If
                 End If
 
@@ -700,7 +704,7 @@ Public Class Plansza_fRozjazdAngielski
             If Me.ListBox_z2_Wiezi.SelectedItem Is Nothing Then Exit Sub
             Dim mRodzajeWiezi As Switch.RodzajeWiezi_Item = Me.ListBox_z2_Wiezi.SelectedItem
 
-            Dim mForm As New Plansza_fPolaczZ
+            Using mForm As New Plansza_fPolaczZ
             mForm.Element = OurRozjazd
             mForm.Engine = OurRozjazd.Engine
             mForm.NrPodelementu = 2
@@ -749,6 +753,7 @@ Public Class Plansza_fRozjazdAngielski
             End If
 
             Me.ListBox_z2_Wiezi_SelectedIndexChanged(Me, New System.EventArgs)
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -766,6 +771,7 @@ Public Class Plansza_fRozjazdAngielski
                 End If
             Next
             If Not mIstnieje Then
+                If Panel_z2.Controls.Count > 0 Then Panel_z2.Controls(0).Dispose()
                 Panel_z2.Controls.Clear()
             Else
                 Dim mParametryPanel As Systemy_fWiezi_ParametryPanel = ListaFabrykSystemow.WezListe.SzukajPodformuKonfiguracjiElementu(Me.Panel_z2, mWiez.ElementSystemu)
@@ -775,7 +781,7 @@ Public Class Plansza_fRozjazdAngielski
                     If Panel_z2.Controls(0).GetType Is mParametryPanel.GetType Then
                         mIstnieje = True
                     Else
-                        Panel_z2.Controls.RemoveAt(0)
+                        Panel_z2.Controls(0).Dispose()
                     End If
                 End If
 
