@@ -130,6 +130,7 @@ Public Class Plansza_fSemafor
                             Exit Sub
                         End If
                     Next
+                    Exit Sub
                 End If
                 OurSemafor.DccType = nowy.Rodzaj
                 Licz_RodzajeWiezi()
@@ -188,7 +189,7 @@ Public Class Plansza_fSemafor
             Dim selected As Semaphore.RodzajeWiezi_Item = CType(ListBox_Wiezi.SelectedItem, Semaphore.RodzajeWiezi_Item)
             Dim bind As WiezSystemAPulpit
 
-            Dim f As New Plansza_fPolaczZ
+            Using f As New Plansza_fPolaczZ
             f.Element = OurSemafor
             f.Engine = OurSemafor.Engine
             f.NrPodelementu = 1
@@ -238,6 +239,7 @@ Public Class Plansza_fSemafor
                 End If
 
             End If
+            End Using
 
             ' Refreshes the settings panel for the binding just added, replaced or removed.
             ListBox_Wiezi_SelectedIndexChanged(Me, New EventArgs)
@@ -260,6 +262,9 @@ Public Class Plansza_fSemafor
                 End If
             Next
             If Not isWiez Then
+                While Panel.Controls.Count > 0
+                    Panel.Controls(0).Dispose()
+                End While
                 Panel.Controls.Clear()
             Else
                 Dim panel_item As Systemy_fWiezi_ParametryPanel = CType(ListaFabrykSystemow.WezListe.SzukajPodformuKonfiguracjiElementu(Panel, bind.ElementSystemu), Systemy_fWiezi_ParametryPanel)
@@ -270,12 +275,17 @@ Public Class Plansza_fSemafor
                     If Panel.Controls(0).GetType Is panel_item.GetType Then
                         already = True
                     Else
+                        Dim oldPanel As Control = Panel.Controls(0)
                         Panel.Controls.RemoveAt(0)
+                        oldPanel.Dispose()
                     End If
                 End If
                 If Not already Then
                     Panel.Controls.Add(panel_item)
                 Else
+                    If panel_item IsNot Panel.Controls.Item(0) Then
+                        panel_item.Dispose()
+                    End If
                     panel_item = CType(Panel.Controls.Item(0), Systemy_fWiezi_ParametryPanel)
                 End If
                 panel_item.WczytajDane(bind.ElementSystemu)
