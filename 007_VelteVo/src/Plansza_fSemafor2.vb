@@ -123,6 +123,7 @@ Public Class Plansza_fSemafor2
                 End If
             Next
             If Not Found Then
+                If Panel.Controls.Count > 0 Then Panel.Controls(0).Dispose()
                 Panel.Controls.Clear()
                 Return
             End If
@@ -138,7 +139,7 @@ Public Class Plansza_fSemafor2
                 If Panel.Controls(0).GetType Is PanelGood.GetType Then
                     Found = True
                 Else
-                    Panel.Controls.RemoveAt(0) 'inny rodzaj panelu -> panel trzeba usunąć
+                    Panel.Controls(0).Dispose() 'inny rodzaj panelu -> panel trzeba usunąć
                 End If
             End If
 
@@ -163,7 +164,7 @@ Public Class Plansza_fSemafor2
 
             Dim Bind As BindNameWithType = CType(ListBox_Wiezi.SelectedItem, BindNameWithType)
 
-            Dim okno As New Plansza_fPolaczZ
+            Using okno As New Plansza_fPolaczZ
             okno.Element = OurSemaphore2
             okno.Engine = OurSemaphore2.Engine
             okno.NrPodelementu = 1
@@ -217,6 +218,7 @@ Public Class Plansza_fSemafor2
                     Prev.Tag = Bind.Obj
                 End If
             End If
+            End Using
             ' Rebuild the parameter panel so it shows the binding as it now stands.
             ListBox_Wiezi_SelectedIndexChanged(Me, New System.EventArgs)
         Catch ex As Exception
@@ -363,8 +365,10 @@ Public Class Plansza_fSemafor2
                                             If sGroup = Group AndAlso sName = Name Then 'To jest nasz konfig
                                                 Found = True
                                                 UIBeforeImportConf()
-                                                OurSemaphore2.Cfg.ReadFromXML(reader)
-                                                UIAfterImportConf()
+                                                If Not mImportCancelled Then
+                                                    OurSemaphore2.Cfg.ReadFromXML(reader)
+                                                    UIAfterImportConf()
+                                                End If
                                             End If
                                         End If
                                         reader.Skip()
@@ -388,10 +392,14 @@ Public Class Plansza_fSemafor2
     ''' imports without a question.
     ''' </summary>
     Private Sub UIBeforeImportConf()
+        mImportCancelled = False
         If OurSemaphore2.Cfg.Signals.Count > 0 OrElse OurSemaphore2.Cfg.Lights.Count > 0 Then
-            MessageBox.Show(Me, My.Resources.Plansza_fSemafor2_ImportXML, "", MessageBoxButtons.YesNo)
+            If MessageBox.Show(Me, My.Resources.Plansza_fSemafor2_ImportXML, "", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes Then
+                mImportCancelled = True
+            End If
         End If
     End Sub
+    Private mImportCancelled As Boolean = False
     Private Sub UIAfterImportConf()
         MessageBox.Show(Me, My.Resources.Plansza_fSemafor2_ImportXML_Done)
     End Sub
@@ -400,9 +408,11 @@ Public Class Plansza_fSemafor2
         Try
             If Not Pred_CopyFromSem_ComboBox.SelectedItem Is Nothing Then
                 UIBeforeImportConf()
-                Dim s2 As Semaphore2 = CType(Pred_CopyFromSem_ComboBox.SelectedItem, Semaphore2)
-                OurSemaphore2.Cfg.CopyFrom(s2.Cfg)
-                UIAfterImportConf()
+                If Not mImportCancelled Then
+                    Dim s2 As Semaphore2 = CType(Pred_CopyFromSem_ComboBox.SelectedItem, Semaphore2)
+                    OurSemaphore2.Cfg.CopyFrom(s2.Cfg)
+                    UIAfterImportConf()
+                End If
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
@@ -421,8 +431,10 @@ Public Class Plansza_fSemafor2
             Dim qRes As DialogResult = [of].ShowDialog(Me)
             If qRes = System.Windows.Forms.DialogResult.OK Then
                 UIBeforeImportConf()
-                OurSemaphore2.Cfg.ReadFromXML([of].FileName)
-                UIAfterImportConf()
+                If Not mImportCancelled Then
+                    OurSemaphore2.Cfg.ReadFromXML([of].FileName)
+                    UIAfterImportConf()
+                End If
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
