@@ -187,7 +187,7 @@ Public Class Plansza_fBlok
         Try
             If ListBox_Wiezi.SelectedItem Is Nothing Then Exit Sub
             Dim zyc As BindNameWithType = CType(ListBox_Wiezi.SelectedItem, BindNameWithType)
-            Dim fzy As New Plansza_fPolaczZ
+            Using fzy As New Plansza_fPolaczZ
             fzy.Element = PlanszaBlok
             fzy.Engine = PlanszaBlok.Engine
             fzy.NrPodelementu = 1
@@ -235,6 +235,7 @@ Public Class Plansza_fBlok
                     w = New WiezSystemAPulpit(select_item, PlanszaBlok, fzy.NrPodelementu, fzy.BindType)
                 End If
             End If
+            End Using
             ' Refreshes the parameter panel so it shows the binding just created or removed.
             ListBox_z1_Wiezi_SelectedIndexChanged(Me, New System.EventArgs)
         Catch ex As Exception
@@ -259,6 +260,7 @@ Public Class Plansza_fBlok
                 End If
             Next
             If czy_jest = False Then
+                If Panel.Controls.Count > 0 Then Panel.Controls(0).Dispose()
                 Panel.Controls.Clear()
                 Exit Sub
             End If
@@ -272,7 +274,7 @@ Public Class Plansza_fBlok
                 If Panel.Controls(0).GetType Is c.GetType Then
                     czy_jest = True
                 Else
-                    Panel.Controls.RemoveAt(0)
+                    Panel.Controls(0).Dispose()
                 End If
             End If
             If czy_jest = False Then

@@ -167,6 +167,7 @@ Public Class Plansza_fUrzadzenie
                             Exit Sub
                         End If
                     Next
+                    Exit Sub
                 End If
                 Element.DccType = item.Rodzaj
                 Licz_RodzajeWiezi()
@@ -229,7 +230,7 @@ Public Class Plansza_fUrzadzenie
         Try
             If ListBox_Wiezi.SelectedItem Is Nothing Then Exit Sub
             Dim item As Device.RodzajeWiezi_Item = ListBox_Wiezi.SelectedItem
-            Dim dialog As New Plansza_fPolaczZ
+            Using dialog As New Plansza_fPolaczZ
             dialog.Element = Element
             dialog.Engine = Element.Sheet.Engine
             ' The binding always targets sub-element 1 of the device.
@@ -277,6 +278,7 @@ Public Class Plansza_fUrzadzenie
                     Istniejacy = New WiezSystemAPulpit(NowyElementSystemu, Element, dialog.NrPodelementu, dialog.BindType)
                 End If
             End If
+            End Using
             ' Refreshes the configuration panel for the selected kind after its binding changed.
             ListBox_Wiezi_SelectedIndexChanged(Me, New EventArgs)
         Catch ex As Exception : MessageBox.Show(Me, ex.Message)
@@ -297,6 +299,9 @@ Public Class Plansza_fUrzadzenie
             Next
             ' With no binding of the selected kind, the configuration panel is emptied.
             If IstniejacaJest = False Then
+                For i As Integer = Panel.Controls.Count - 1 To 0 Step -1
+                    Panel.Controls(i).Dispose()
+                Next
                 Panel.Controls.Clear()
                 Exit Sub
             End If
@@ -311,7 +316,9 @@ Public Class Plansza_fUrzadzenie
                     If Panel.Controls(0).GetType Is Formularz.GetType Then
                         IstniejacaJest = True
                     Else
+                        Dim Stary As Control = Panel.Controls(0)
                         Panel.Controls.RemoveAt(0)
+                        Stary.Dispose()
                     End If
                 End If
                 If IstniejacaJest = False Then
