@@ -75,8 +75,9 @@ Public Class Plansza_fZakladki
             ' Each assignment below fires its own change handler, which writes the same value back
             ' into this sheet.
             TextBox_Nazwa.Text = CurSheet.Name
-            ' A size outside the spin box's range (Minimum 10) throws; the catch then leaves both
-            ' check boxes showing the previous sheet's state.
+            ' The spin box's range is widened when needed so that this sheet's size always fits.
+            NumericUpDown_Wielkosc.Minimum = Math.Min(NumericUpDown_Wielkosc.Minimum, CurSheet.CellSizeInPixels)
+            NumericUpDown_Wielkosc.Maximum = Math.Max(NumericUpDown_Wielkosc.Maximum, CurSheet.CellSizeInPixels)
             NumericUpDown_Wielkosc.Value = CurSheet.CellSizeInPixels
             DrawHVLines_CheckBox.Checked = CurSheet.DrawVerHorLines
             ShowScrollBars_CheckBox.Checked = CurSheet.ShowScrollBars
