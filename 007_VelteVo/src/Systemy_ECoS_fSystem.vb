@@ -70,7 +70,8 @@ Public Class Systemy_ECoS_fSystem
 
     Private Sub TextBox_PortSerwera_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox_PortSerwera.TextChanged
         Try
-            If TextBox_PortSerwera.Text.Length > 0 Then
+            If _System IsNot Nothing AndAlso
+            TextBox_PortSerwera.Text.Length > 0 Then
                 If Not IsNumeric(TextBox_PortSerwera.Text) Then
                     ' Non-numeric text is put back to the stored port; an empty box leaves the
                     ' port unchanged.
@@ -87,7 +88,7 @@ Public Class Systemy_ECoS_fSystem
     Private Sub TextBox_czasAwarii_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_czasAwarii.TextChanged
         Try
             ' The designer limits this to 0 to 1,000,000 in steps of 50.
-            _System.CzasAwarii = CLng(TextBox_czasAwarii.Value)
+            If _System IsNot Nothing Then _System.CzasAwarii = CLng(TextBox_czasAwarii.Value)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
@@ -95,7 +96,7 @@ Public Class Systemy_ECoS_fSystem
 
     Private Sub TextBox_czasPrzelaczania_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_czasPrzelaczania.TextChanged
         Try
-            _System.CzasPrzelaczenia = CLng(TextBox_czasPrzelaczania.Value)
+            If _System IsNot Nothing Then _System.CzasPrzelaczenia = CLng(TextBox_czasPrzelaczania.Value)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message)
         End Try
