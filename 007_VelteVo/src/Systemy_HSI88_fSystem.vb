@@ -78,7 +78,7 @@ Public Partial Class Systemy_HSI88_fSystem
     ''' </summary>
     Private Sub Wez(ByVal nr As Integer, ByVal tb As NumericUpDown)
         Try
-            If tb.Text.Length > 0 Then
+            If Not _System Is Nothing AndAlso tb.Text.Length > 0 Then
                 If Not IsNumeric(tb.Text) Then
                     tb.Text = _System.IloscModulow(nr)
                     Exit Sub
