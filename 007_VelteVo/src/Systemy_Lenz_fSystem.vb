@@ -67,6 +67,7 @@ Public Class Systemy_Lenz_fSystem
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
         ComboBox_RodzajUrzadzenia.DataSource = WelraTix.Lenz.LenzSystem.RodzajeUrzadzen_Lista
+        MyBase.OnLoad(e)
 
     End Sub
 
