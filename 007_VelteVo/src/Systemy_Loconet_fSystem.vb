@@ -52,6 +52,7 @@ Public Class Systemy_Loconet_fSystem
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         ComboBox_RodzajUrzadzenia.DataSource = LoconetSystem.GetDeviceTypesAndSpeeds
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub TextBox_Nazwa_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_Nazwa.TextChanged
@@ -98,7 +99,7 @@ Public Class Systemy_Loconet_fSystem
 
     Private Sub TextBox_czasAwarii_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_czasAwarii.TextChanged
         Try
-            If TextBox_czasAwarii.Text.Length > 0 Then
+            If Not (m_System Is Nothing) AndAlso TextBox_czasAwarii.Text.Length > 0 Then
                 ' Non-numeric text is replaced with the stored value. Text outside the Long range
                 ' raises an exception that is shown in the message box.
                 If Not IsNumeric(TextBox_czasAwarii.Text) Then
@@ -114,7 +115,7 @@ Public Class Systemy_Loconet_fSystem
 
     Private Sub TextBox_czasPrzelaczania_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_czasPrzelaczania.TextChanged
         Try
-            If TextBox_czasPrzelaczania.Text.Length > 0 Then
+            If Not (m_System Is Nothing) AndAlso TextBox_czasPrzelaczania.Text.Length > 0 Then
                 If Not IsNumeric(TextBox_czasPrzelaczania.Text) Then
                     TextBox_czasPrzelaczania.Text = CStr(m_System.CzasPrzelaczenia)
                 Else
