@@ -59,6 +59,9 @@ Public Class Systemy_fElementy
     Try
       Dim Wiez As WelraTix.WiezSystemAPulpit = ListBox_Wiezi.SelectedItem
       If Wiez Is Nothing Then
+        Do While Panel.Controls.Count > 0
+          Panel.Controls(0).Dispose()
+        Loop
         Panel.Controls.Clear()
       Else
         Dim Subform As Systemy_fWiezi_ParametryPanel
@@ -72,13 +75,16 @@ Public Class Systemy_fElementy
           If Panel.Controls(0).GetType() Is Subform.GetType() Then
             DodajSubForm = True
           Else
+            Dim Stary As Control = Panel.Controls(0)
             Panel.Controls.RemoveAt(0)
+            Stary.Dispose()
           End If
         End If
         If Not DodajSubForm Then
           Panel.Controls.Add(Subform)
         Else
           ' The subform already shown is kept and refilled, so the one just created is not added.
+          Subform.Dispose()
           Subform = Panel.Controls(0)
         End If
         Subform.WczytajDane(Wiez.ElementSystemu)
