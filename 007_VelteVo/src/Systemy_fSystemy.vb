@@ -103,7 +103,9 @@ Public Class Systemy_fSystemy
             ' With nothing selected, the panel is cleared.
             If ListBox_Systemy.SelectedIndex < 0 Then
                 If Panel.Controls.Count > 0 Then
+                    Dim w_stary As Control = Panel.Controls(0)
                     Panel.Controls.RemoveAt(0)
+                    w_stary.Dispose()
                 End If
             Else
                 Dim s As WelraTix.SystemBaza
@@ -119,7 +121,9 @@ Public Class Systemy_fSystemy
                         w_znaleziono_jest = True
                     Else
                         '*** inny - usun
+                        Dim w_stary As Control = Panel.Controls(0)
                         Panel.Controls.RemoveAt(0)
+                        w_stary.Dispose()
                     End If
                 End If
                 If Not w_znaleziono_jest Then
@@ -127,6 +131,7 @@ Public Class Systemy_fSystemy
                     Panel.Controls.Add(p)
                 Else
                     '*** zaladuj istniejacy
+                    p.Dispose()
                     p = Panel.Controls(0)
                 End If
                 ' Runs on both paths, so the panel always shows the selected system's data.
