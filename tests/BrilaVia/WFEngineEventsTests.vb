@@ -112,6 +112,33 @@ Public Class WFEngineEventsTests
     End Sub
 
     <Test>
+    Public Sub EmptyForLoopThenStringExpression_WorkflowGoesOnWithJoinedText()
+        Dim b As New Block() With {.Engine = m_Engine}
+        AddEvent(b.Event_OnBlockEnter,
+                 "<b:ForLoop_Activity x:Name=""loop1"" StartValue=""1"" EndValue=""3"" />" &
+                 "<b:StringExpression_Activity x:Name=""str1"" Argument1=""Loco"" Argument2=""-12"" />" &
+                 "<b:Message_Activity x:Name=""msg1"" Message=""{ActivityBind str1,Path=SaveAsString}"" />")
+        m_Engine.CompileAll()
+
+        b.Event_OnBlockEnter.RunEvents(New WFEventContext(m_Engine, Nothing, b))
+        WaitFor(Function() m_Log.Has("Loco-12"), 10)
+
+        Assert.That(m_Log.Lines, Has.Some.EqualTo("Log: Loco-12"))
+    End Sub
+
+    <Test>
+    Public Sub RunEvents_EventFailsToCompile_DoneCallbackStillRuns()
+        Dim b As New Block() With {.Engine = m_Engine}
+        AddEvent(b.Event_OnBlockEnter, "<b:Message_Activity x:Name=""bad"" Mesage=""typo"" />")
+        Dim done As Boolean = False
+
+        b.Event_OnBlockEnter.RunEvents(Sub(c) done = True, New WFEventContext(m_Engine, Nothing, b))
+        WaitFor(Function() done, 10)
+
+        Assert.That(done, [Is].True)
+    End Sub
+
+    <Test>
     Public Sub CompileAll_ErrorInEvent_LoggedWithLine()
         Dim b As New Block() With {.Engine = m_Engine}
         AddEvent(b.Event_OnBlockEnter, Message("ok") & "<b:Message_Activity x:Name=""bad"" Mesage=""typo"" />")
