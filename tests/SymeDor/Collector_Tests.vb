@@ -90,4 +90,68 @@ Public Class Collector_Tests
         Assert.That(ex.Message, Does.StartWith("Collector:"))
     End Sub
 
+    <Test>
+    Public Sub UrlString_UnknownValue_IsLeftOut()
+        Dim col As Collector = MakeCollector({"BR 01", "", "Roco", "H0", 1926}, {"Class 66", "", "Hornby", "00", 1998})
+        Dim sel As List(Of ItemValuesSelected) = ItemValuesSelected.FromUrlString("Maker:Roco|Maker:Fleischmann", col)
+
+        Assert.That(ItemValuesSelected.ToUrlString(sel, col), [Is].EqualTo("Maker:Roco"))
+        Assert.That(col.Items_GetFiltered(sel, Nothing, Collector.FilterOptions.All).Select(Function(i) i.Name), [Is].EqualTo({"BR 01"}))
+    End Sub
+
+    <Test>
+    Public Sub SetValue_Colour_MatchesExistingValueWithoutAutoAdd()
+        Dim col As New Collector
+        Dim colour As ItemProperty = col.ItemPropertyGroups(0).Properties.AddNew()
+        colour.Type = ItemPropertyTypes.Type_Color
+        Dim red As ItemValue = colour.ValuesMain.AddNew()
+        red.Value = Drawing.Color.Red
+        Dim itm As Item = col.Items.AddNew()
+        itm.SetValue_One_FromObject(colour, Drawing.Color.Red)
+
+        Assert.That(itm.GetValue(colour), [Is].SameAs(red))
+    End Sub
+
+    <Test>
+    Public Sub RemoveProperty_DropsItsShownColumn()
+        Dim col As Collector = MakeCollector()
+        Dim scale As ItemProperty = col.ItemPropertyGroups(0).Properties(1)
+        col.ShowProperties.Add(New ShowProperty(col, scale))
+        col.ItemPropertyGroups(0).Properties.Remove(scale)
+
+        Assert.That(col.ShowProperties, [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub SubDir_RenameAndClear_WithMissingOrExistingFolder()
+        Dim col As Collector = MakeCollector({"BR 01", "", "Roco", "H0", 1926})
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "SymeDorTest_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Try
+            col.BasePath = dir
+            Dim itm As Item = col.Items(0)
+            itm.SubDir = "a"
+            itm.SubDir = "b"                                  ' folder "a" was never created
+            col.BasePath = IO.Path.Combine(dir, "new")        ' folder "b" neither
+            Assert.That(itm.SubDir_FullPath(), [Is].EqualTo(IO.Path.Combine(dir, "new", "b")))
+            IO.Directory.CreateDirectory(itm.SubDir_FullPath())
+            itm.SubDir = ""
+            Assert.That(itm.SubDir, [Is].Empty)
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub SaveCSV_Items_QuotesValueWithSemicolon()
+        Dim col As Collector = MakeCollector({"BR 01", "", "Roco; Fleischmann", "H0", 1926})
+        Dim f As String = IO.Path.GetTempFileName()
+        Try
+            col.SaveCSV_Items(f, col.Items.ToArray())
+            Assert.That(IO.File.ReadAllLines(f, Text.Encoding.Default)(1), [Is].EqualTo("1;1;BR 01;;""Roco; Fleischmann"";H0;1926"))
+        Finally
+            IO.File.Delete(f)
+        End Try
+    End Sub
+
 End Class
