@@ -141,6 +141,33 @@ Public Class PlanszaCtrlTests
         Assert.That(sw.Status(0), [Is].Not.EqualTo(przed))
     End Sub
 
+    ' A turntable takes a train in on one track and out on the opposite end of the bridge; a
+    ' transfer table's turn corner keeps the target among its Tracks_Count / 2 positions.
+    <Test>
+    Public Sub Turntable_ExitIsOpposite_TransferTableTurnStaysInRange()
+        Dim tt As New Turntable()
+        m_Sheet.Cells_Set(0, 0, tt)
+        Dim el As CellBase = Nothing, gk() As CellBase.Chodzenie_ZWejDoWieluWyjsc_Kierunki = Nothing
+        Assert.That(tt.Chodzenie_ZWejDoWieluWyjsc(Corners.Turntable_TrackNo + 3, el, gk, False), [Is].True)
+        Assert.That(gk.Select(Function(k) CInt(k.KierunekDo)), [Is].EqualTo({Corners.Turntable_TrackNo + 15}))
+
+        Dim pt As New Turntable With {.Tracks_Count = 8, .IsTransferTable = True}
+        m_Sheet.Cells_Set(5, 0, pt)
+        m_Sheet.Engine.EditMode = False
+        m_Plansza.Klik(8, 3)
+        Assert.That(pt.RequiredPosition, [Is].LessThan(4))
+    End Sub
+
+    ' A track put on a turntable that a stored route uses is refused, and the route keeps its node.
+    <Test>
+    Public Sub NewTrackOnTurntableInRoute_IsRefused()
+        Dim tt As New Turntable()
+        m_Sheet.Cells_Set(0, 0, tt)
+        Dim n As New RouteNode(New Route(False, m_Sheet.Engine), tt, Corners.Turntable_TrackNo, Corners.aaNon)
+        Assert.Throws(Of NotSupportedException)(Sub() m_Sheet.Cells_Set(1, 1, New PlanszaTor(Corners.Corner7_Left, Corners.Corner3_Right)))
+        Assert.That(n.Cell, [Is].SameAs(tt))
+    End Sub
+
     ' Real mouse events (xdotool on the test's X display) on the board in a shown window: under
     ' Mono the button-up of a double click that opened a dialog was lost, so the next single click
     ' came as a double click (a dialog again in design mode, no switching in run mode).

@@ -73,4 +73,12 @@ Public Class CVSetTests
         End Try
     End Sub
 
+    ' CV numbers are unique in the whole set, so a new CV in a second group takes the next one.
+    <Test>
+    Public Sub AddNew_CVInSecondGroup_TakesTheSetsNextNumber()
+        Dim s As New CVSet()
+        s.Grupy.AddNew().CVs.AddNew()
+        Assert.That(s.Grupy.AddNew().CVs.AddNew().Numer, [Is].EqualTo(2))
+    End Sub
+
 End Class
