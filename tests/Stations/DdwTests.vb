@@ -40,4 +40,37 @@ Public Class DdwTests
         End Using
     End Sub
 
+    Private Class CountLog
+        Implements CydaRio.ILog
+        Public Count As Integer
+        Public Sub Send(Message As String, MsgType As CydaRio.ILog.MessageType) Implements CydaRio.ILog.Send
+            Threading.Interlocked.Increment(Count)
+        End Sub
+        Public Sub SendProgress(Message As String, Percentage As Integer) Implements CydaRio.ILog.SendProgress
+        End Sub
+    End Class
+
+    <Test>
+    Public Sub StationGone_InfoSessionEnds()
+        Dim log As New CountLog
+        Dim e As New DccEngine()
+        e.Init(log, True)
+        Dim s As DDWSystem = VelteVo.ListaFabrykSystemow.WezListe().OfType(Of VelteVo.DDW.DDWFabryka)().First().Nowy()
+        s.Port = 12399
+        s.Engine = e
+        Try
+            Using st As New StationProcess("ddw", "12399")
+                e.ConnectToDCCSystems()
+                st.WaitFor("SET CONNECTIONMODE SRCP INFO")
+                Threading.Thread.Sleep(500)
+            End Using
+            ' The lost connection ends the info session with one log line, not a line per read.
+            Dim n As Integer = log.Count
+            Threading.Thread.Sleep(1000)
+            Assert.That(log.Count - n, [Is].LessThan(5))
+        Finally
+            e.DisconnectFromDCCSystems()
+        End Try
+    End Sub
+
 End Class

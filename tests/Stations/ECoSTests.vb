@@ -33,6 +33,10 @@ Public Class ECoSTests
                 lok.Speed = 10
                 lok.SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
                 st.WaitFor("set(1000, speedstep[10], dir[0])")
+                ' An emergency stop sent together with a speed reaches the station.
+                lok.EmergencyStop = True
+                lok.SendLocChanges(Train.SendChanges_Flags.Speed Or Train.SendChanges_Flags.EmergencyStop, Nothing, Nothing)
+                st.WaitFor("set(1000, stop)")
 
                 st.Command("fb 5 on")
                 Assert.That(seen.Wait(5000), [Is].True)

@@ -43,6 +43,16 @@ Public Class LenzTests
                 t.Speed = 10
                 t.SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
                 st.WaitFor("loco 3 speed 10 of 28 forward")
+                ' An inverted function decoder reads F1 off as 1 and F1 on as 0.
+                Dim dek As New LenzDekoderAkcesoriowF1 With {.Adres = 3, .SubAdres = 1, .Odwrotnie = True}
+                dek.System = sys
+                dek.Polacz()
+                Assert.That(dek.Stan, [Is].EqualTo(1))
+                t.FunctionStatus(1) = True
+                t.SendLocChanges(Train.SendChanges_Flags.Func0to4, Nothing, Nothing)
+                st.WaitFor("functions on: F1")
+                dek.Polacz()
+                Assert.That(dek.Stan, [Is].EqualTo(0))
                 st.Command("fb 513 on")
                 WaitFor(Function() b.SensorLeftBottomStatus = 1)
                 Assert.That(b.SensorLeftBottomStatus, [Is].EqualTo(1))

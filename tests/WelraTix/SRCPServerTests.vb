@@ -49,7 +49,7 @@ Public Class SRCPServerTests
     End Function
 
     ''' <summary>Connects (retrying while the server binds), reads the greeting and sends GO.</summary>
-    Private Shared Function Connect(ByRef r As StreamReader) As StreamWriter
+    Private Shared Function Connect(ByRef r As StreamReader, Optional ByVal SendGo As Boolean = True) As StreamWriter
         Dim c As TcpClient = Nothing
         WaitFor(Function()
                     Try
@@ -60,9 +60,11 @@ Public Class SRCPServerTests
                     End Try
                 End Function)
         Assert.That(c, [Is].Not.Null, "nothing listens on 12346")
+        c.ReceiveTimeout = 10000
         r = New StreamReader(c.GetStream())
         Dim w As New StreamWriter(c.GetStream()) With {.AutoFlush = True}
         StringAssert.StartsWith("Welcome", r.ReadLine())
+        If Not SendGo Then Return w
         w.WriteLine("GO")
         StringAssert.Contains(" 200 OK ", r.ReadLine())
         Return w
@@ -93,6 +95,17 @@ Public Class SRCPServerTests
         Dim w = Connect(r)
         w.WriteLine("TERM 0 TIME")
         StringAssert.EndsWith(" 102 INFO 0 TIME", r.ReadLine())
+    End Sub
+
+    <Test>
+    Public Sub SetProtocol_ShortVersion_RefusedAndHandshakeGoesOn()
+        StartedServer(New NoLog)
+        Dim r As StreamReader = Nothing
+        Dim w = Connect(r, False)
+        w.WriteLine("SET PROTOCOL SRCP 0")
+        StringAssert.Contains(" 400 ", r.ReadLine())
+        w.WriteLine("SET PROTOCOL SRCP 0.8")
+        StringAssert.Contains(" 201 ", r.ReadLine())
     End Sub
 
     <Test>
