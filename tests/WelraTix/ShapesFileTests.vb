@@ -75,4 +75,21 @@ Public Class ShapesFileTests
         Assert.That(refreshes, [Is].EqualTo(2))
     End Sub
 
+    ' A line is hit (PlanszaCtrl.ZnajdzShape, whose result the delete tool removes) only by a 7x7
+    ' square on the segment, not by one on the line's extension beyond its end.
+    <Test>
+    Public Sub Line_HitTest_OnlyOnTheSegment()
+        Dim e As New DccEngine()
+        e.Init(New NoLog, True)
+        Dim line As New Shape_Lines(True)
+        line.Points.Add(Pt(1, 1))
+        line.Points.Add(Pt(4, 2))
+        Using bmp As New Bitmap(10, 10), g As Graphics = Graphics.FromImage(bmp)
+            Dim par As New Sheet_DrawParam(e.Sheets(0), g)
+            Dim c As Integer = par.CellSizeInPixels
+            Assert.That(line.IsInside(New Rectangle(5 * c \ 2 - 3, 3 * c \ 2 - 3, 7, 7), par), [Is].True)
+            Assert.That(line.IsInside(New Rectangle(7 * c - 3, 3 * c - 3, 7, 7), par), [Is].False)
+        End Using
+    End Sub
+
 End Class
