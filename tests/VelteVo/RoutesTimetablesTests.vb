@@ -172,6 +172,40 @@ Public Class RoutesTimetablesTests
         End Using
     End Sub
 
+    ' The clock is held and moved by hand: 10 minutes running, then paused. Stopping keeps those 10
+    ' minutes, and so does a later stop of the stopped timetable.
+    <Test>
+    Public Sub TimeTable_StopAfterPause_KeepsRunningTime()
+        m_Engine.Clock_IsRunning = False
+        Dim t0 As New Date(2026, 1, 1, 8, 0, 0)
+        m_Engine.Clock_CurrTime = t0
+        Dim tt As TimeTable = m_Engine.TimeTables.AddNew()
+        m_Engine.TimeTables.Add(tt)
+        Wpis(tt, TimeTableNode.Types.FromBlockToBlock, TimeTableNode.TimeModes.WaitTime, m_Blocks(0), Block.BlockEnds.RightTopEnd, m_Blocks(3), Block.BlockEnds.LeftBottomEnd)
+        tt.DoSTART(False)
+        m_Engine.Clock_CurrTime = t0.AddMinutes(10)
+        tt.DoPAUSE(True, False)
+        m_Engine.Clock_CurrTime = t0.AddMinutes(15)
+        tt.DoSTOP()
+        Assert.That(tt.Status, [Is].EqualTo(TimeTable.Statuses.Stopped))
+        Assert.That(tt.RunningTime, [Is].EqualTo(TimeSpan.FromMinutes(10)))
+        m_Engine.Clock_CurrTime = t0.AddMinutes(20)
+        tt.DoSTOP()
+        Assert.That(tt.RunningTime, [Is].EqualTo(TimeSpan.FromMinutes(10)))
+    End Sub
+
+    ' Deleting an entry of a timetable that was never started makes no other entry current.
+    <Test>
+    Public Sub TimeTable_DeleteEntryWhenNotStarted_MarksNoEntry()
+        Dim tt As TimeTable = m_Engine.TimeTables.AddNew()
+        m_Engine.TimeTables.Add(tt)
+        Wpis(tt, TimeTableNode.Types.FromBlockToBlock, TimeTableNode.TimeModes.WaitTime, m_Blocks(0), Block.BlockEnds.RightTopEnd)
+        Wpis(tt, TimeTableNode.Types.FromBlockToBlock, TimeTableNode.TimeModes.WaitTime, m_Blocks(1), Block.BlockEnds.RightTopEnd)
+        tt.Nodes.RemoveAt(0)
+        Assert.That(tt.CurrItem, [Is].Null)
+        Assert.That(tt.Nodes(0).ErrorDesc, [Is].Null)
+    End Sub
+
     Private Function Wpis(tt As TimeTable, typ As TimeTableNode.Types, tryb As TimeTableNode.TimeModes, z As Block, zKonca As Block.BlockEnds, Optional doBloku As Block = Nothing, Optional doKonca As Block.BlockEnds = Nothing) As TimeTableNode
         Dim n As New TimeTableNode(tt) With {.Type = typ, .TimeMode = tryb, .Time = Nothing}
         tt.Nodes.Add(n)
