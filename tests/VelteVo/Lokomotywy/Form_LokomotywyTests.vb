@@ -4,7 +4,8 @@ Imports WelraTix
 Imports VelteVo
 
 ' The engine list window (Locomotives > Engine list) opened as Form_Start opens it, over an engine
-' made as Form_Start makes it; the controls are reached by name and driven as a user would.
+' made as Form_Start makes it; the controls are reached by name and driven as a user would. The
+' engine import and profiling windows are opened over the same engine.
 <TestFixture>
 Public Class Form_LokomotywyTests
 
@@ -111,6 +112,68 @@ Public Class Form_LokomotywyTests
         Assert.That(Ctl(Of CheckBox)("CheckBox_F2_OnOff").Enabled, [Is].False)
         Assert.That(t1.FunctionType(2), [Is].EqualTo(Train.FunctionTypes.Brak))
         Assert.That(t2.FunctionType(2), [Is].EqualTo(Train.FunctionTypes.OnOff))
+    End Sub
+
+    ' Tab Groups: the group selected and moved up twice is moved up twice.
+    <Test>
+    Public Sub GroupUpTwice_MovesTheSameGroupTwice()
+        Ctl(Of Button)("Button_Dodaj").PerformClick()
+        Dim t As Train = m_Engine.Trains(0)
+        For Each n In {"A", "B", "C"}
+            Dim g As New TrainGroup(n)
+            m_Engine.TrainGroups.Add(g)
+            t.TrainGroups.Add(g)
+        Next
+        Dim page = Ctl(Of TabPage)("TabPage3")
+        CType(page.Parent, TabControl).SelectedTab = page
+        Ctl(Of ListBox)("Groups_ListBox").SelectedIndex = 2
+        Ctl(Of Button)("MoveUp_Button").PerformClick()
+        Ctl(Of Button)("MoveUp_Button").PerformClick()
+
+        Assert.That(t.TrainGroups.Select(Function(g) g.Name), [Is].EqualTo({"C", "A", "B"}))
+    End Sub
+
+    ' Locomotives > Import: a file exported from an engine with no locomotives lists none (read on
+    ' a thread of its own, so that a reading that never ends fails the test).
+    <Test>
+    Public Sub XMLImport_FileWithNoEngines_ListsNone()
+        Dim file = IO.Path.GetTempFileName()
+        m_Engine.SaveToXML_Trains(file, Nothing)
+        Dim items As Integer = -1
+        Dim th As New Threading.Thread(Sub()
+                                           Using f As New Form_Lok_XMLImport With {.myEngine = m_Engine}
+                                               CType(f.Controls.Find("myFileNameCtrl1", True)(0), CydaRioWin.Util_FileNameCtrl).myFileName = file
+                                               items = CType(f.Controls.Find("myCheckedListBox1", True)(0), CheckedListBox).Items.Count
+                                           End Using
+                                       End Sub) With {.IsBackground = True}
+        th.Start()
+        Dim ended = th.Join(10000)
+        If Not ended Then th.Abort()
+        IO.File.Delete(file)
+
+        Assert.That(ended, [Is].True)
+        Assert.That(items, [Is].EqualTo(0))
+    End Sub
+
+    ' Profiling: choosing a place on another system than the place shown keeps its sensor.
+    <Test>
+    Public Sub Profiling_SelectPlaceOnOtherSystem_KeepsItsSensor()
+        Dim places As New List(Of ProfillingPlace), sensors As New List(Of SystemElementBaza)
+        For i = 0 To 1
+            Dim s As DDW.DDWSystem = ListaFabrykSystemow.WezListe().OfType(Of DDW.DDWFabryka)().First().Nowy()
+            s.Engine = m_Engine
+            sensors.Add(New DDW.DDWFeedback With {.System = s, .Adres = 11 + i})
+            Dim p As New ProfillingPlace With {.Engine = m_Engine}
+            p.System(0) = s
+            p.Czujka(0) = sensors(i)
+            places.Add(p)
+        Next
+        Using f As New Form_Profilowanie With {.Engine = m_Engine}
+            f.Show()
+            CType(f.Controls.Find("ListBox_MiejscaProfilowania", True)(0), ListBox).SelectedIndex = 1
+            Assert.That(CType(f.Controls.Find("ComboBox_Czujka0", True)(0), ComboBox).SelectedItem, [Is].SameAs(sensors(1)))
+        End Using
+        Assert.That(places.Select(Function(p) p.Czujka(0)), [Is].EqualTo(sensors))
     End Sub
 
 End Class
