@@ -84,6 +84,23 @@ Public Class ElementDialogsTests
         Assert.That(wElemencie(sheet.Cells_Get(1, 1)), [Is].EqualTo(wartosc))
     End Sub
 
+    ' A three-way switch whose second motor's limit is above 100 (the speed boxes take 0 to 1000):
+    ' its dialog opens and shows that limit.
+    <Test, Timeout(20000)>
+    Public Sub Rozjazd_Predkosc150_DialogSieOtwiera()
+        Dim engine As New DccEngine()
+        engine.Init(New NoLog, True)
+        engine.Sheets(0).Cells_Set(0, 0, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom))
+        engine.Sheets(0).Cells_Set(0, 0, New Switch(Corners.Corner1_Top, Corners.Corner5_Bottom, Corners.Corner3_Right, Corners.Corner7_Left))
+        Dim sw As Switch = engine.Sheets(0).Cells_Get(0, 0)
+        sw.MaxSpeed(1, Switch.Statuses.NotStraight) = 150
+        Using f As New Plansza_fRozjazd With {.OurRozjazd = sw}
+            Dim n = CType(f.Controls.Find("MaxSpeed4_NumericUpDown", True)(0), NumericUpDown)
+            f.Show()
+            Assert.That(n.Value, [Is].EqualTo(150))
+        End Using
+    End Sub
+
     ' A new signal on a track of a new engine's sheet.
     Private Shared Function NowySemafor2() As Semaphore2
         Dim engine As New DccEngine()
@@ -135,6 +152,29 @@ Public Class ElementDialogsTests
             f.ValidateChildren()
         End Using
         Assert.That({sygnal.ThisSignalSpeedLimit, sygnal.NextSignalSpeedLimit}, [Is].EqualTo({60, 60}))
+    End Sub
+
+    ' Copying another signal's configuration over this signal's lamps, answered No: the lamps stay.
+    <Test, Timeout(20000)>
+    Public Sub Semafor2_KopiaOdrzucona_ZostawiaKonfiguracje()
+        Dim s = NowySemafor2()
+        Dim swiatlo = s.Cfg.Lights.AddNew()
+        Using f As New Plansza_fSemafor2 With {.OurSemaphore2 = s}
+            f.Show()
+            Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each m As Form In Application.OpenForms
+                                       If m.Modal Then m.DialogResult = DialogResult.No : Return
+                                   Next
+                               End Sub
+            t.Start()
+            Dim zakladki = CType(f.Controls.Find("TabControl1", True)(0), TabControl)
+            zakladki.SelectedTab = zakladki.TabPages("Predefined_TabPage")
+            CType(f.Controls.Find("Pred_CopyFromSem_ComboBox", True)(0), ComboBox).DataSource = {New Semaphore2(Corners.Corner1_Top, Corners.Corner5_Bottom, True, 0)}
+            CType(f.Controls.Find("Pred_CopyFromSem_Button", True)(0), Button).PerformClick()
+            t.Dispose()
+        End Using
+        Assert.That(s.Cfg.Lights, [Is].EqualTo({swiatlo}))
     End Sub
 
 End Class

@@ -137,6 +137,39 @@ Public Class FormsTests
         Assert.That(Pokaz(Okna(nazwa)(NowyEngine())), [Is].Empty)
     End Sub
 
+    ' The trains panel of the main window, given the engine once shown: the first train is
+    ' hidden, so the second becomes the current one; a train moved to a new tab is shown there
+    ' once its change is reported.
+    <Test, Timeout(20000)>
+    Public Sub Lokomotywy_WybieraWidocznyIPrzenosiNaKarte()
+        Dim e = NowyEngine()
+        e.Trains.AddNew().Hidden = True
+        Dim lok As Train = e.Trains.AddNew()
+        Dim p As New Plansza_Lokomotywy
+        Dim aktualny As Train = Nothing
+        Dim naKarcie As IEnumerable(Of Train) = Nothing
+        Assert.That(Pokaz(p, Sub()
+                                 p.Engine = e
+                                 aktualny = e.CurrentTrainUI
+                                 lok.TrainTab = e.TrainTabs.AddNew()
+                                 e.Trains.OnItemChanged(lok)
+                                 Dim karty = CType(p.Controls.Find("TabControl", True)(0), TabControl)
+                                 naKarcie = karty.TabPages(1).Controls(0).Controls.Cast(Of Plansza_cLokOld).Select(Function(c) c.OurTrain).ToList()
+                             End Sub), [Is].Empty)
+        Assert.That(aktualny, [Is].SameAs(lok))
+        Assert.That(naKarcie, [Is].EqualTo({lok}))
+    End Sub
+
+    ' A sheet whose cell size is outside the spin box's designed range keeps that size after OK.
+    <Test, Timeout(20000)>
+    Public Sub Zakladki_RozmiarPoza100_ZostajePoOK()
+        Dim e = NowyEngine()
+        e.Sheets(0).CellSizeInPixels = 150
+        Dim f As New Plansza_fZakladki With {.Engine = e}
+        Assert.That(Pokaz(f, Sub() CType(f.Controls.Find("Button_OK", True)(0), Button).PerformClick()), [Is].Empty)
+        Assert.That(e.Sheets(0).CellSizeInPixels, [Is].EqualTo(150))
+    End Sub
+
     ' The settings panel of each DCC system and of each element it can make, as Systemy_fSystemy
     ' and the element dialogs get them from the factories.
     <Test, Timeout(60000)>
