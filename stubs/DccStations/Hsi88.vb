@@ -1,5 +1,5 @@
 ' Stand-in for an HSI-88 feedback module (see Program.vb), not a device: on a serial pty it plays
-' what the program's HSI-88 system (005_WelraTix HSI88/, through the JH.CommBase stand-in) reads.
+' what the program's HSI-88 system (WelraTix HSI88/, through the JH.CommBase stand-in) reads.
 ' "s l m r CR" sets how many 16-input modules hang on the left, middle and right lines; it is
 ' answered "s n CR" and an "i" frame with every module. "fb <n> on|off", n = (module - 1) * 16 +
 ' input (1-16), pushes "i 1 module high low CR". It has no power: go and stop only say so.

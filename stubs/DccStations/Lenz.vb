@@ -1,5 +1,5 @@
 ' Stand-in for a Lenz XpressNet command station with its PC interface (see Program.vb), for the
-' program's Lenz system (005_WelraTix Lenz/): not a device, it answers what that code sends, in the
+' program's Lenz system (WelraTix Lenz/): not a device, it answers what that code sends, in the
 ' form that code reads. "lenz net [port]" is an LI-Net on TCP (default 5550, this machine only);
 ' "lenz li101f <pty>" and "lenz liusb <pty>" are the serial interfaces on the station's end of a
 ' pty pair. LI-Net and LIUSB frames start with FF FE (FF FD for broadcasts), LI101F frames are bare;

@@ -1,5 +1,5 @@
 ' Stand-in for a LocoNet command station and its bus (see Program.vb), not a device: on a serial
-' pty it plays what the program's LocoNet system (005_WelraTix Loconet/, through the RRAutoLib
+' pty it plays what the program's LocoNet system (WelraTix Loconet/, through the RRAutoLib
 ' stand-in) reads. It echoes every packet as the bus does, keeps the power, the loco slots and the
 ' switches, answers address and slot requests with slot data (E7), reports a switch's position (B1)
 ' when it is asked for or set, and pushes sensor reports (B2) for "fb <n> on|off".
