@@ -666,7 +666,7 @@ Partial Public Class Block
         If RecznieSterowaneTezZatrzymaj = False AndAlso CurrentTrain.ControledByUser Then Return False
         ' When all trains are set to be driven by the user, this always returns False.
         If Not Engine.Parameters.AllTrainControledByUser Then
-            ' Level 100 (Lite) has no automatic train control, as it has no feedback (Block.5.vb).
+            ' Level 100 (Lite) has no automatic train control, as it has no feedback (Block.Feedback.vb).
             Return Not Engine.Bob.CheckLevel(100)
         End If
         Return False
