@@ -363,11 +363,11 @@ Partial Public Class Block
         'sprawdzamy czy pojazd wjeżdza do bloku objętego rozkładem
         If Me.TimeTableBlocks.Count > 0 Then
             Dim timeTmp = Engine.Clock_CurrTime
-            For Each tmp1 In Me.TimeTableBlocks
+            For Each ttBlock In Me.TimeTableBlocks
                 ' Only the running timetable item that is waiting for arrival at this block is
                 ' notified.
-                If tmp1.Block Is Me AndAlso tmp1.BlockType = TimeTableBlock.BlockTypes.StartBlock AndAlso tmp1.TimeTableNode.WaitForTrainEnter AndAlso tmp1.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso tmp1.TimeTableNode.TimeTable.CurrItem Is tmp1.TimeTableNode Then
-                    tmp1.TimeTableNode.TimeTable.OnTrainArriveOnBlock(timeTmp)
+                If ttBlock.Block Is Me AndAlso ttBlock.BlockType = TimeTableBlock.BlockTypes.StartBlock AndAlso ttBlock.TimeTableNode.WaitForTrainEnter AndAlso ttBlock.TimeTableNode.TimeTable.Status = TimeTable.Statuses.Running AndAlso ttBlock.TimeTableNode.TimeTable.CurrItem Is ttBlock.TimeTableNode Then
+                    ttBlock.TimeTableNode.TimeTable.OnTrainArriveOnBlock(timeTmp)
                 End If
             Next
             timeTmp = Nothing

@@ -378,8 +378,8 @@ NastępnyZElementu:
                                     DaneDoJazdy_jeszczeJazda = False
                                     GoTo NieJadę
                                 End If
-                                For OOO As Integer = 0 To UBound(GK)
-                                    Dim KieDoZwr As Corners = GK(OOO).KierunekDo
+                                For NrWyjazdu As Integer = 0 To UBound(GK)
+                                    Dim KieDoZwr As Corners = GK(NrWyjazdu).KierunekDo
                                     If Elem.EnterCorner = KieDoZwr Or Elem.LeaveCorner = KieDoZwr Then
                                         'Był na jakikolwiek wyjeździe
                                         DaneDoJazdy_jeszczeJazda = False
@@ -524,13 +524,13 @@ NastępnyZElementu2:
                         GoTo NieJadę2
                     End If
                     Dim IndexSzukanej As Integer = -1
-                    For OOO As Integer = 0 To GK.GetUpperBound(0)
+                    For NrWyjazdu As Integer = 0 To GK.GetUpperBound(0)
                         ' The first exit matching the stored leave corner decides. A negative
                         ' preference or occupied ends leave IndexSzukanej at -1.
-                        If GK(OOO).KierunekDo = DaneDoJazdy_RN.LeaveCorner Then
-                            If GK(OOO).Preferencja >= 0 Then
-                                If DaneDoJazdy_Element.Ruch_CzyWolneKonce(DaneDoJazdy_Kierunek, GK(OOO).KierunekDo) Then
-                                    IndexSzukanej = OOO
+                        If GK(NrWyjazdu).KierunekDo = DaneDoJazdy_RN.LeaveCorner Then
+                            If GK(NrWyjazdu).Preferencja >= 0 Then
+                                If DaneDoJazdy_Element.Ruch_CzyWolneKonce(DaneDoJazdy_Kierunek, GK(NrWyjazdu).KierunekDo) Then
+                                    IndexSzukanej = NrWyjazdu
                                 Else
                                     'Próbujemy wjeżdżać w elemęt gdzie coś stoi
                                 End If
@@ -673,8 +673,8 @@ NastępnyZElementu:
                                             DaneDoJazdy_jeszczeJazda = False
                                             GoTo NieJadę
                                         End If
-                                        For OOO As Integer = 0 To UBound(GK)
-                                            Dim KieDoZwr As Corners = GK(OOO).KierunekDo
+                                        For NrWyjazdu As Integer = 0 To UBound(GK)
+                                            Dim KieDoZwr As Corners = GK(NrWyjazdu).KierunekDo
                                             If Elem.EnterCorner = KieDoZwr Or Elem.LeaveCorner = KieDoZwr Then
                                                 'Był na jakikolwiek wyjeździe
                                                 DaneDoJazdy_jeszczeJazda = False

@@ -525,7 +525,7 @@ Namespace DDW
     End Sub
     Friend Sub Lok_Dekoduj(ByVal lok As Train, ByVal s As String(), ByVal Feedback As Boolean, ByVal ServerCtx As IRemoteClient.ServerClientCtx)
         Dim Flags As Train.SendChanges_Flags = 0 ' Suma flag zmian dla lokomotywy
-        Dim tmp2 As Train.SpeedStepsTypes
+        Dim KrokiPredkosci As Train.SpeedStepsTypes
         Dim tmp_on As Boolean
         ' Needs "<time> 100 INFO <bus> GL <address> ..." for this bus and locomotive. Info-channel
         ' messages are dropped unless WlaczFeedbackGL is set.
@@ -567,9 +567,9 @@ Namespace DDW
             If s(8) = "0" Then
                 ' Nie podany krok prędkości
             Else
-                tmp2 = Train.PredkoscMax2Kroki(s(8))
-                If lok.SpeedStepsType <> tmp2 Then
-                    lok.SpeedStepsType = tmp2
+                KrokiPredkosci = Train.PredkoscMax2Kroki(s(8))
+                If lok.SpeedStepsType <> KrokiPredkosci Then
+                    lok.SpeedStepsType = KrokiPredkosci
                     Flags = Flags Or Train.SendChanges_Flags.Speed
                 End If
             End If
