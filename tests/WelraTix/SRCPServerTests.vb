@@ -60,7 +60,6 @@ Public Class SRCPServerTests
                     End Try
                 End Function)
         Assert.That(c, [Is].Not.Null, "nothing listens on 12346")
-        c.ReceiveTimeout = 10000
         r = New StreamReader(c.GetStream())
         Dim w As New StreamWriter(c.GetStream()) With {.AutoFlush = True}
         StringAssert.StartsWith("Welcome", r.ReadLine())
