@@ -349,7 +349,8 @@ Public Class Collector
 
     Shared Function LoadFromStream(ByVal str As IO.Stream) As Collector
         Try
-            Dim Nowe As Collector = CType(New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(str), Collector)
+            Dim fmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New CollectionBinder}
+            Dim Nowe As Collector = CType(fmt.Deserialize(str), Collector)
             str.Close()
             Nowe.IsReadOnly = True
             Return Nowe
@@ -362,6 +363,26 @@ Public Class Collector
         End Try
 
     End Function
+
+    ' Admits only the types a collection file holds: SymeDor's own types, Lists of them (inside
+    ' the BindingLists) and Color (colour values); any other type in the file is refused.
+    Private Class CollectionBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, False)
+            If Not IsAdmitted(t) Then
+                Throw New System.Runtime.Serialization.SerializationException("Type not allowed in a collection file: " & typeName)
+            End If
+            Return t
+        End Function
+
+        Private Shared Function IsAdmitted(ByVal t As Type) As Boolean
+            If t Is Nothing Then Return False
+            If t.IsGenericType AndAlso t.GetGenericTypeDefinition() Is GetType(List(Of )) Then Return IsAdmitted(t.GetGenericArguments()(0))
+            Return t.Assembly Is GetType(Collector).Assembly OrElse t Is GetType(Color)
+        End Function
+    End Class
 
     Public Sub SaveToStream(ByVal str As IO.Stream)
         Dim fmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter

@@ -54,6 +54,16 @@ Public Class Collector_Tests
     End Sub
 
     <Test>
+    Public Sub LoadFromStream_RefusesForeignType()
+        Dim ms As New IO.MemoryStream
+        Dim fmt As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        fmt.Serialize(ms, New SortedSet(Of String) From {"BR 01"})
+        ms.Position = 0
+
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Sub() Collector.LoadFromStream(ms))
+    End Sub
+
+    <Test>
     Public Sub Items_GetFiltered_WithAndWithoutMatch()
         Dim col As Collector = MakeCollector({"BR 01", "", "Roco", "H0", 1926}, {"Class 66", "", "Hornby", "00", 1998}, {"BR 218", "", "Roco", "N", 1971})
         Dim maker As ItemProperty = col.ItemPropertyGroups(0).Properties(0)
