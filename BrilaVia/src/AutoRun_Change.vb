@@ -69,8 +69,10 @@ Partial Public Class AutoRun_Change
         ' The delegate is bound to this AutoRun instance; AutoRunInfo is its only argument and
         ' carries the callback awaited below, so both must be the same object.
         wf.Engine.SynchContx.Send(AddressOf AutoRun.Change, AutoRunInfo)
-        ' The wait's return value is dropped, so the step closes after it either way.
-        AutoRunInfo.callback.WaitForEndOfJob(20000)  'wait for 20 sec
+        ' A timeout or an exception handed back through the callback is rethrown, so the step
+        ' faults instead of closing.
+        Dim exProblem As Exception = AutoRunInfo.callback.WaitForEndOfJob(20000, Nothing)  'wait for 20 sec
+        If exProblem IsNot Nothing Then Throw exProblem
         Return ActivityExecutionStatus.Closed
     End Function
 
