@@ -147,6 +147,9 @@ Public Class SRCPServer
         AddHandler m_Engine.SRCPSever_SendToInfosEvent, AddressOf SRCPSever_SendToInfosEvent
 
         Me.m_Status = Statuses.Running
+        ' A worker stopped just before may not have completed yet. A new worker takes over the
+        ' Handles clauses, and the old one ends on its own since its listener is stopped.
+        If Me.m_BackgroundWorker.IsBusy Then Me.m_BackgroundWorker = New BackgroundWorker
         Me.m_BackgroundWorker.RunWorkerAsync()
     End Sub
 

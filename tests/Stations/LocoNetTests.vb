@@ -29,7 +29,7 @@ Public Class LocoNetTests
                 station.WaitFor("power on")
                 t.Speed = 20
                 t.SendLocChanges(Train.SendChanges_Flags.Speed, Nothing, Nothing)
-                station.WaitFor("slot 1 loco 3: speed 20")
+                station.WaitFor("slot 1 loco 3: speed 23")
                 station.Command("fb 5 on")
                 WaitFor(Function() fb.Stan = 1)
                 Assert.That(fb.Stan, [Is].EqualTo(1))

@@ -49,17 +49,17 @@ Public Class SRCPServerTests
     End Function
 
     ''' <summary>Connects (retrying while the server binds), reads the greeting and sends GO.</summary>
-    Private Shared Function Connect(ByRef r As StreamReader, Optional ByVal SendGo As Boolean = True) As StreamWriter
+    Private Shared Function Connect(ByRef r As StreamReader, Optional ByVal SendGo As Boolean = True, Optional ByVal Port As Integer = 12346) As StreamWriter
         Dim c As TcpClient = Nothing
         WaitFor(Function()
                     Try
-                        c = New TcpClient("127.0.0.1", 12346)
+                        c = New TcpClient("127.0.0.1", Port)
                         Return True
                     Catch ex As SocketException
                         Return False
                     End Try
                 End Function)
-        Assert.That(c, [Is].Not.Null, "nothing listens on 12346")
+        Assert.That(c, [Is].Not.Null, "nothing listens on " & Port)
         r = New StreamReader(c.GetStream())
         Dim w As New StreamWriter(c.GetStream()) With {.AutoFlush = True}
         StringAssert.StartsWith("Welcome", r.ReadLine())
@@ -85,6 +85,18 @@ Public Class SRCPServerTests
         Assert.That(second.Status, [Is].EqualTo(SRCPServer.Statuses.NotRunning))
         Assert.That(second.IsRunning, [Is].False)
         Assert.That(log.Lines.Exists(Function(l) l.StartsWith("SRCP server: ")), [Is].True)
+    End Sub
+
+    ' A new port set while the server runs restarts it there at once (the stopped worker has not
+    ' completed yet).
+    <Test>
+    Public Sub PortSetWhileRunning_AnswersOnNewPort()
+        Dim server = StartedServer(New NoLog)
+        Dim r As StreamReader = Nothing
+        Connect(r)
+        server.Port = 12347
+        Connect(r, True, 12347)
+        Assert.That(server.Status, [Is].EqualTo(SRCPServer.Statuses.Running))
     End Sub
 
     <Test>

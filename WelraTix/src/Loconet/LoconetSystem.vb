@@ -592,8 +592,10 @@ Done:
             'Speed and estop
             If (flags And (Train.SendChanges_Flags.Speed Or Train.SendChanges_Flags.EmergencyStop)) <> 0 Then
                 ' Emergency stop is sent as speed value 1, the same code that is decoded as
-                ' emergency stop when a slot is read.
+                ' emergency stop when a slot is read. A speed above 0 gets the offset the slot
+                ' decode takes off: 3 for 27 and 28 steps, 1 otherwise.
                 Dim predkosc As Byte = lok.Speed
+                If predkosc > 0 Then predkosc += If(lok.SpeedStepsType = Train.SpeedStepsTypes.SpeedSteps27 OrElse lok.SpeedStepsType = Train.SpeedStepsTypes.SpeedSteps28, 3, 1)
                 If lok.EmergencyStop Then predkosc = 1
                 Send(New PkSetSlotSpeed(lok.Loconet_Slot, predkosc, Nothing), False)
             End If
