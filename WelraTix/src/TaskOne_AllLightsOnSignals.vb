@@ -93,7 +93,7 @@ Public Class TaskOne_AllLightsOnSignals
       Odlacz()
       If Engine IsNot Nothing Then Engine.Log_Exception(arg.WasException, xcb.Name)
       MyBase.StopTask()
-      OnFinish(False)
+      OnFinish(True)
       Return
     End If
     If IsRunning Then Nastepny()

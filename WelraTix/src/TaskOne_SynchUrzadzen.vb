@@ -124,7 +124,7 @@ Public Class TaskOne_SynchUrzadzen
                 Me.Engine.Log_Exception(arg.WasException, cell.Name)
             End If 'log
             MyBase.StopTask()
-            OnFinish(False)
+            OnFinish(True)
             Exit Sub
         End If 'exc
 

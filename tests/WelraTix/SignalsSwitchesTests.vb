@@ -71,4 +71,33 @@ Public Class SignalsSwitchesTests
         End Try
     End Sub
 
+    ' Syncing a device that waits for feedback (switching time -1) from a DDW accessory decoder
+    ' whose system is not connected: no feedback comes, the error time passes, and the sync task
+    ' reports its end once as a failure.
+    <Test>
+    Public Sub SynchDevice_NoFeedback_FinishesAsFailure()
+        Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext())
+        Try
+            Dim e As New DccEngine()
+            e.Init(New NoLog, True)
+            e.Parameters.SynchronizujUrzadzenia = False
+            e.Parameters.SynchronizujSemafory = False
+            Dim s As WelraTix.DDW.DDWSystem = VelteVo.ListaFabrykSystemow.WezListe().OfType(Of VelteVo.DDW.DDWFabryka)().First().Nowy()
+            e.Sheets(0).Cells_Set(1, 1, New Device() With {.SwitchingTime = -1, .ErrorTime = 50})
+            Dim d As Device = e.Sheets(0).Cells_List.OfType(Of Device)().Single()
+            Dim w As New WiezSystemAPulpit(New WelraTix.DDW.DDWDekoderAkcesoriow With {.System = s}, d, 1, Device.RodzajeWiezi.UrzadzenieDekoder)
+            e.EditMode = False
+            e.ConnectToDCCSystems()
+            Dim konce As New List(Of Boolean)
+            Dim t As New TaskOne_SynchUrzadzen(e)
+            AddHandler t.OnFinishEvent, Sub(c, awaria) konce.Add(awaria)
+            t.Start()
+            WaitFor(Function() konce.Count > 0, 5)
+            Assert.That(konce, [Is].EqualTo({True}))
+            e.DisconnectFromDCCSystems()
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        End Try
+    End Sub
+
 End Class
