@@ -310,6 +310,7 @@ Partial Class Plansza_fRozjazd
         resources.ApplyResources(Me.TextBox_z2_czasPrzelaczania, "TextBox_z2_czasPrzelaczania")
         Me.TextBox_z2_czasPrzelaczania.Increment = New Decimal(New Integer() {50, 0, 0, 0})
         Me.TextBox_z2_czasPrzelaczania.Maximum = New Decimal(New Integer() {1000000, 0, 0, 0})
+        Me.TextBox_z2_czasPrzelaczania.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
         Me.TextBox_z2_czasPrzelaczania.Name = "TextBox_z2_czasPrzelaczania"
         '
         'Label14

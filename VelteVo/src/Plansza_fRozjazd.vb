@@ -539,7 +539,7 @@ Public Class Plansza_fRozjazd
           Me.OurRozjazd.SwitchingTime(1) = CLng(Me.TextBox_z2_czasPrzelaczania.Text)
         End If
       End If
-      ' Same rule as for motor 0. This box's Minimum is left at the default 0.
+      ' Same rule as for motor 0.
       If Me.OurRozjazd.SwitchingTime(1) >= 0 Then
         Me.TextBox_z2_czasAwarii.Enabled = False
       Else

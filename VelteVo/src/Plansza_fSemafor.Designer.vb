@@ -101,6 +101,7 @@ Partial Class Plansza_fSemafor
         Me.TextBox_czasPrzelaczania.Increment = New Decimal(New Integer() {50, 0, 0, 0})
         resources.ApplyResources(Me.TextBox_czasPrzelaczania, "TextBox_czasPrzelaczania")
         Me.TextBox_czasPrzelaczania.Maximum = New Decimal(New Integer() {1000000, 0, 0, 0})
+        Me.TextBox_czasPrzelaczania.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
         Me.TextBox_czasPrzelaczania.Name = "TextBox_czasPrzelaczania"
         resources.ApplyResources(Me.Label7, "Label7")
         Me.Label7.Name = "Label7"

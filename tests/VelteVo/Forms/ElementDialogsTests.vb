@@ -101,6 +101,26 @@ Public Class ElementDialogsTests
         End Using
     End Sub
 
+    ' A signal's switching time of -1 (wait for feedback) typed into its dialog is kept when the
+    ' field is left, and the failure time can then be edited.
+    <Test, Timeout(20000)>
+    Public Sub Semafor_CzasPrzelaczaniaMinus1_WlaczaCzasAwarii()
+        Dim engine As New DccEngine()
+        engine.Init(New NoLog, True)
+        engine.Sheets(0).Cells_Set(0, 0, New PlanszaTor(Corners.Corner1_Top, Corners.Corner5_Bottom))
+        engine.Sheets(0).Cells_Set(0, 0, New Semaphore(Corners.Corner1_Top, Corners.Corner5_Bottom, True))
+        Dim s As Semaphore = engine.Sheets(0).Cells_Get(0, 0)
+        Using f As New Plansza_fSemafor With {.OurSemafor = s}
+            f.Show()
+            Dim czas = CType(f.Controls.Find("TextBox_czasPrzelaczania", True)(0), NumericUpDown)
+            czas.Text = "-1"
+            ' What the box does when the user leaves it (or presses Enter) after typing.
+            GetType(UpDownBase).GetMethod("ValidateEditText", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(czas, Nothing)
+            Assert.That(s.SwitchingTime, [Is].EqualTo(-1))
+            Assert.That(f.Controls.Find("TextBox_czasAwarii", True)(0).Enabled, [Is].True)
+        End Using
+    End Sub
+
     ' A new signal on a track of a new engine's sheet.
     Private Shared Function NowySemafor2() As Semaphore2
         Dim engine As New DccEngine()
