@@ -27,7 +27,7 @@ Public Class Hsi88Tests
                 station.Command("fb 26 on")
                 WaitFor(Function() fb.Stan = 1)
                 Assert.That(fb.Stan, [Is].EqualTo(1))
-                e.DisconnectFromDCCSystems()
+                ShutDownEngine(e)
             End Using
         Finally
             SynchronizationContext.SetSynchronizationContext(context)

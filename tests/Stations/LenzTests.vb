@@ -56,7 +56,7 @@ Public Class LenzTests
                 st.Command("fb 513 on")
                 WaitFor(Function() b.SensorLeftBottomStatus = 1)
                 Assert.That(b.SensorLeftBottomStatus, [Is].EqualTo(1))
-                e.DisconnectFromDCCSystems()
+                ShutDownEngine(e)
             End Using
         Finally
             SynchronizationContext.SetSynchronizationContext(before)

@@ -33,7 +33,7 @@ Public Class LocoNetTests
                 station.Command("fb 5 on")
                 WaitFor(Function() fb.Stan = 1)
                 Assert.That(fb.Stan, [Is].EqualTo(1))
-                e.DisconnectFromDCCSystems()
+                ShutDownEngine(e)
             End Using
         Finally
             SynchronizationContext.SetSynchronizationContext(context)

@@ -57,6 +57,7 @@ Public Class RoutesTimetablesTests
     Public Sub TearDown()
         m_Watchdog.Dispose()
         If m_Form IsNot Nothing Then m_Form.Dispose()
+        ShutDownEngine(m_Engine)
     End Sub
 
     Private Function Ctl(Of T As Control)(name As String) As T

@@ -65,7 +65,7 @@ Public Class SignalsSwitchesTests
             sem.SetSignal(ISemaphore.UISignalTypes.Signal_Stop, cb)
             WaitFor(Function() gotowe = 2, 5)
             Assert.That({gotowe, sem.GetSignalNo()}, [Is].EqualTo({2, CInt(ISemaphore.UISignalTypes.Signal_Stop)}))
-            e.DisconnectFromDCCSystems()
+            ShutDownEngine(e)
         Finally
             Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         End Try
@@ -94,7 +94,7 @@ Public Class SignalsSwitchesTests
             t.Start()
             WaitFor(Function() konce.Count > 0, 5)
             Assert.That(konce, [Is].EqualTo({True}))
-            e.DisconnectFromDCCSystems()
+            ShutDownEngine(e)
         Finally
             Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         End Try

@@ -175,9 +175,10 @@ Public Class FormsTests
     <Test, Timeout(60000)>
     Public Sub PanelSystemu_OtwieraSieBezBledu()
         Dim bledy As New List(Of String)
+        Dim e = NowyEngine()
         For Each fab As FabrykaSystemu In ListaFabrykSystemow.WezListe()
             Dim s As SystemBaza = fab.Nowy()
-            Dim p As Systemy_fSystemy_ParametryPanel = fab.WezPodformuKonfiguracji(New Systemy_fSystemy With {.Engine = NowyEngine()}, s)
+            Dim p As Systemy_fSystemy_ParametryPanel = fab.WezPodformuKonfiguracji(New Systemy_fSystemy With {.Engine = e}, s)
             bledy.AddRange(Pokaz(p, Sub() p.WczytajDane(s)).Select(Function(b) s.Nazwa & ": " & b))
             For Each rodzaj As SystemBaza.DccItemTypes In [Enum].GetValues(GetType(SystemBaza.DccItemTypes))
                 For Each el As SystemElementBaza In s.PodajListeNowychElementow(rodzaj)
@@ -188,6 +189,7 @@ Public Class FormsTests
                 Next
             Next
         Next
+        ShutDownEngine(e)
         Assert.That(bledy, [Is].Empty)
     End Sub
 

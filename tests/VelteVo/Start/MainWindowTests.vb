@@ -37,6 +37,7 @@ Public Class MainWindowTests
 
     <TearDown>
     Public Sub TearDown()
+        ShutDownEngine(m_Form.Engine)
         m_Form.Dispose()
         m_Watchdog.Dispose()
         Form_Start.WezUserAppDataRegistry().SetValue(Form_Start.REG_OSTATNIAPLANSZA, m_LastLayout)
