@@ -37,6 +37,17 @@ Public Class SignalsSwitchesTests
         End Try
     End Sub
 
+    ' A new engine that syncs nothing on connecting, and a DDW system from the program's list,
+    ' not connected.
+    Private Shared Function NowyEngineZDDW(ByRef s As WelraTix.DDW.DDWSystem) As DccEngine
+        Dim e As New DccEngine()
+        e.Init(New NoLog, True)
+        e.Parameters.SynchronizujUrzadzenia = False
+        e.Parameters.SynchronizujSemafory = False
+        s = VelteVo.ListaFabrykSystemow.WezListe().OfType(Of VelteVo.DDW.DDWFabryka)().First().Nowy()
+        Return e
+    End Function
+
     ' A coupled two-arm signal (its arms stand the same for Go and Slowly) bound to the outputs of
     ' a DDW accessory decoder whose system is not connected (the decoder then only keeps the
     ' state): Slowly completes as Slowly after the switching time, and the next change can start.
@@ -44,11 +55,8 @@ Public Class SignalsSwitchesTests
     Public Sub CoupledArms_Slowly_Completes_ThenStop()
         Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext())
         Try
-            Dim e As New DccEngine()
-            e.Init(New NoLog, True)
-            e.Parameters.SynchronizujUrzadzenia = False
-            e.Parameters.SynchronizujSemafory = False
-            Dim s As WelraTix.DDW.DDWSystem = VelteVo.ListaFabrykSystemow.WezListe().OfType(Of VelteVo.DDW.DDWFabryka)().First().Nowy()
+            Dim s As WelraTix.DDW.DDWSystem = Nothing
+            Dim e As DccEngine = NowyEngineZDDW(s)
             e.Sheets(0).Cells_Set(1, 1, New PlanszaTor(Corners.Corner7_Left, Corners.Corner3_Right))
             e.Sheets(0).Cells_Set(1, 1, New Semaphore(Corners.Corner7_Left, Corners.Corner3_Right, False))
             Dim sem As Semaphore = e.Sheets(0).Cells_List.OfType(Of Semaphore)().Single()
@@ -78,11 +86,8 @@ Public Class SignalsSwitchesTests
     Public Sub SynchDevice_NoFeedback_FinishesAsFailure()
         Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext())
         Try
-            Dim e As New DccEngine()
-            e.Init(New NoLog, True)
-            e.Parameters.SynchronizujUrzadzenia = False
-            e.Parameters.SynchronizujSemafory = False
-            Dim s As WelraTix.DDW.DDWSystem = VelteVo.ListaFabrykSystemow.WezListe().OfType(Of VelteVo.DDW.DDWFabryka)().First().Nowy()
+            Dim s As WelraTix.DDW.DDWSystem = Nothing
+            Dim e As DccEngine = NowyEngineZDDW(s)
             e.Sheets(0).Cells_Set(1, 1, New Device() With {.SwitchingTime = -1, .ErrorTime = 50})
             Dim d As Device = e.Sheets(0).Cells_List.OfType(Of Device)().Single()
             Dim w As New WiezSystemAPulpit(New WelraTix.DDW.DDWDekoderAkcesoriow With {.System = s}, d, 1, Device.RodzajeWiezi.UrzadzenieDekoder)
